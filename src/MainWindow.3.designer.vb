@@ -1,0 +1,53 @@
+Partial Class MainWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents ribbonComboBoxPrepareAssessmentLanguage As C1.Win.C1Ribbon.RibbonComboBox
+    Friend WithEvents ribbonComboBoxFillinAssessmentLanguage As C1.Win.C1Ribbon.RibbonComboBox
+    Friend WithEvents RibbonSeparator9 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ribbonButtonOptions As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator10 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ribbonMenuInfoHelp As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents ribbonButtonHomepageInfo As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonTORRELIOInfo As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonRegistration As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonActivatePlease As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonManual As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinTestFillSliedersRare As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinTestFillSliedersMedium As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinTestFillSliedersProper As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinTestCreateDemoFile As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ToolStripButtonSuggestedRating As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnTest As System.Windows.Forms.Button
+    Friend WithEvents ribbonLabelBaseQuestionnaire As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents ribbonMenuInfo As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents ribbonToggleButtonShowSecondScreen As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RibbonToolBar2 As C1.Win.C1Ribbon.RibbonToolBar
+    Friend WithEvents ribbonButtonPrepareSortUp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator6 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ribbonButtonPrepareSortDown As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents pnlTeest As System.Windows.Forms.Panel
+    Friend WithEvents MbColorPickerButton1 As Torrelio.QuestTool.MBColorPickerButton
+    Friend WithEvents ribbonComboBoxPrepareHighestCapabilityLevel As C1.Win.C1Ribbon.RibbonComboBox
+    Friend WithEvents ribbonButtonFillinNavFirst As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinNavBack As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinNavNext As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonFillinNavLast As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonToggleButtonAnalyzeFullScreen As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents ribbonButtonAnalyzeNavFirst As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonAnalyzeNavBack As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonAnalyzeNavNext As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonButtonAnalyzeNavLast As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents pnlTmpContainer As System.Windows.Forms.Panel
+    Friend WithEvents ribbonMenuLanguageSettings As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents ribbonMenuOptions As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RibbonSeparator11 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ribbonMenuButtonHolder As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents ribbonButtonNewForShortCut As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonLabelPAM As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents ribbonGroupReportingShowValues As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents ribbonToggleButtonReportingValuesPercent As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents ribbonToggleButtonReportingValuesRating As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents ribbonButtonFillinSpellCheck As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator12 As C1.Win.C1Ribbon.RibbonSeparator
+End Class
