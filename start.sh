@@ -1,0 +1,12 @@
+#!/bin/bash
+# Builds the program and starts it under Mono, on $DISPLAY or under xvfb-run when there is none.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build src/TorrelioQuestTool.vbproj -c Release -nologo
+export MONO_IOMAP=all
+cd src/bin/Release/net48
+if [ -n "${DISPLAY:-}" ]; then
+  exec mono TorrelioQuestTool.exe "$@"
+else
+  exec xvfb-run -a -s "-screen 0 1600x1000x24" mono TorrelioQuestTool.exe "$@"
+fi

@@ -1,0 +1,13 @@
+#!/bin/bash
+# Builds the program, the stand-ins and the tests, then runs the tests under Mono and Xvfb.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build tests/TorrelioQuestTool.Tests/TorrelioQuestTool.Tests.vbproj -c Release -nologo
+runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+export MONO_IOMAP=all
+cd tests/TorrelioQuestTool.Tests/bin/Release/net48
+if [ -n "${DISPLAY:-}" ]; then
+  mono "$runner" TorrelioQuestTool.Tests.dll -parallel none -noshadow
+else
+  xvfb-run -a -s "-screen 0 1600x1000x24" mono "$runner" TorrelioQuestTool.Tests.dll -parallel none -noshadow
+fi
