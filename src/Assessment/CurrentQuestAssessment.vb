@@ -6,7 +6,7 @@ Namespace Assessment
     ''' </summary>
     <System.Xml.Serialization.XmlRoot("QuestAssessment")> _
         Public Class CurrentQuestAssessment
-        Inherits QuestAssessment
+        Inherits AssessmentFilesInfo.QuestAssessment
 
         Private assPath As String = "" 'The assessments main directory path
         <System.Xml.Serialization.XmlIgnore()> _
@@ -59,6 +59,11 @@ Namespace Assessment
                 assRules = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' Advanced practices of the questionnaire, if it has them.
+        ''' </summary>
+        Public Property AdvancedPractices As AdvancedPractices02.AdvancedPractices
 
         Private assSpecEnvironments As Boolean()
         Public Property SpecificRuleEnvironments() As Boolean()
