@@ -38,7 +38,6 @@ Partial Public Class MainWindow
     Dim _tmpTab As RibbonTab = ribbonTabStep1
 
 
-    Property _secondWindow As Object = Nothing
     Public secondwindowclosedbyotherform As Boolean = False
     Public secondwindowclosedbyMAIN As Boolean = False
     Public fullscreenclose As Boolean = False

@@ -78,8 +78,6 @@ Partial Public Class MainWindow
 
     'These ones are real content, but these are not interacting (and the MenuInfoContent can'T be switched on)
 
-    Private _loading As Boolean
-
     'holding the ribbontab for ribbon changing --------------------------------------------------------------
     Private _currentContent As Control
 

@@ -1764,7 +1764,7 @@ Public Module MainWindowModule
     ''' saving follows the open assessment, and on a later call the report content is rebuilt.
     ''' </summary>
     Public Sub updateGuiAfterActivationCheck(ByVal initial As Boolean)
-        PathConstants.Instance().updatePaths()
+        Constants.PathConstants.Instance().updatePaths()
         If ActivationFeatures.isDemoVersion() Then
             MainWindow.ribbonButtonOpenDemoFile.Visible = True
 

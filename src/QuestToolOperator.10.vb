@@ -79,7 +79,7 @@ Partial Public Class QuestToolOperator
         tempMainHTML = tempHTML.ToString
 
         'replace dublicated fields
-        tempMainHTML = PictureToolFieldOperator.replaceFieldTagLayoutAreaPD(tempMainHTML, QTOPreviewProcess, processObject, "")
+        tempMainHTML = replaceFieldTagLayoutAreaPD(tempMainHTML, QTOPreviewProcess, processObject, "")
 
         Dim fullHTML As New StringBuilder
 
@@ -145,7 +145,7 @@ Partial Public Class QuestToolOperator
     ''' </summary>
     ''' <param name="processId"></param>
     ''' <remarks></remarks>
-    Sub ResetCheckBoxRatings(ByVal processId As String)
+    Sub ResetCheckBoxRatings(ByVal processId As String) Implements IQuestToolOperator.ResetCheckBoxRatings
 
         ' Only the current process is reset. For any other process id with stored markers nothing
         ' changes and no message is shown.
@@ -224,7 +224,7 @@ Partial Public Class QuestToolOperator
     ''' </summary>
     ''' <param name="sliderId"></param>
     ''' <remarks></remarks>
-    Sub ResetPracticeRatings(ByVal sliderId As String)
+    Sub ResetPracticeRatings(ByVal sliderId As String) Implements IQuestToolOperator.ResetPracticeRatings
 
         Dim currentProcess As StandardTextsProcessDimension.Process
         Dim currentProcessUserValues As AssessedProcessEntry

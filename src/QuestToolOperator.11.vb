@@ -297,7 +297,7 @@ Partial Public Class QuestToolOperator
 	''' <param name="textId">Id of the text i.e. AttributeName</param>
 	''' <returns>the text, or an empty string if the text field is unknown</returns>
 	''' <remarks></remarks>
-	Public Function GetProcessAttributeText(attributeId As String, textId As String) As String
+	Public Function GetProcessAttributeText(attributeId As String, textId As String) As String Implements IQuestToolOperator.GetProcessAttributeText
 		Dim thisSpecialText As New Torrelio.QuestTool.Assessment.StandardTextsCapabilityDimension.SpecificText
 		Dim langText As String = ""
 		Dim specificTextFieldType As New SpecificTextField
@@ -328,7 +328,7 @@ Partial Public Class QuestToolOperator
 	''' <param name="textId">Id of the text i.e. AttributeName</param>
 	''' <returns>the text or empty string, if the text is missing</returns>
 	''' <remarks></remarks>
-	Public Function GetProcessAttributeObjectText(attributeId As String, processattribid As String, textId As String) As String
+	Public Function GetProcessAttributeObjectText(attributeId As String, processattribid As String, textId As String) As String Implements IQuestToolOperator.GetProcessAttributeObjectText
 		Dim thisSpecialText As New Torrelio.QuestTool.Assessment.StandardTextsCapabilityDimension.SpecificText
 		Dim langText As String = ""
 		Dim specificTextFieldType As New SpecificTextField
@@ -360,7 +360,7 @@ Partial Public Class QuestToolOperator
 	''' <param name="textId">Id of the text i.e. "Name"</param>
 	''' <returns>the text, or an empty string if the hierarchy is missing</returns>
 	''' <remarks></remarks>
-	Public Function GetHierarchyText(ByVal hierarchy As Torrelio.QuestTool.Assessment.StandardTextsProcessDimension.Hierarchy, textId As String) As String
+	Public Function GetHierarchyText(ByVal hierarchy As Torrelio.QuestTool.Assessment.StandardTextsProcessDimension.Hierarchy, textId As String) As String Implements IQuestToolOperator.GetHierarchyText
 		Dim langText As String = ""
 		If hierarchy IsNot Nothing Then
 			Dim thisSpecialText As New Torrelio.QuestTool.Assessment.Languages.Lang
@@ -387,7 +387,7 @@ Partial Public Class QuestToolOperator
 	''' <param name="chartId">The chart id.</param>
 	''' <param name="textId">The text id (in 'Name', 'AxisXText', 'AxisYText').</param>
 	''' <returns>The template text.</returns>
-	Public Function GetChartText(chartId As String, textId As String) As String
+	Public Function GetChartText(chartId As String, textId As String) As String Implements IQuestToolOperator.GetChartText
 		Dim langText As String = ""
 		Dim lChart As QuestChart = New QuestChart(CType(QTOAssessment.AssessmentCharts.AssessmentChartsList.Item(chartId), AssessmentChart))
 		If lChart IsNot Nothing Then
@@ -414,7 +414,7 @@ Partial Public Class QuestToolOperator
 	''' <param name="textId">Id of the text i.e. "Name"</param>
 	''' <returns>the text, or an empty string if the hierarchy level is missing</returns>
 	''' <remarks></remarks>
-	Public Function GetHierarchyLevelText(ByVal hierarchyLevel As Torrelio.QuestTool.Assessment.StandardTextsProcessDimension.HierarchyLevel, textId As String) As String
+	Public Function GetHierarchyLevelText(ByVal hierarchyLevel As Torrelio.QuestTool.Assessment.StandardTextsProcessDimension.HierarchyLevel, textId As String) As String Implements IQuestToolOperator.GetHierarchyLevelText
 		Dim langText As String = ""
 		If hierarchyLevel IsNot Nothing Then
 			Dim thisSpecialText As New Torrelio.QuestTool.Assessment.Languages.Lang
@@ -435,7 +435,7 @@ Partial Public Class QuestToolOperator
 	''' </summary>
 	''' <returns>List of values as ArrayList</returns>
 	''' <remarks></remarks>
-	Public Function ReceiveHierarchyLevels() As ArrayList
+	Public Function ReceiveHierarchyLevels() As ArrayList Implements IQuestToolOperator.ReceiveHierarchyLevels
 		Dim dataList As New ArrayList
 		Dim value As String
 		' One name per hierarchy level, in list order.
@@ -453,7 +453,7 @@ Partial Public Class QuestToolOperator
 	''' <param name="userField">UserField</param>
 	''' <returns>List of values as ArrayList</returns>
 	''' <remarks></remarks>
-	Public Function GetPredefinedValues(userField As UserField) As ArrayList
+	Public Function GetPredefinedValues(userField As UserField) As ArrayList Implements IQuestToolOperator.GetPredefinedValues
 		Dim dataList As New ArrayList
 
 		If userField Is Nothing Then

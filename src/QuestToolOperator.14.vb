@@ -30,7 +30,7 @@ Partial Public Class QuestToolOperator
     ''' <param name="sender">the text box where this procedure has been called</param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Sub saveChangedUserValue(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub saveChangedUserValue(ByVal sender As Object, ByVal e As System.EventArgs) Implements IQuestToolOperator.saveChangedUserValue
 
         Dim Value As String
         Dim Key As String
@@ -220,7 +220,7 @@ Partial Public Class QuestToolOperator
 
     End Sub
 
-    Sub saveProcessControlHas2BeAnswered(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Sub saveProcessControlHas2BeAnswered(ByVal sender As System.Object, ByVal e As System.EventArgs) Implements IQuestToolOperator.saveProcessControlHas2BeAnswered
 
         Try
             Dim parts As String()
@@ -286,7 +286,7 @@ Partial Public Class QuestToolOperator
     ''' <param name="sender">the text box where this procedure has been called</param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Sub savecomboUserValue(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub savecomboUserValue(ByVal sender As Object, ByVal e As System.EventArgs) Implements IQuestToolOperator.savecomboUserValue
         Dim Value As String
         Dim Key As String
         Dim Ukey As String
@@ -360,7 +360,7 @@ Partial Public Class QuestToolOperator
     ''' <remarks>
     ''' The method is called when the input focus is on a whole RTF textbox (GotFocus-Event)
     ''' </remarks>
-    Sub removeSearchMarks(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub removeSearchMarks(ByVal sender As Object, ByVal e As System.EventArgs) Implements IQuestToolOperator.removeSearchMarks
 
         Dim rtfTextbox As TorrelioTextbox.hmstextbox = CType(sender, TorrelioTextbox.hmstextbox)
         Dim originatorTextboxName As String = rtfTextbox.Name
@@ -408,7 +408,7 @@ Partial Public Class QuestToolOperator
         Next
     End Sub
 
-    Sub saveRTFUserValue(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub saveRTFUserValue(ByVal sender As Object, ByVal e As System.EventArgs) Implements IQuestToolOperator.saveRTFUserValue
         Dim originatorTextbox As TorrelioTextbox.hmstextbox = CType(sender, TorrelioTextbox.hmstextbox)
         ' No save happens while the box's own color selector has focus.
         If originatorTextbox.colorSelectorFocused = True Then

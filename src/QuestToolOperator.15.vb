@@ -12,7 +12,7 @@ Imports Torrelio.QuestTool.Logging
 Partial Public Class QuestToolOperator
     Implements IQuestToolOperator
 
-    Public Sub scrollPicFillInBox(sender As Object, e As System.EventArgs)
+    Public Sub scrollPicFillInBox(sender As Object, e As System.EventArgs) Implements IQuestToolOperator.scrollPicFillInBox
 
         Dim maxY As Integer
         Dim offsetY As Integer
@@ -107,17 +107,17 @@ Partial Public Class QuestToolOperator
         End With
     End Sub
 
-    Public Sub comboEnter(sender As Object, e As System.EventArgs)
+    Public Sub comboEnter(sender As Object, e As System.EventArgs) Implements IQuestToolOperator.comboEnter
         ' The flag is set on enter and cleared on leave, so it is true only while a combo box
         ' has focus.
         MainWindow.PrepareContent.COMBO_BOXING = True
     End Sub
 
-    Public Sub comboLeave(sender As Object, e As System.EventArgs)
+    Public Sub comboLeave(sender As Object, e As System.EventArgs) Implements IQuestToolOperator.comboLeave
         MainWindow.PrepareContent.COMBO_BOXING = False
     End Sub
 
-    Public Function replaceBreakTag(textToReplace As String) As String
+    Public Function replaceBreakTag(textToReplace As String) As String Implements IQuestToolOperator.replaceBreakTag
         Dim match As String = "\{br\/\}"
         If Regex.IsMatch(textToReplace, match) Then
             ' "{br/} " is replaced first, so the following space is absorbed and not pushed to
@@ -137,7 +137,7 @@ Partial Public Class QuestToolOperator
         Return textToReplace
     End Function
 
-    Public Sub addProcessesInUserData(ByVal newInstancesCount As Integer, ByVal lastInstancesCount As Integer, ByVal flexGrid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal flexgridInfo As C1.Win.C1FlexGrid.RowColEventArgs)
+    Public Sub addProcessesInUserData(ByVal newInstancesCount As Integer, ByVal lastInstancesCount As Integer, ByVal flexGrid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal flexgridInfo As C1.Win.C1FlexGrid.RowColEventArgs) Implements IQuestToolOperator.addProcessesInUserData
         Dim assessedProcessEntry As AssessedProcessEntry
         Dim assessedProcessList As UserDataProcessesDictionary
         Dim hierarchiesDef As ArrayList

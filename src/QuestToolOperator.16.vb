@@ -266,7 +266,7 @@ Partial Public Class QuestToolOperator
             SaveProcessUserValue(QTOSortedProcesses.Item(iHasNewInstance + i), "assessedOrder", CStr((iorg + i - lastInstancesCount + newInstancesCount)))
         Next
     End Sub
-    Public Function CheckForInstances() As Boolean
+    Public Function CheckForInstances() As Boolean Implements IQuestToolOperator.CheckForInstances
         Dim bTrue As Boolean = True
 
         For Each protag As String In SortedProcesses.Values
@@ -289,7 +289,7 @@ Partial Public Class QuestToolOperator
     End Function
 
     'Methode für Farbe und Akronym eines Practice Indicators, um die Definitionen aus der ini-Datei zu ersetzen
-    Public Function getRatingAcronymForPractice(ByVal UserValue As String) As String
+    Public Function getRatingAcronymForPractice(ByVal UserValue As String) As String Implements IQuestToolOperator.getRatingAcronymForPractice
         Try
             ' STR_ResetValue and the empty string mean not rated and show "-". A non-numeric
             ' value, a missing step or Nothing throws inside the Try, and "?" is returned after
@@ -315,7 +315,7 @@ Partial Public Class QuestToolOperator
         Return "?"
     End Function
 
-    Public Function getRatingColorForPractice(ByVal UserValue As String) As System.Drawing.Color
+    Public Function getRatingColorForPractice(ByVal UserValue As String) As System.Drawing.Color Implements IQuestToolOperator.getRatingColorForPractice
         Dim bgColor As System.Drawing.Color
 
         'CONFIG.NAMESPACES
@@ -336,7 +336,7 @@ Partial Public Class QuestToolOperator
         Return Color.White
     End Function
 
-    Public Function getRatingAcronymForProcessAttribute(ByVal UserValue As String) As String
+    Public Function getRatingAcronymForProcessAttribute(ByVal UserValue As String) As String Implements IQuestToolOperator.getRatingAcronymForProcessAttribute
         Try
             If UserValue.Equals(STR_ResetValue) Or UserValue.Equals("") Then
                 Return "-"
@@ -360,7 +360,7 @@ Partial Public Class QuestToolOperator
     ''' converts a slider percentage to the nearest pre set slider number
     ''' </summary>
     ''' <param name="UserValue">slider percentage</param>
-    Public Function getSliderNumberFromSliderPercentage(ByVal UserValue As String) As String
+    Public Function getSliderNumberFromSliderPercentage(ByVal UserValue As String) As String Implements IQuestToolOperator.getSliderNumberFromSliderPercentage
         If IsNumeric(UserValue) Then
             Dim rs As GlobalSettings.ProcessAttributeRatingScale = Me.Assessment.GlobalAssessmentSettings.RatingScales.RatingScaleAttribute
             For index As Integer = 0 To rs.RatingScaleSteps.RatingStep.Count - 1
@@ -383,7 +383,7 @@ Partial Public Class QuestToolOperator
         End If
         Return UserValue
     End Function
-    Public Function getRatingColorForProcessAttribute(ByVal UserValue As String) As System.Drawing.Color
+    Public Function getRatingColorForProcessAttribute(ByVal UserValue As String) As System.Drawing.Color Implements IQuestToolOperator.getRatingColorForProcessAttribute
         Dim bgColor As System.Drawing.Color
 
         'CONFIG.NAMESPACES
@@ -528,7 +528,7 @@ Partial Public Class QuestToolOperator
 
                     ' Each shown attribute adds one field, with objectNumber and
                     ' processAttributeNumber both set to its id. This string is used only in
-                    ' DoehlingLayoutString.
+                    ' WeltadexLayoutString.
                     strSliderPercentPractice = strSliderPercentPractice + "<field displayLevel=""1"" fieldType=""UserField"" fieldId=""ratingPercentPractice"" objectNumber=""" + dimStdCDProcessAttribute.ProcessAttribId + """ processAttributeNumber=""" + dimStdCDProcessAttribute.ProcessAttribId + """></field>"
 
                 End If
@@ -559,10 +559,10 @@ Partial Public Class QuestToolOperator
             'Reportprocess
             reportProcess.LayoutString = layoutstringValnelin
 
-            reportProcess.DoehlingLayoutString = strProcessHeader + Environment.NewLine + strProcessMain + Environment.NewLine + strSliderPercentPractice + Environment.NewLine + "%nbsp;" + Environment.NewLine + strProcessFooter
+            reportProcess.WeltadexLayoutString = strProcessHeader + Environment.NewLine + strProcessMain + Environment.NewLine + strSliderPercentPractice + Environment.NewLine + "%nbsp;" + Environment.NewLine + strProcessFooter
 
             reportProcess.RootNode = htmlParser.ParseLayoutTextToTree(reportProcess.LayoutString, New GuiParsing.LayoutNode)
-            reportProcess.DoehlingNode = htmlParser.ParseLayoutTextToTree(reportProcess.DoehlingLayoutString, New GuiParsing.LayoutNode)
+            reportProcess.WeltadexNode = htmlParser.ParseLayoutTextToTree(reportProcess.WeltadexLayoutString, New GuiParsing.LayoutNode)
 
 
             htmlParser = Nothing

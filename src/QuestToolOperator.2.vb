@@ -15,7 +15,7 @@ Imports Microsoft.Win32
 Partial Public Class QuestToolOperator
     Implements IQuestToolOperator
 
-    Public Sub SaveAllUserSettings()
+    Public Sub SaveAllUserSettings() Implements IQuestToolOperator.SaveAllUserSettings
         Dim regKeyHandle As RegistryKey = Registry.CurrentUser.OpenSubKey(RegistryName.Path, True)
         ' OpenSubKey returns Nothing when the key does not exist, so the key is created on the
         ' first save.
@@ -56,7 +56,7 @@ Partial Public Class QuestToolOperator
         regKeyHandle.Close()
     End Sub
 
-    Public Sub SaveUserSetting(ByVal keyName As String, ByVal value As String)
+    Public Sub SaveUserSetting(ByVal keyName As String, ByVal value As String) Implements IQuestToolOperator.SaveUserSetting
         Dim RegKeyHandle As RegistryKey = Registry.CurrentUser.OpenSubKey(RegistryName.Path, True)
         If RegKeyHandle Is Nothing Then
             RegKeyHandle = Registry.CurrentUser.CreateSubKey(RegistryName.Path)
@@ -65,7 +65,7 @@ Partial Public Class QuestToolOperator
         RegKeyHandle.Close()
     End Sub
 
-    Public Sub SaveUserSetting(ByVal subPath As String, ByVal keyName As String, ByVal value As String)
+    Public Sub SaveUserSetting(ByVal subPath As String, ByVal keyName As String, ByVal value As String) Implements IQuestToolOperator.SaveUserSetting
         Dim RegKeyHandle As RegistryKey
         ' subPath is appended as given; no separator is added.
         Dim RegPath As String = RegistryName.Path & subPath
@@ -77,7 +77,7 @@ Partial Public Class QuestToolOperator
         RegKeyHandle.Close()
     End Sub
 
-    Public Sub SaveRecentFilesList()
+    Public Sub SaveRecentFilesList() Implements IQuestToolOperator.SaveRecentFilesList
         Dim regKeyHandle As RegistryKey = Registry.CurrentUser.OpenSubKey(RegistryName.PathRecent, True)
         If regKeyHandle Is Nothing Then
             regKeyHandle = Registry.CurrentUser.CreateSubKey(RegistryName.PathRecent)
@@ -96,7 +96,7 @@ Partial Public Class QuestToolOperator
         MainWindowModule.FileHandling.setRecentFilesList()
     End Sub
 
-    Public Sub CalculateAmountProcessesInAssessment()
+    Public Sub CalculateAmountProcessesInAssessment() Implements IQuestToolOperator.CalculateAmountProcessesInAssessment
         Dim iProcess As Integer = 0
         ' QTOSortedProcesses is read by key from 1 to Count, so original order numbers must
         ' run from 1 without gaps. Only processes are counted, and assessed must be exactly
@@ -149,7 +149,7 @@ Partial Public Class QuestToolOperator
     ''' questions are reset to unanswered. The position list is rebuilt with all entries,
     ''' whether assessed or not.
     ''' </summary>
-    Public Sub ResetAssessmentOrder()
+    Public Sub ResetAssessmentOrder() Implements IQuestToolOperator.ResetAssessmentOrder
         QTOAllProcessesToAssess.Clear()
         For iProcess As Integer = 1 To QTOSortedProcesses.Count
             Dim ProcessId As String = QTOSortedProcesses(iProcess)
@@ -169,7 +169,7 @@ Partial Public Class QuestToolOperator
         Next
     End Sub
 
-    Public Sub ProcessesInAssessmentChanged()
+    Public Sub ProcessesInAssessmentChanged() Implements IQuestToolOperator.ProcessesInAssessmentChanged
         Dim sortedProcessesToAssess As New SortedList(Of Integer, String)
         QTOAllProcessesToAssess.Clear()
         For Each dictProcess As DictionaryEntry In Assessment.StandardTextsPD.Processes
@@ -217,7 +217,7 @@ Partial Public Class QuestToolOperator
         End If
     End Sub
 
-    Public Sub AutoFillAssessedProcessesGQ()
+    Public Sub AutoFillAssessedProcessesGQ() Implements IQuestToolOperator.AutoFillAssessedProcessesGQ
         ' Only the first GQuserValues entry is searched.
         Dim GQUSerValues As GQuserValues = CType(QTOAssessment.UserData.UserDataListGQ.GQuserValues(0), GQuserValues)
         For Each uservalue As UserValueListEntry In GQUSerValues.UserValueListEntry
@@ -260,7 +260,7 @@ Partial Public Class QuestToolOperator
         Next
     End Sub
 
-    Public Sub ChangeAssessmentOrder(ByVal oldProcessId As String, ByVal assessmentOrder As Integer, ByVal direction As Integer)
+    Public Sub ChangeAssessmentOrder(ByVal oldProcessId As String, ByVal assessmentOrder As Integer, ByVal direction As Integer) Implements IQuestToolOperator.ChangeAssessmentOrder
         Dim sortedProcessesToAssess As New SortedList(Of Integer, String)
         ' All processes and general questions are listed here, assessed or not. Their
         ' assessedOrder values must therefore be unique and run from 1 without gaps: a
@@ -304,7 +304,7 @@ Partial Public Class QuestToolOperator
         End If
     End Sub
 
-    Public Sub SaveProcessAttributeUserValue(ByVal fieldId As String, ByVal value As String, ByVal sliderId As String)
+    Public Sub SaveProcessAttributeUserValue(ByVal fieldId As String, ByVal value As String, ByVal sliderId As String) Implements IQuestToolOperator.SaveProcessAttributeUserValue
         ' Without a current process, nothing is saved.
         If Not QTOCurrentProcess Is Nothing Then
             Dim process As StandardTextsProcessDimension.Process = CType(QTOAssessment.StandardTextsPD.Processes(QTOCurrentProcess.ProcessId), StandardTextsProcessDimension.Process)
@@ -327,7 +327,7 @@ Partial Public Class QuestToolOperator
         End If
     End Sub
 
-    Public Sub SaveProcessAttributeUserValue(ByVal fieldId As String, ByVal value As String, ByVal sliderId As String, ByVal processId As String)
+    Public Sub SaveProcessAttributeUserValue(ByVal fieldId As String, ByVal value As String, ByVal sliderId As String, ByVal processId As String) Implements IQuestToolOperator.SaveProcessAttributeUserValue
         Dim process As StandardTextsProcessDimension.Process = CType(QTOAssessment.StandardTextsPD.Processes(processId), StandardTextsProcessDimension.Process)
         Dim assessedProcess As AssessedProcessEntry = CType(QTOAssessment.UserData.UserDataListProcesses(processId), AssessedProcessEntry)
         For Each dictProcessAttrib As DictionaryEntry In QTOAssessment.StandardTextsCD.ProcessAttributes
@@ -344,7 +344,7 @@ Partial Public Class QuestToolOperator
         Next
     End Sub
 
-    Public Sub SaveCurrentProcessUserValue(ByVal fieldId As String, ByVal value As String)
+    Public Sub SaveCurrentProcessUserValue(ByVal fieldId As String, ByVal value As String) Implements IQuestToolOperator.SaveCurrentProcessUserValue
         ' QTOCurrentProcess is not checked here, unlike in SaveProcessAttributeUserValue, so
         ' it must be set before this call.
         Dim assessedProcess As AssessedProcessEntry = CType(QTOAssessment.UserData.UserDataListProcesses(QTOCurrentProcess.ProcessId), AssessedProcessEntry)
@@ -368,7 +368,7 @@ Partial Public Class QuestToolOperator
         Return GetProcessUserValue(field & ";" & chartid, "System.Charting")
     End Function
 
-    Public Sub SaveProcessUserValue(ByVal processId As String, ByVal fieldId As String, ByVal value As String)
+    Public Sub SaveProcessUserValue(ByVal processId As String, ByVal fieldId As String, ByVal value As String) Implements IQuestToolOperator.SaveProcessUserValue
         Dim sFieldId As String = fieldId & ";" & processId
         ' Ids ending in ".GQ" are searched in the general question list first. When no entry
         ' there matches, the process list is tried next. The stored key is fieldId;processId.
@@ -425,7 +425,7 @@ Partial Public Class QuestToolOperator
         AssessmentConfiguration.TotalGQAmount = QTOSortedGQs.Count
     End Sub
 
-    Public Function GetProcessNumberFromProcessId(ByVal processId As String) As Integer
+    Public Function GetProcessNumberFromProcessId(ByVal processId As String) As Integer Implements IQuestToolOperator.GetProcessNumberFromProcessId
         For Each kvp As KeyValuePair(Of Integer, String) In QTOAllProcessesToAssess
             If kvp.Value.Equals(processId) Then
                 Return kvp.Key
@@ -435,7 +435,7 @@ Partial Public Class QuestToolOperator
         Return 0
     End Function
 
-    Public Sub createThreadedAssessmentBackupFile()
+    Public Sub createThreadedAssessmentBackupFile() Implements IQuestToolOperator.createThreadedAssessmentBackupFile
         If Not IsNothing(QTOAssessment) Then
             ' Only one backup runs at a time. A request made while one is still running is
             ' dropped, not queued.

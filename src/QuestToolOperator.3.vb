@@ -202,7 +202,7 @@ Partial Public Class QuestToolOperator
     ''' objectId is either a process object of the current process or a process attribute object;
     ''' the attributes are searched only when the process lookup finds nothing.
     ''' </summary>
-    Public Function getAttributeRating(ByVal objectId As String) As KeyValuePair(Of String, String)
+    Public Function getAttributeRating(ByVal objectId As String) As KeyValuePair(Of String, String) Implements IQuestToolOperator.getAttributeRating
         Dim processId As String = Me.QTOCurrentProcess.ProcessId
 
         Dim myPD As StandardTextsProcessDimension.Process = CType(Me.QTOAssessment.StandardTextsPD.Processes.Item(processId), StandardTextsProcessDimension.Process)
@@ -248,7 +248,7 @@ Partial Public Class QuestToolOperator
     End Function
 
 
-    Public Function getAttributeRatingBySliderId(ByVal sliderId As String, ByVal processId As String) As String
+    Public Function getAttributeRatingBySliderId(ByVal sliderId As String, ByVal processId As String) As String Implements IQuestToolOperator.getAttributeRatingBySliderId
         ' gets the attribute rating for the specified slider and process based on the assessed entities in the attribute  
         ' if for this combination no assessed element can be found nothing (string.Empty) is returned
         Dim sliderValue = ""
@@ -412,7 +412,7 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
 
     End Function
 
-    Public Sub saveAttributeRating(ByVal sliderId As String, ByVal sliderValue As String)
+    Public Sub saveAttributeRating(ByVal sliderId As String, ByVal sliderValue As String) Implements IQuestToolOperator.saveAttributeRating
 
         Me.ResetCheckBoxRatings()
 

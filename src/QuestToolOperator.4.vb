@@ -135,7 +135,7 @@ Partial Public Class QuestToolOperator
     ''' Matches hierarchyId against either a hierarchy's acronym or its id, and returns True at the
     ''' first matching hierarchy that lists the process.
     ''' </summary>
-    Public Function CheckIfProcessInHierarchy(processId As String, hierarchyId As String) As Boolean
+    Public Function CheckIfProcessInHierarchy(processId As String, hierarchyId As String) As Boolean Implements IQuestToolOperator.CheckIfProcessInHierarchy
 
         Dim counter As Integer = 0
         'Loop through all hierarchies
@@ -171,7 +171,7 @@ Partial Public Class QuestToolOperator
     End Function
 
     'Check if at least one process attribute of the process has a percent rating
-    Public Function CheckIfProcessIsRated(processId As String) As Boolean
+    Public Function CheckIfProcessIsRated(processId As String) As Boolean Implements IQuestToolOperator.CheckIfProcessIsRated
 
         ' Returns True as soon as one process attribute has a rating.
         Dim isRated As Boolean = False

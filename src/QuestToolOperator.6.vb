@@ -142,7 +142,7 @@ Partial Public Class QuestToolOperator
         Logger.log(Me).Debug("Time for initializing controls: " & DateTime.Now.Subtract(startTime).Seconds & ":" & DateTime.Now.Subtract(startTime).Milliseconds)
     End Sub
 
-    Public Sub addGlobalRTFBox(ByVal key As Integer)
+    Public Sub addGlobalRTFBox(ByVal key As Integer) Implements IQuestToolOperator.addGlobalRTFBox
         Dim rtfBox As New Torrelio.QuestTool.TorrelioTextbox.hmstextbox
         GlobalControlsHolder.RichTextBoxes.Add(key, rtfBox)
         ' LostFocus handlers run in the order they are attached. The value is saved before the
@@ -229,7 +229,7 @@ Partial Public Class QuestToolOperator
         Next
     End Sub
 
-    Public Sub addGlobalRatingField(ByVal key As Integer)
+    Public Sub addGlobalRatingField(ByVal key As Integer) Implements IQuestToolOperator.addGlobalRatingField
         ' The control takes the practice scale that is current when it is created. That is why the
         ' pool is discarded when the scale changes.
         Dim ctrl As New Torrelio.QuestTool.UserControls.RatingScaleControl(QTOAssessment.GlobalAssessmentSettings.RatingScales.RatingScalePractice)
@@ -238,7 +238,7 @@ Partial Public Class QuestToolOperator
         AddHandler ctrl.Enter, AddressOf Me.scrollPicFillInBox
     End Sub
 
-    Public Sub addGlobalProcessControl(ByVal key As Integer)
+    Public Sub addGlobalProcessControl(ByVal key As Integer) Implements IQuestToolOperator.addGlobalProcessControl
         Dim ctrl As New Torrelio.QuestTool.UserControls.RatingScaleControl(QTOAssessment.GlobalAssessmentSettings.RatingScales.RatingScaleProcessControl)
         GlobalControlsHolder.ProcessControls.Add(key, ctrl)
         AddHandler ctrl.ValueChanged, AddressOf Me.saveChangedUserValue
@@ -246,7 +246,7 @@ Partial Public Class QuestToolOperator
 
     End Sub
 
-    Public Sub addGlobalEvidenceComboBox(ByVal key As Integer)
+    Public Sub addGlobalEvidenceComboBox(ByVal key As Integer) Implements IQuestToolOperator.addGlobalEvidenceComboBox
         Dim ctrl As New Torrelio.QuestTool.UserControls.EvidenceComboBoxControl()
         GlobalControlsHolder.EvidenceComboBoxes.Add(key, ctrl)
         AddHandler ctrl.Enter, AddressOf Me.scrollPicFillInBox
@@ -254,7 +254,7 @@ Partial Public Class QuestToolOperator
         AddHandler ctrl.LostFocus, AddressOf Me.saveChangedUserValue
     End Sub
 
-    Public Sub addGlobalApplicableComboBox(ByVal key As Integer)
+    Public Sub addGlobalApplicableComboBox(ByVal key As Integer) Implements IQuestToolOperator.addGlobalApplicableComboBox
         Dim ctrl As New Torrelio.QuestTool.UserControls.ApplicableComboBoxControl()
         GlobalControlsHolder.ApplicableComboBoxes.Add(key, ctrl)
         AddHandler ctrl.Enter, AddressOf Me.scrollPicFillInBox

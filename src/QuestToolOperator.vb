@@ -42,6 +42,16 @@ Partial Public Class QuestToolOperator
 
     Private QTOReportGenerator As Torrelio.QuestTool.Reporting.ReportGenerator
 
+    ''' <summary>
+    ''' The logger of this operator (Me.log); log(x) gives the logger of x, as Logger.log does.
+    ''' </summary>
+    Private Overloads Function log() As log4net.ILog
+        Return Logger.log(Me)
+    End Function
+    Private Overloads Function log(ByVal loggedObject As Object) As log4net.ILog
+        Return Logger.log(loggedObject)
+    End Function
+
     Private pMergeOperator As Torrelio.QuestTool.Merging.MergeOperator
     ''' <summary>
     ''' Created on first access and then reused, so every caller shares one MergeOperator bound to
@@ -61,7 +71,7 @@ Partial Public Class QuestToolOperator
     Private pIsDemoMode As Boolean
     Private _CurrentSecondScreenProcess As Torrelio.QuestTool.GuiParsing.CurrentSecondScreenProcess
 
-    Public Property IsDebugMode As Boolean
+    Public Property IsDebugMode As Boolean Implements IQuestToolOperator.IsDebugMode
         Get
             Return pIsDemoMode
         End Get
@@ -100,7 +110,7 @@ Partial Public Class QuestToolOperator
     ''' A failed load is logged at debug level only and yields the freshly constructed instance, so
     ''' callers never see the exception.
     ''' </summary>
-    Public Function getBoilerPlates(path As String) As Torrelio.QuestTool.BoilerPlates.BoilerPlates
+    Public Function getBoilerPlates(path As String) As Torrelio.QuestTool.BoilerPlates.BoilerPlates Implements IQuestToolOperator.getBoilerPlates
         Dim loadedBoilerPlates As New Torrelio.QuestTool.BoilerPlates.BoilerPlates
         Try
             loadedBoilerPlates = DirectCast(deserializeFromXML(path, loadedBoilerPlates, True), Torrelio.QuestTool.BoilerPlates.BoilerPlates)

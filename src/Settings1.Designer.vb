@@ -59,6 +59,15 @@ Partial Friend NotInheritable Class Settings
             Return CType(Me("LogFilePath"),String)
         End Get
     End Property
+    
+    <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:9/QuestActivationService.asmx")>  _
+    Public ReadOnly Property ActivationServiceUrl() As String
+        Get
+            Return CType(Me("ActivationServiceUrl"),String)
+        End Get
+    End Property
 End Class
 
 Namespace My
@@ -68,9 +77,9 @@ Namespace My
     Friend Module MySettingsProperty
 
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
-        Friend ReadOnly Property Settings() As Global.Settings
+        Friend ReadOnly Property Settings() As Global.Torrelio.QuestTool.Settings
             Get
-                Return Global.Settings.Default
+                Return Global.Torrelio.QuestTool.Settings.Default
             End Get
         End Property
     End Module

@@ -37,7 +37,7 @@ Partial Class MenuOptionsContent
         Me.radioButtonLanguage = New System.Windows.Forms.RadioButton()
         Me.radioButtonNoteDesc = New System.Windows.Forms.RadioButton()
         Me.radioButtonAppearance = New System.Windows.Forms.RadioButton()
-        Me.MenuHeader1 = New Torrelio.QuestTool.MenuHeader()
+        Me.MenuHeader1 = New Torrelio.QuestTool.Contents.MenuHeader()
         Me.pnlMainContainer.SuspendLayout()
         Me.pnlAutoScroll.SuspendLayout()
         Me.pnlOkCancel.SuspendLayout()
@@ -169,7 +169,7 @@ Partial Class MenuOptionsContent
 
     End Sub
 
-    Friend WithEvents MenuHeader1 As Torrelio.QuestTool.MenuHeader
+    Friend WithEvents MenuHeader1 As Torrelio.QuestTool.Contents.MenuHeader
     Friend WithEvents pnlMainContainer As System.Windows.Forms.Panel
     Friend WithEvents pnlAutoScroll As System.Windows.Forms.Panel
     Friend WithEvents pnlOkCancel As System.Windows.Forms.Panel

@@ -1279,7 +1279,7 @@ Namespace MainWindowDependent
 
 
             Else            'GQs
-                Dim progressTuple As Tuple(Of IQuestToolOperator.FillInProgress, Integer) = assTool.CheckFillInProgressGQ(rowProcessId)
+                Dim progressTuple As Tuple(Of IQuestToolOperator.FillInProgress, Integer, Integer, String) = assTool.CheckFillInProgressGQ(rowProcessId)
                 Select Case progressTuple.Item1
                     Case IQuestToolOperator.FillInProgress.AllAnswered
                         flexi.SetCellImage(g, 3, ImageNameConstants.getImage("assessed.png"))

@@ -492,6 +492,33 @@ Public Class MainWindowGui
     End Sub
 
     ''' <summary>
+    ''' In the expanded fill-in view the suggested rating shows on a tool strip button. ToolTipHandling
+    ''' finds it by the designer button's name and keeps slider id and value in its CustomParams, so
+    ''' it has to be an ExtendedToolStripButton. It stays hidden until a suggestion is shown; a click
+    ''' accepts the suggestion.
+    ''' </summary>
+    Private Sub setSuggestedButtonInTool()
+        Dim designerButton As ToolStripButton = MainWindow.ToolStripButtonSuggestedRating
+        Dim btnSuggestedRating = TryCast(designerButton, SupportingControls.ExtendedToolStripButton)
+        If IsNothing(btnSuggestedRating) Then
+            btnSuggestedRating = New SupportingControls.ExtendedToolStripButton
+            btnSuggestedRating.Name = "ToolStripButtonSuggestedRating"
+            Dim index As Integer = MainWindow.ToolStripQuestTool.Items.Count
+            If Not IsNothing(designerButton) AndAlso MainWindow.ToolStripQuestTool.Items.Contains(designerButton) Then
+                btnSuggestedRating.Name = designerButton.Name
+                index = MainWindow.ToolStripQuestTool.Items.IndexOf(designerButton)
+                MainWindow.ToolStripQuestTool.Items.Remove(designerButton)
+            End If
+            MainWindow.ToolStripQuestTool.Items.Insert(index, btnSuggestedRating)
+            MainWindow.ToolStripButtonSuggestedRating = btnSuggestedRating
+        End If
+        btnSuggestedRating.Image = ImageNameConstants.getImage("warning.png")
+        btnSuggestedRating.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
+        btnSuggestedRating.Visible = False
+        AddHandler btnSuggestedRating.Click, AddressOf MainWindowModule.ToolTipHandling.calculateAttributeRatingForSlider
+    End Sub
+
+    ''' <summary>
     ''' WindowPosition is "center", "left", "right" or "x;y". Named positions refer to the primary
     ''' screen's working area. For example, a working area 1920 wide with a 1200 wide window centres
     ''' at x = 360.

@@ -45,7 +45,7 @@ Public Class SearchGui
     ''' Sets Mouse waiting, finds all occurences, highlights them in the current process layout, sets mouse normal again
     ''' </summary>
     Public Sub performSearch(match As String, processid As String)
-        Torrelio.QuestTool.MainWindowDependent.MainWindowModule.SetMouseWaiting()
+        Torrelio.QuestTool.MainWindowModule.SetMouseWaiting()
 
         ' Process ids starting with "GQ" skip the search entirely. The cursor is still reset
         ' below.
@@ -126,7 +126,7 @@ Public Class SearchGui
                 Next
             End If
             If .Rows.Count > 0 Then
-                Torrelio.QuestTool.MainWindowDependent.MainWindowModule.FlexGridGui.formatFlexGridFindings()
+                Torrelio.QuestTool.MainWindowModule.FlexGridGui.formatFlexGridFindings()
             End If
             .Redraw = True
         End With

@@ -20,7 +20,7 @@ Public Class HTMLReportProcess
         End Get
     End Property
 
-    Public Property ProcessId() As String
+    Public Property ProcessId() As String Implements IReportProcess.ProcessId
         Get
             Return HRPProcessId
         End Get
@@ -29,7 +29,7 @@ Public Class HTMLReportProcess
         End Set
     End Property
 
-    Public Property LayoutString() As String
+    Public Property LayoutString() As String Implements IReportProcess.LayoutString
         Get
             Return HRPLayoutString
         End Get
@@ -38,7 +38,7 @@ Public Class HTMLReportProcess
         End Set
     End Property
 
-    Public Property RootNode() As GuiParsing.LayoutNode
+    Public Property RootNode() As GuiParsing.LayoutNode Implements IReportProcess.RootNode
         Get
             Return HRPRootNode
         End Get

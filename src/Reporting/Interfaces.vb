@@ -9,6 +9,9 @@ Namespace Reporting
 Public Interface IReportProcess
     Inherits GuiParsing.ICurrentProcess
 
+    Property ProcessId() As String
+    Property LayoutString() As String
+    Property RootNode() As GuiParsing.LayoutNode
     Property WeltadexLayoutString() As String
     Property WeltadexNode() As GuiParsing.LayoutNode
 
@@ -226,6 +229,7 @@ Public Interface IQuestToolOperator
     Function SaveAssessment() As DialogResult
     Function SaveAssessmentAs(fileName As String) As DialogResult
     Sub SaveAssessmentAdvanced()
+    Sub setAssessmentFileNameAdvanced()
 #End Region
     Function getProcessNameForProcessId(ByVal processId As String, ByVal withoutSpecialCharacters As Boolean) As String
     Function setupReportProcess(ByVal processId As String, ByVal reportProcess As Reporting.IReportProcess) As Reporting.IReportProcess

@@ -252,7 +252,7 @@ Public Class ReportExcelProcess
         End Set
     End Property
 
-    Public Property ProcessId() As String
+    Public Property ProcessId() As String Implements IReportProcess.ProcessId
         Get
             Return RPProcessId
         End Get
@@ -274,7 +274,7 @@ Public Class ReportExcelProcess
     ''' <summary>
     ''' Setting LayoutString does not rebuild RootNode; the caller keeps the two consistent.
     ''' </summary>
-    Public Property LayoutString() As String
+    Public Property LayoutString() As String Implements IReportProcess.LayoutString
         Get
             Return RPLayoutString
         End Get
@@ -282,7 +282,7 @@ Public Class ReportExcelProcess
             RPLayoutString = Value
         End Set
     End Property
-    Public Property RootNode() As LayoutNode
+    Public Property RootNode() As LayoutNode Implements IReportProcess.RootNode
         Get
             Return RPRootNode
         End Get

@@ -66,14 +66,14 @@ Partial Public Class ReportGenerator
                 If currIdentifier.IsValid = True Then
                     If currIdentifier.IsLayoutIdentifier = True Then
 
-                        Dim currReportIdentifierLayout As ReportIdentifierLayout = currentProcess.IdentifierLayouts.Item(currIdentifier.Identifier)
+                        Dim currReportIdentifierLayout As LayoutNode = currentProcess.IdentifierLayouts.Item(currIdentifier.Identifier)
                         WritePowerPointChildNodeRecursive(currReportIdentifierLayout, ReportPowerPointApp, currentProcess, False, False)
                         ReportPowerPointApp.addText(" ")
                         ReportPowerPointApp.writeRow()
 
                     End If
                     If currIdentifier.IsSpecificIdentifier = True Then
-                        Dim currReportIdentifierSpecific As ReportIdentifierSpecific = currentProcess.IdentifierDictionary.Item(currIdentifier.Identifier)
+                        Dim currReportIdentifierSpecific As LayoutNode = currentProcess.IdentifierDictionary.Item(currIdentifier.Identifier)
                         ' Passing True here makes the recursion force display level 1 and
                         ' considerSettings. Notes and negative levels inside specific identifiers
                         ' are then written regardless of the notes toggle, as long as

@@ -122,13 +122,13 @@ Namespace Reporting
                                 ' path is kept and passed on.
                                 If Not File.Exists(templatePath) Then
                                     ' try the English_GB folder if exists and the file can be found here
-                                    If File.Exists(Constants.PathConstants.Instance.ResourcePath & "English_GB\" & template) Then
-                                        templatePath = Constants.PathConstants.Instance.ResourcePath & "English_GB\" & template
+                                    If File.Exists(PathConstants.Instance.ResourcePath & "English_GB\" & template) Then
+                                        templatePath = PathConstants.Instance.ResourcePath & "English_GB\" & template
                                     End If
 
                                     ' check German
-                                    If File.Exists(Constants.PathConstants.Instance.ResourcePath & "German_AUT\" & template) Then
-                                        templatePath = Constants.PathConstants.Instance.ResourcePath & "German_AUT\" & template
+                                    If File.Exists(PathConstants.Instance.ResourcePath & "German_AUT\" & template) Then
+                                        templatePath = PathConstants.Instance.ResourcePath & "German_AUT\" & template
                                     End If
 
                                 End If
@@ -576,13 +576,13 @@ Namespace Reporting
                             If Not File.Exists(templatePath) Then
 
                                 ' try the English_GB folder if exists and the file can be found here
-                                If File.Exists(Constants.PathConstants.Instance.ResourcePath & "English_GB\" & template) Then
-                                    templatePath = Constants.PathConstants.Instance.ResourcePath & "English_GB\" & template
+                                If File.Exists(PathConstants.Instance.ResourcePath & "English_GB\" & template) Then
+                                    templatePath = PathConstants.Instance.ResourcePath & "English_GB\" & template
                                 End If
 
                                 ' check German
-                                If File.Exists(Constants.PathConstants.Instance.ResourcePath & "German_AUT\" & template) Then
-                                    templatePath = Constants.PathConstants.Instance.ResourcePath & "German_AUT\" & template
+                                If File.Exists(PathConstants.Instance.ResourcePath & "German_AUT\" & template) Then
+                                    templatePath = PathConstants.Instance.ResourcePath & "German_AUT\" & template
                                 End If
 
                             End If

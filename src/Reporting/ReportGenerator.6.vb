@@ -556,8 +556,8 @@ Partial Public Class ReportGenerator
 
         initializeIdentifiersListRecursive(processRootNode, reportProcess, maxDisplayLevel)
         ' Enter identifiers for the doehlings node 
-        If Not IsNothing(reportProcess.DoehlingNode) Then
-            initializeIdentifiersListRecursive(reportProcess.DoehlingNode, reportProcess, maxDisplayLevel)
+        If Not IsNothing(reportProcess.WeltadexNode) Then
+            initializeIdentifiersListRecursive(reportProcess.WeltadexNode, reportProcess, maxDisplayLevel)
         End If
     End Sub
 

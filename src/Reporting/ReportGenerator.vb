@@ -289,7 +289,7 @@ Partial Public Class ReportGenerator
             ' This polls on the UI thread until the report thread ends. DoEvents keeps the window
             ' responsive, and the progress values written by the report thread are copied to the
             ' status bar on each pass.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             ' Maximum is assigned before Value because a ProgressBar rejects a Value greater than
             ' its Maximum.
             MainWindow.StatusBarProgress.Maximum = ReportHTMLApp.StatusBarValues.MaxValue

@@ -229,8 +229,8 @@ Public Class ReportHTMLApplication
         writeTempFile(FileNameCss, cssCode.ToString, False, False)
 
         '--- Add extra CSS code that is stored in file "ResourcePath/reportStyle.css" ---
-        If IO.File.Exists(Constants.PathConstants.Instance.ResourcePath + "reportStyle.css") Then
-            Dim sr As New IO.StreamReader(Constants.PathConstants.Instance.ResourcePath + "reportStyle.css")
+        If IO.File.Exists(QuestTool.Constants.PathConstants.Instance.ResourcePath + "reportStyle.css") Then
+            Dim sr As New IO.StreamReader(QuestTool.Constants.PathConstants.Instance.ResourcePath + "reportStyle.css")
             Dim extraCode As String = sr.ReadToEnd
             sr.Close()
             sr = Nothing
@@ -245,7 +245,7 @@ Public Class ReportHTMLApplication
         Dim image As Drawing.Image = Nothing
         Dim imageName As String = ""
         imageName = "closeButton.bmp"
-        image = Constants.ImageNameConstants.getImage(imageName)
+        image = QuestTool.Constants.ImageNameConstants.getImage(imageName)
 
         Try
             ' GetTempFileName creates an empty file and Save fills it. A failed save leaves the

@@ -48,7 +48,7 @@ Namespace Reporting
             End Get
         End Property
 
-        Public Property LayoutString() As String
+        Public Property LayoutString() As String Implements IReportProcess.LayoutString
             Get
                 Return RIPLayoutString
             End Get
@@ -57,7 +57,7 @@ Namespace Reporting
             End Set
         End Property
 
-        Public Property ProcessId() As String
+        Public Property ProcessId() As String Implements IReportProcess.ProcessId
             Get
                 Return RIPProcessId
             End Get
@@ -69,7 +69,7 @@ Namespace Reporting
         ''' <summary>
         ''' Stays Nothing until a caller assigns the layout tree, as does WeltadexNode.
         ''' </summary>
-        Public Property RootNode() As LayoutNode
+        Public Property RootNode() As LayoutNode Implements IReportProcess.RootNode
             Get
                 Return RIPRootNode
             End Get

@@ -56,7 +56,7 @@ Namespace Reporting
             End Get
         End Property
 
-        Public Property ProcessId As String
+        Public Property ProcessId As String Implements Torrelio.QuestTool.Reporting.IReportProcess.ProcessId
             Get
                 Return RPProcessId
             End Get
@@ -65,7 +65,7 @@ Namespace Reporting
             End Set
         End Property
 
-        Public Property LayoutString As String
+        Public Property LayoutString As String Implements Torrelio.QuestTool.Reporting.IReportProcess.LayoutString
             Get
                 Return RPLayoutString
             End Get
@@ -74,7 +74,7 @@ Namespace Reporting
             End Set
         End Property
 
-        Public Property RootNode As GuiParsing.LayoutNode
+        Public Property RootNode As GuiParsing.LayoutNode Implements Torrelio.QuestTool.Reporting.IReportProcess.RootNode
             Get
                 Return RPRootNode
             End Get

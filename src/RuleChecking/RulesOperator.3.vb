@@ -5,13 +5,6 @@ Imports log4net
 Namespace RuleChecking
 Partial Public Module RulesOperator
 
-#Region "Declarations"
-
-    Public Property RulesAvailableInXml As List(Of Rule)
-    Public Property LastRuleCheckWasSingleProcess As Boolean
-
-#End Region
-
 #Region "Functions"
 
     Public Sub AddflexgridRuleDetailsListEntry(userdatarow As RuleCheckFlexGridRow)

@@ -170,12 +170,12 @@ Public Class ToolBoxDocListBoilerPlates
 
         ' _MenuEmptyImage is created only when the menu image loads, and it always has the same
         ' size.
-        _MenuImage = getImage("moveDown.gif")
+        _MenuImage = ImageNameConstants.getImage("moveDown.gif")
         If Not IsNothing(_MenuImage) Then
             _MenuEmptyImage = New Bitmap(_MenuImage.Width, _MenuImage.Height)
         End If
 
-        _FileChooseImage = getImage("new.png")
+        _FileChooseImage = ImageNameConstants.getImage("new.png")
 
         Dim fgBoilerPlates As C1.Win.C1FlexGrid.C1FlexGrid = Me.flexGridBoilerPlates
         Dim fgDocList As C1.Win.C1FlexGrid.C1FlexGrid = Me.flexGridDocList
@@ -244,9 +244,9 @@ Public Class ToolBoxDocListBoilerPlates
 
     Private Sub updateFixMenuIcon()
         If IsMenuFixed Then
-            fixMenuButton.State = Torrelio.QuestTool.FixMenuButton.States.Fixed
+            fixMenuButton.State = Torrelio.QuestTool.SupportingControls.FixMenuButton.States.Fixed
         Else
-            fixMenuButton.State = Torrelio.QuestTool.FixMenuButton.States.Unfixed
+            fixMenuButton.State = Torrelio.QuestTool.SupportingControls.FixMenuButton.States.Unfixed
         End If
         If Not IsNothing(AssessmentTool) AndAlso Not IsNothing(AssessmentTool.UserSettings) Then
             ' Stored as "True" or "False" in the settings and under the registry key.

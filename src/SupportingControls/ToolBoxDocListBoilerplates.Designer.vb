@@ -60,7 +60,7 @@ Partial Class ToolBoxDocListBoilerPlates
         Me.flexGridDocList = New C1.Win.C1FlexGrid.C1FlexGrid()
         Me.pnlHack = New System.Windows.Forms.Panel()
         Me.pnlHackBP = New System.Windows.Forms.Panel()
-        Me.fixMenuButton = New Torrelio.QuestTool.FixMenuButton()
+        Me.fixMenuButton = New Torrelio.QuestTool.SupportingControls.FixMenuButton()
         Me.tmrMoveIt = New System.Windows.Forms.Timer(Me.components)
         Me.MainSplitContainer = New System.Windows.Forms.SplitContainer()
         Me.toolStripBoilerPlates.SuspendLayout()
@@ -369,7 +369,7 @@ Partial Class ToolBoxDocListBoilerPlates
         Me.fixMenuButton.MyBackColor = System.Drawing.SystemColors.Control
         Me.fixMenuButton.Name = "fixMenuButton"
         Me.fixMenuButton.Size = New System.Drawing.Size(24, 24)
-        Me.fixMenuButton.State = Torrelio.QuestTool.FixMenuButton.States.Unfixed
+        Me.fixMenuButton.State = Torrelio.QuestTool.SupportingControls.FixMenuButton.States.Unfixed
         Me.fixMenuButton.TabIndex = 15
         '
         'tmrMoveIt

@@ -1239,11 +1239,11 @@ Public Class Activation
         counter += 1
         Dim user As String
         Dim isLocalAdmin As Boolean = False
-        Dim windowsPrincipal As Security.Principal.WindowsPrincipal
+        Dim windowsPrincipal As System.Security.Principal.WindowsPrincipal
         Try
             ' If this call fails, the user is treated as not an administrator.
-            windowsPrincipal = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent)
-            isLocalAdmin = windowsPrincipal.IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+            windowsPrincipal = New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent)
+            isLocalAdmin = windowsPrincipal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
         Catch ex As Exception
             Logger.log(Me).Debug("Exception at call to windowsprincipal: " & ex.Message)
         End Try

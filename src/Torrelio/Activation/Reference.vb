@@ -29,11 +29,12 @@ Namespace Global.Torrelio.Activation
         Private ConfirmV3OperationCompleted As System.Threading.SendOrPostCallback
         
         ''' <summary>
-        ''' The endpoint is fixed here. To reach another server, set Url after construction.
+        ''' The endpoint comes from the ActivationServiceUrl setting. To reach another server, set
+        ''' Url after construction.
         ''' </summary>
         Public Sub New()
             MyBase.New
-            Me.Url = "http://www.vendor.example/questactivation/questactivationservice.asmx"
+            Me.Url = My.Settings.ActivationServiceUrl
         End Sub
         
         ''' <summary>

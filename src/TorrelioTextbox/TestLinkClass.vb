@@ -1,0 +1,56 @@
+Namespace TorrelioTextbox
+
+    ''' <summary>
+    ''' A RichTextBox that can turn any selected text into a link. The link ranges are kept here;
+    ''' a click inside one raises LinkClicked with the linked text, and the mouse shows a hand over
+    ''' it. Changing the text drops the ranges, the owner marks them again afterwards.
+    ''' </summary>
+    Public Class TestLinkClass
+        Inherits RichTextBox
+
+        Private _links As New List(Of KeyValuePair(Of Integer, Integer))
+
+        ''' <summary>
+        ''' Marks the current selection as a link (True) or removes the links it overlaps (False).
+        ''' </summary>
+        Public Sub SetSelectionLink(ByVal link As Boolean)
+            Dim start As Integer = SelectionStart
+            Dim length As Integer = SelectionLength
+            _links.RemoveAll(Function(range) range.Key < start + length AndAlso start < range.Key + range.Value)
+            If link AndAlso length > 0 Then
+                _links.Add(New KeyValuePair(Of Integer, Integer)(start, length))
+            End If
+        End Sub
+
+        Private Function linkAt(ByVal location As Point) As Integer
+            Dim index As Integer = GetCharIndexFromPosition(location)
+            Return _links.FindIndex(Function(range) index >= range.Key AndAlso index < range.Key + range.Value)
+        End Function
+
+        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            _links.Clear()
+            MyBase.OnTextChanged(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+            If _links.Count > 0 AndAlso linkAt(e.Location) >= 0 Then
+                Cursor = Cursors.Hand
+            Else
+                Cursor = Cursors.IBeam
+            End If
+            MyBase.OnMouseMove(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
+            MyBase.OnMouseClick(e)
+            If e.Button = MouseButtons.Left AndAlso SelectionLength = 0 AndAlso _links.Count > 0 Then
+                Dim found As Integer = linkAt(e.Location)
+                If found >= 0 AndAlso _links(found).Key + _links(found).Value <= TextLength Then
+                    OnLinkClicked(New LinkClickedEventArgs(Text.Substring(_links(found).Key, _links(found).Value)))
+                End If
+            End If
+        End Sub
+
+    End Class
+
+End Namespace
