@@ -1221,6 +1221,7 @@ Public Module MainWindowModule
         Dim passwordForm As New PasswordForm
         passwordForm.Owner = MainWindow
         passwordForm.PassPhrase = "<PASSPHRASE_HASH>"
+        passwordForm.HashOnly = True
         Dim dialogResult As System.Windows.Forms.DialogResult
         dialogResult = passwordForm.ShowDialog
         ' Only OK falls through to set the features. Cancel, Abort and No return with

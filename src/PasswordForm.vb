@@ -36,8 +36,11 @@ Public Class PasswordForm
         Me.txtPassword.Select()
     End Sub
 
+    ''' <summary>True where PassPhrase holds only a hash, so the plain text must not match it.</summary>
+    Property HashOnly As Boolean = False
+
     Private Sub OK_Click(sender As Object, e As EventArgs) Handles btnOk.Click
-        If txtPassword.Text.Equals(PassPhrase) OrElse getHashOf(txtPassword.Text).Equals(PassPhrase) Then
+        If (Not HashOnly AndAlso txtPassword.Text.Equals(PassPhrase)) OrElse getHashOf(txtPassword.Text).Equals(PassPhrase) Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Else
             MessageBox.Show(My.Resources.Resources.passwdFormOldPwdNotValid)
