@@ -77,14 +77,12 @@ Namespace C1.Win.C1FlexGrid
 #End Region
 
 #Region "Collections and settings"
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
         Public ReadOnly Property Rows As RowCollection
             Get
                 Return _rows
             End Get
         End Property
 
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
         Public ReadOnly Property Cols As ColumnCollection
             Get
                 Return _cols
@@ -176,7 +174,6 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>Draws the cells in a theme's colours; Nothing draws them plainly.</summary>
-        <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
         Public Property Renderer As C1FlexGridRenderer
             Get
                 Return _renderer

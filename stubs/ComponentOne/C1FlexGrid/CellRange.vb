@@ -5,10 +5,10 @@ Namespace C1.Win.C1FlexGrid
     ''' <summary>Cells r1..r2 by c1..c2 of a grid. Data and Style set every cell of the block.</summary>
     Public Class CellRange
         Private ReadOnly _grid As C1FlexGridBase
-        Public r1 As Integer = -1
-        Public c1 As Integer = -1
-        Public r2 As Integer = -1
-        Public c2 As Integer = -1
+        Friend r1 As Integer = -1
+        Friend c1 As Integer = -1
+        Friend r2 As Integer = -1
+        Friend c2 As Integer = -1
 
         Public Sub New()
         End Sub

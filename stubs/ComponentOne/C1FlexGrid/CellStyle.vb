@@ -241,7 +241,7 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property Color As Color
+        Friend Property Color As Color
             Get
                 Return CType(_style.GetValue("BorderColor"), Color)
             End Get
@@ -302,7 +302,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public ReadOnly Property Fixed As CellStyle
+        Friend ReadOnly Property Fixed As CellStyle
             Get
                 Return _styles("Fixed")
             End Get

@@ -30,6 +30,7 @@ Namespace C1.Win.C1FlexGrid
         Private ReadOnly _shownRows As New List(Of Integer)
         Private ReadOnly _shownCols As New List(Of Integer)
         Private _fixedRows, _fixedCols, _fixedH, _fixedW, _totalH, _totalW As Integer
+        Private _hasNodes As Boolean
         Private _area As Rectangle
         Private _scrollX, _scrollY As Integer
 
@@ -42,11 +43,12 @@ Namespace C1.Win.C1FlexGrid
         Private _resizeFrom, _resizeSize As Integer
         Private _resizeCursor As Boolean
         Private _dragRow As Integer = -1
+        Private _doubleClickRow As Integer = -1
+        Private _doubleClickCol As Integer = -1
 
         ' Editor
         Private _editor As Control
         Private _editRow, _editCol As Integer
-        Private _focusingEditor As Boolean
 
         Private Sub InitializeView()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or
@@ -117,7 +119,6 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>False holds repainting until it is set True again (as BeginUpdate and EndUpdate do).</summary>
-        <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
         Public Property Redraw As Boolean
             Get
                 Return _updateDepth = 0
@@ -167,10 +168,10 @@ Namespace C1.Win.C1FlexGrid
             MyBase.OnGotFocus(e)
         End Sub
 
-        ''' <summary>Focus moving into the grid's own editor is not a lost focus.</summary>
+        ''' <summary>Focus moving into the grid's own editor is not a lost focus; EditorLeave raises it when the editor loses focus to another control.</summary>
         Protected Overrides Sub OnLostFocus(e As EventArgs)
             Invalidate()
-            If Not _focusingEditor Then MyBase.OnLostFocus(e)
+            If _editor Is Nothing Then MyBase.OnLostFocus(e)
         End Sub
 
         Private Sub RaiseLostFocusIfGone()
@@ -205,6 +206,7 @@ Namespace C1.Win.C1FlexGrid
                 Dim hideBelow As Integer = Integer.MaxValue
                 Dim nodeLevel As Integer = -1
                 _fixedH = 0
+                _hasNodes = False
                 For i As Integer = 0 To n - 1
                     Dim r As Row = rows(i)
                     Dim shown As Boolean = r.Visible
@@ -215,6 +217,7 @@ Namespace C1.Win.C1FlexGrid
                             If shown AndAlso r._collapsed Then hideBelow = r._level
                             nodeLevel = r._level
                             _rowLevel(i) = r._level
+                            _hasNodes = True
                         Else
                             shown = shown AndAlso hideBelow = Integer.MaxValue
                             _rowLevel(i) = nodeLevel + 1
@@ -412,8 +415,7 @@ Namespace C1.Win.C1FlexGrid
                     Dim img As Image = GetCellImage(r, c)
                     Dim text As String = If(IsBoolColumn(c), "", GetDataDisplay(r, c))
                     If img IsNot Nothing AndAlso s.Display = DisplayEnum.Stack Then content.Width -= img.Width + 2
-                    Dim textHeight As Integer = s.Font.Height
-                    If text.Length > 0 Then textHeight = TextRenderer.MeasureText(text, s.Font, New Size(Math.Max(1, content.Width), 100000), TextFlags(s, text)).Height
+                    Dim textHeight As Integer = TextRenderer.MeasureText(If(text.Length = 0, " ", text), s.Font, New Size(Math.Max(1, content.Width), 100000), TextFlags(s, text)).Height
                     Dim m As Printing.Margins = s.Margins
                     height = Math.Max(height, Math.Max(textHeight, If(img Is Nothing, 0, img.Height)) + m.Top + m.Bottom)
                 Next
@@ -565,7 +567,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         ''' <summary>
-        ''' Splits a cell into the tree symbol (node rows of the tree column, indented by level), the
+        ''' Splits a cell into the tree symbol (node rows of the tree column, indented by level, when the grid has nodes), the
         ''' check box and what is left for image and text, inside the style's margins.
         ''' </summary>
         Private Sub CellParts(row As Integer, col As Integer, bounds As Rectangle, s As CellStyle, ByRef glyph As Rectangle, ByRef check As Rectangle, ByRef content As Rectangle)
@@ -573,7 +575,7 @@ Namespace C1.Win.C1FlexGrid
             content = Rectangle.FromLTRB(bounds.Left + m.Left, bounds.Top + m.Top, bounds.Right - m.Right, bounds.Bottom - m.Bottom)
             glyph = Rectangle.Empty
             check = Rectangle.Empty
-            If col = _tree.Column AndAlso row >= _fixedRows AndAlso row < _rowLevel.Length Then
+            If col = _tree.Column AndAlso _hasNodes AndAlso row >= _fixedRows AndAlso row < _rowLevel.Length Then
                 Dim indent As Integer = _rowLevel(row) * GridTree.Indent
                 If _rows(row)._isNode AndAlso (_tree.Style And TreeStyleFlags.Symbols) <> 0 Then
                     glyph = New Rectangle(content.Left + indent + 1, content.Top + (content.Height - GlyphSize) \ 2, GlyphSize, GlyphSize)
@@ -622,7 +624,7 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Text layout of a style; the General alignments put numbers right and other text left.</summary>
         Private Shared Function TextFlags(s As CellStyle, text As String) As TextFormatFlags
             Dim f As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.NoPadding
-            f = f Or If(s.WordWrap, TextFormatFlags.WordBreak Or TextFormatFlags.TextBoxControl, TextFormatFlags.SingleLine)
+            f = f Or If(s.WordWrap, TextFormatFlags.WordBreak, TextFormatFlags.SingleLine)
             Dim align As String = s.TextAlign.ToString()
             If align.StartsWith("General") Then align = If(IsNumeric(text), "Right", "Left") & align.Substring(7)
             If align.StartsWith("Center") Then f = f Or TextFormatFlags.HorizontalCenter
@@ -636,9 +638,9 @@ Namespace C1.Win.C1FlexGrid
 #Region "Mouse"
         ''' <summary>
         ''' Left button: a tree symbol opens or closes its node; a cell is selected (Shift extends the
-        ''' selection), its check box toggled, or, when it was already the cursor cell and has a
-        ''' ComboList, edited; a double click raises BeforeDoubleClick and edits the cell. The cursor
-        ''' moves before the MouseDown handlers run.
+        ''' selection), its check box toggled, or, when it was already the cursor cell (in Row mode:
+        ''' the cursor row) and has a ComboList, edited; a double click raises BeforeDoubleClick (the cell is edited in
+        ''' OnDoubleClick). The cursor moves before the MouseDown handlers run.
         ''' </summary>
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             EndEdit(True, False)
@@ -650,7 +652,8 @@ Namespace C1.Win.C1FlexGrid
                 If e.Clicks >= 2 Then
                     Dim args As New BeforeMouseDownEventArgs(e.Button, e.Clicks, e.X, e.Y, e.Delta)
                     RaiseEvent BeforeDoubleClick(Me, args)
-                    edit = Not args.Cancel AndAlso row >= 0
+                    _doubleClickRow = If(args.Cancel, -1, row)
+                    _doubleClickCol = col
                 ElseIf Not StartResize(e.Location) AndAlso row >= _fixedRows Then
                     Dim glyph, check, content As Rectangle
                     CellParts(row, col, CellRect(row, col), BuildStyle(row, col, False), glyph, check, content)
@@ -658,12 +661,12 @@ Namespace C1.Win.C1FlexGrid
                         _rows(row)._collapsed = Not _rows(row)._collapsed
                         Changed()
                     Else
-                        Dim wasCursor As Boolean = row = _row AndAlso col = _col
+                        Dim wasCursor As Boolean = row = _row AndAlso (col = _col OrElse _selectionMode = SelectionModeEnum.Row)
                         If col < _fixedCols Then
                             If _allowDragging = AllowDraggingEnum.Rows OrElse _allowDragging = AllowDraggingEnum.Both Then _dragRow = row
                             col = Math.Min(_fixedCols, _cols.Count - 1)
                         End If
-                        If e.Button = MouseButtons.Left AndAlso (Control.ModifierKeys And Keys.Shift) <> 0 AndAlso _selectionMode <> SelectionModeEnum.Cell AndAlso _row >= 0 Then
+                        If (Control.ModifierKeys And Keys.Shift) <> 0 AndAlso _selectionMode <> SelectionModeEnum.Cell AndAlso _row >= 0 Then
                             SetSelection(_row, _col, row, col, True)
                         Else
                             SetSelection(row, col, row, col, True)
@@ -679,6 +682,14 @@ Namespace C1.Win.C1FlexGrid
             End If
             MyBase.OnMouseDown(e)
             If edit AndAlso row >= 0 AndAlso row < _rows.Count AndAlso col < _cols.Count Then BeginEdit(row, col, Nothing)
+        End Sub
+
+        ''' <summary>The DoubleClick handlers run first; the double-clicked cell is edited when they opened no editor.</summary>
+        Protected Overrides Sub OnDoubleClick(e As EventArgs)
+            MyBase.OnDoubleClick(e)
+            Dim row As Integer = _doubleClickRow
+            _doubleClickRow = -1
+            If row >= 0 AndAlso _editor Is Nothing AndAlso row < _rows.Count AndAlso _doubleClickCol < _cols.Count Then BeginEdit(row, _doubleClickCol, Nothing)
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
@@ -950,12 +961,7 @@ Namespace C1.Win.C1FlexGrid
             _editCol = col
             Controls.Add(editor)
             editor.BringToFront()
-            _focusingEditor = True
-            Try
-                editor.Focus()
-            Finally
-                _focusingEditor = False
-            End Try
+            editor.Focus()
             If TypeOf editor Is TextBox Then
                 Dim box As TextBox = CType(editor, TextBox)
                 If typed Is Nothing Then box.SelectAll() Else box.Select(box.TextLength, 0)

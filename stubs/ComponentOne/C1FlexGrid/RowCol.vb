@@ -225,7 +225,7 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>Type the cells are converted to; Boolean columns show check boxes.</summary>
-        Public Property DataType As Type
+        Friend Property DataType As Type
             Get
                 Return _dataType
             End Get
@@ -428,10 +428,6 @@ Namespace C1.Win.C1FlexGrid
             OnChanged()
         End Sub
 
-        Public Function IndexOf(item As T) As Integer
-            Return _items.IndexOf(item)
-        End Function
-
         Friend Sub Resize(count As Integer)
             While _items.Count < count
                 Insert(_items.Count, NewItem())
@@ -517,7 +513,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        Public Overloads Function IndexOf(name As String) As Integer
+        Public Function IndexOf(name As String) As Integer
             Dim i As Integer = _items.FindIndex(Function(c) String.Equals(c.Name, name, StringComparison.Ordinal))
             If i < 0 Then i = _items.FindIndex(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase))
             Return i
