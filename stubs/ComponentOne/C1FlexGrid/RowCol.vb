@@ -207,12 +207,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Friend ReadOnly Property StoredCaption As String
-            Get
-                Return _caption
-            End Get
-        End Property
-
         Public Property Width As Integer
             Get
                 If _size >= 0 Then Return _size
