@@ -31,32 +31,44 @@ Namespace NetOffice.ExcelApi
             End Get
         End Property
 
+        ''' <summary>The cells that hold text or a colour.</summary>
+        Public ReadOnly Property UsedRange As Range
+            Get
+                Return Cells
+            End Get
+        End Property
+
         ''' <summary>Writes the cells that hold text or a colour, row by row.</summary>
         Public Sub SaveAs(Filename As String)
             Dim settings As New XmlWriterSettings() With {.Encoding = New UTF8Encoding(False), .Indent = True}
             Using writer As XmlWriter = XmlWriter.Create(Filename, settings)
-                writer.WriteStartElement("worksheet")
-                writer.WriteAttributeString("name", pName)
-                For Each cell As Range In CellTable.Values
-                    writer.WriteStartElement("cell")
-                    writer.WriteAttributeString("row", cell.RowIndex.ToString(CultureInfo.InvariantCulture))
-                    writer.WriteAttributeString("column", cell.ColumnIndex.ToString(CultureInfo.InvariantCulture))
-                    If TypeOf cell.Interior.Color Is Color Then
-                        Dim color As Color = DirectCast(cell.Interior.Color, Color)
-                        writer.WriteAttributeString("color", "#" & color.R.ToString("X2") & color.G.ToString("X2") & color.B.ToString("X2"))
-                    ElseIf cell.Interior.Color IsNot Nothing Then
-                        writer.WriteAttributeString("color", Convert.ToString(cell.Interior.Color, CultureInfo.InvariantCulture))
-                    End If
-                    writer.WriteString(cell.ID)
-                    writer.WriteEndElement()
-                Next
-                writer.WriteEndElement()
+                WriteTo(writer)
             End Using
+        End Sub
+
+        Friend Sub WriteTo(writer As XmlWriter)
+            writer.WriteStartElement("worksheet")
+            writer.WriteAttributeString("name", pName)
+            For Each cell As Range In CellTable.Values
+                writer.WriteStartElement("cell")
+                writer.WriteAttributeString("row", cell.RowIndex.ToString(CultureInfo.InvariantCulture))
+                writer.WriteAttributeString("column", cell.ColumnIndex.ToString(CultureInfo.InvariantCulture))
+                If TypeOf cell.Interior.Color Is Color Then
+                    Dim color As Color = DirectCast(cell.Interior.Color, Color)
+                    writer.WriteAttributeString("color", "#" & color.R.ToString("X2") & color.G.ToString("X2") & color.B.ToString("X2"))
+                ElseIf cell.Interior.Color IsNot Nothing Then
+                    writer.WriteAttributeString("color", Convert.ToString(cell.Interior.Color, CultureInfo.InvariantCulture))
+                End If
+                writer.WriteString(cell.ID)
+                writer.WriteEndElement()
+            Next
+            writer.WriteEndElement()
         End Sub
     End Class
 
     ''' <summary>A cell, or with row and column 0 all cells of the sheet.</summary>
     Public Class Range
+        Implements IEnumerable
         Private ReadOnly pSheet As Worksheet
         Friend ReadOnly RowIndex As Integer
         Friend ReadOnly ColumnIndex As Integer
@@ -86,6 +98,29 @@ Namespace NetOffice.ExcelApi
 
         ''' <summary>The text the cell holds.</summary>
         Public Property ID As String = ""
+
+        ''' <summary>The cell's value: its text.</summary>
+        Public Property Value As Object
+            Get
+                Return ID
+            End Get
+            Set(value As Object)
+                ID = If(value Is Nothing, "", Convert.ToString(value, CultureInfo.InvariantCulture))
+            End Set
+        End Property
+
+        ''' <summary>The cells of this range.</summary>
+        Public ReadOnly Property Cells As Range
+            Get
+                Return Me
+            End Get
+        End Property
+
+        ''' <summary>For the range of all cells, each cell that holds something; else the cell itself.</summary>
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            If RowIndex = 0 Then Return New List(Of Range)(pSheet.CellTable.Values).GetEnumerator()
+            Return New Range() {Me}.GetEnumerator()
+        End Function
 
         Public ReadOnly Property Interior As Interior
             Get
