@@ -33,7 +33,7 @@ Partial Public Class MainWindow
     Public ContentShown As Boolean = False
 
     Private _ribbonPanelItems As New List(Of RibbonControlHost)
-    Private txtAssessmentNote As New TextBox
+    Friend txtAssessmentNote As New TextBox
 
     Dim _tmpTab As RibbonTab = ribbonTabStep1
 

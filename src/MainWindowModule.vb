@@ -1311,7 +1311,7 @@ Public Module MainWindowModule
                     ' and other schemes are only logged.
                     If Uri.TryCreate(popup.ContentText, UriKind.Absolute, linkUri) AndAlso
                        (linkUri.Scheme = Uri.UriSchemeHttp OrElse linkUri.Scheme = Uri.UriSchemeHttps) Then
-                        Process.Start(linkUri.AbsoluteUri)
+                        System.Diagnostics.Process.Start(linkUri.AbsoluteUri)
                     Else
                         Logger.log(GetType(MainWindowModule)).Debug("Popup hyperlink is not a web address")
                     End If

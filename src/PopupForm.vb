@@ -13,6 +13,25 @@ Public Class PopupForm
     Private myStartLoc As Point
     Private myWorkingArea As Rectangle
 
+    ''' <summary>
+    ''' A popup with a bold caption over its content, opened at the mouse position and kept inside
+    ''' that screen's working area. It closes on Escape or when it loses the focus.
+    ''' </summary>
+    Public Sub New(ByVal caption As String, ByVal content As String, ByVal font As Font)
+        InitializeComponent()
+        captionText = caption
+        contentText = content
+        myFont = font
+        myStartLoc = Cursor.Position
+        myWorkingArea = Screen.GetWorkingArea(myStartLoc)
+        setColors()
+        setTextInPopup()
+        setMySize()
+        AddHandler Me.Load, AddressOf PopupForm_Load
+        AddHandler Me.Deactivate, AddressOf PopupForm_Deactivate
+        AddHandler Me.KeyUp, AddressOf PopupForm_KeyUp
+    End Sub
+
 #Region "Public Subs"
     Private Sub setColors()
         Me.DataBindings.Add(New System.Windows.Forms.Binding("BackColor", Torrelio.QuestTool.ToolSettings.ColorManager.Instance(), "ControlBackColor"))

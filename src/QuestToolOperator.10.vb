@@ -564,7 +564,7 @@ Partial Public Class QuestToolOperator
 
         'shortcuts
         Dim fixText As FixTexts02.FixText
-        Dim currentLang As Languages.Lang
+        Dim currentLang As Assessment.Languages.Lang
         Dim currLangText As String
 
         'get the list of fixtexts for the current language

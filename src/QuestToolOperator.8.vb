@@ -429,7 +429,7 @@ Partial Public Class QuestToolOperator
             Dim NewLoadCurrentProcess As New Torrelio.QuestTool.GuiParsing.CurrentSecondScreenProcess()
 
             NewLoadCurrentProcess.ProcessId = processId
-            NewLoadCurrentProcess.ProcessName = getProcessNameForProcessId(processId)
+            NewLoadCurrentProcess.ProcessName = getProcessNameForProcessId(processId, False)
             If (Not IsNothing(MainWindow.SecondWindow)) Then
                 MainWindow.SecondWindow.toolStripLabelProcessName.Text = NewLoadCurrentProcess.ProcessName
                 MainWindow.SecondWindow.ribbonLabelProcessName.Text = NewLoadCurrentProcess.ProcessName

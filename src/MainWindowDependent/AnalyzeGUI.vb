@@ -607,7 +607,7 @@ Public Class AnalyzeGui
         ChangedUserSetting(RegistryName.KeyShowAcronymForFQDCharts, showit.ToString())
 
         ' Reselecting the current grid row redraws the chart with the new setting.
-        FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
+        MainWindowModule.FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
     End Sub
 
 
@@ -616,7 +616,7 @@ Public Class AnalyzeGui
         ChangedUserSetting(RegistryName.KeyChartingOnlyToMaxCL, showit.ToString())
 
         ' Reselecting the current grid row redraws the chart with the new setting.
-        FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
+        MainWindowModule.FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
 
     End Sub
     ''' <summary>

@@ -2421,7 +2421,7 @@ Namespace MainWindowDependent
                 ' In the All grid, every non-node, non-GQ row receives the new count.
                 Case MainWindow.PrepareContent.FlexGridAllPrepare.Name
                     ' start at the bottom of the list so that the cascading sorting will could be greatly skipped
-                    For t = flexGrid.Rows.Count - 1 To 0 Step -1
+                    For t As Integer = flexGrid.Rows.Count - 1 To 0 Step -1
                         If Not (flexGrid.Rows.Item(t).IsNode) Then
                             Dim processIdStr As String = CStr(flexGrid.Item(t, 3))
                             If Not processIdStr.EndsWith(".GQ") Then
@@ -2470,7 +2470,7 @@ Namespace MainWindowDependent
                         nextNodeRow = flexGrid.Rows.Count
                     End If
 
-                    For t = nextNodeRow To flexgridInfo.Row Step -1
+                    For t As Integer = nextNodeRow To flexgridInfo.Row Step -1
                         If Not (flexGrid.Rows.Item(t).IsNode) Then
                             Dim processIdStr As String = CStr(flexGrid.Item(t, 3))
                             'GQ processes are sorted that they "do not fit" in any particular hierarchy

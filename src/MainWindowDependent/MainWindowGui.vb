@@ -677,7 +677,7 @@ Public Class MainWindowGui
             ' reinitialised from it.
             AssessmentTool.ToolSettings.DesignSettings.FillInPaneFontType = ColorManager.Instance().FontContent.FontName
 
-            NotesDescFontSizes.initializeFontSizes(False)
+            MainWindowModule.NotesDescFontSizes.initializeFontSizes(False)
         End If
         setColorSettings()
         ' The scheme is written to settings and registry only when it differs from the stored one.
@@ -690,10 +690,10 @@ Public Class MainWindowGui
         ' are rebuilt so they pick up the new fonts and colours.
         If Not IsNothing(AssessmentTool) Then
             If Not IsNothing(AssessmentTool.Assessment) Then
-                FillInGui.setSliders()
-                FlexGridGui.initializeNavigationTrees()
-                FlexGridGui.buildNavigationTrees()
-                FlexGridGui.initializeReportFlexGrids()
+                MainWindowModule.FillInGui.setSliders()
+                MainWindowModule.FlexGridGui.initializeNavigationTrees()
+                MainWindowModule.FlexGridGui.buildNavigationTrees()
+                MainWindowModule.FlexGridGui.initializeReportFlexGrids()
 
                 Try
                     GlobalControlsHolder.generateRatingScalePictures()
@@ -707,8 +707,8 @@ Public Class MainWindowGui
                     comboBox.applyFontSize()
                 Next
                 loadDocumentList(False)
-                FlexGridGui.prepareTabChanged(CStr(MainWindow.PrepareContent.TabProcessChoice.SelectedIndex))
-                FlexGridGui.fillInTabChanged(CStr(MainWindow.FillinContent.TabNavigation.SelectedIndex))
+                MainWindowModule.FlexGridGui.prepareTabChanged(CStr(MainWindow.PrepareContent.TabProcessChoice.SelectedIndex))
+                MainWindowModule.FlexGridGui.fillInTabChanged(CStr(MainWindow.FillinContent.TabNavigation.SelectedIndex))
 
                 If Not IsNothing(assTool.CurrentProcess) Then
                     ' Process IDs ending in ".GQ" load through the general-question loaders; all
@@ -731,14 +731,14 @@ Public Class MainWindowGui
                 ' The chart row is saved before resetChartsTree rebuilds the grid and restored by
                 ' index afterwards. This assumes the rebuilt tree has the same row order.
                 Dim selctedRow = grid.RowSel
-                FlexGridGui.resetChartsTree()
+                MainWindowModule.FlexGridGui.resetChartsTree()
 
                 grid.Row = selctedRow
                 grid.RowSel = selctedRow
 
                 setPAM()
                 If MainWindow.ribbonMain.SelectedTab.Name = MainWindow.ribbonTabStep3.Name Then
-                    FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
+                    MainWindowModule.FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
                 End If
             End If
             ' The docking tabs are restyled only inside the AssessmentTool check, so without it
@@ -1023,7 +1023,7 @@ Public Class MainWindowGui
                 MainWindow.PAM_LABEL.Text = pamDescr
                 Dim myBitmap As New Bitmap(600, 500)
                 Dim myStringsize As SizeF = measureStringSize(pamDescr, ColorManager.Instance.FontTool.Font, myBitmap, Graphics.FromImage(myBitmap))
-                Dim myStrings As ArrayList = PicBoxDrawing.wrapString(pamDescr, myBitmap.Width, ColorManager.Instance.FontTool.Font, myBitmap, Graphics.FromImage(myBitmap))
+                Dim myStrings As ArrayList = MainWindowModule.PicBoxDrawing.wrapString(pamDescr, myBitmap.Width, ColorManager.Instance.FontTool.Font, myBitmap, Graphics.FromImage(myBitmap))
 
                 Dim strings As Integer = myStrings.Count
                 If strings = 0 Then
@@ -1118,11 +1118,11 @@ Public Class MainWindowGui
             MainWindow.ribbonComboBoxFillinAssessmentLanguage.SelectedIndex = MainWindow.ribbonComboBoxFillinAssessmentLanguage.Items.IndexOf(AssessmentConfiguration.CurrentAssessmentLanguageId)
 
         End If
-        FlexGridGui.setHierarchyLevelBoxes()
+        MainWindowModule.FlexGridGui.setHierarchyLevelBoxes()
 
 
-        FlexGridGui.resetPrepareTrees()
-        FlexGridGui.resetFillInTrees()
+        MainWindowModule.FlexGridGui.resetPrepareTrees()
+        MainWindowModule.FlexGridGui.resetFillInTrees()
 
         ' Slider controls are found by SliderId as the control name, then hidden and disposed so
         ' setSliders can recreate them in the new language.
@@ -1138,10 +1138,10 @@ Public Class MainWindowGui
             End If
         Next
 
-        FillInGui.setSliders()
+        MainWindowModule.FillInGui.setSliders()
 
-        FlexGridGui.prepareTabChanged(CStr(MainWindow.PrepareContent.TabProcessChoice.SelectedIndex))
-        FlexGridGui.fillInTabChanged(CStr(MainWindow.FillinContent.TabNavigation.SelectedIndex))
+        MainWindowModule.FlexGridGui.prepareTabChanged(CStr(MainWindow.PrepareContent.TabProcessChoice.SelectedIndex))
+        MainWindowModule.FlexGridGui.fillInTabChanged(CStr(MainWindow.FillinContent.TabNavigation.SelectedIndex))
 
         If Not IsNothing(assTool.CurrentProcess) Then
             If assTool.CurrentProcess.ProcessId.EndsWith(".GQ") Then
@@ -1160,13 +1160,13 @@ Public Class MainWindowGui
 
         Dim grid = MainWindow.AnalyzeContent.FlexGridCharts
         Dim selectedRow = grid.RowSel
-        FlexGridGui.resetChartsTree()
+        MainWindowModule.FlexGridGui.resetChartsTree()
 
         grid.Row = selectedRow
         grid.RowSel = selectedRow
 
         If MainWindow.ribbonMain.SelectedTab.Name = MainWindow.ribbonTabStep3.Name Then
-            FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
+            MainWindowModule.FlexGridGui.flexGridChartsSelected(MainWindow.AnalyzeContent.FlexGridCharts)
         End If
         ' PAM texts are language dependent, so they are refreshed after the language switch.
         setPAM()
@@ -1203,7 +1203,7 @@ Public Class MainWindowGui
     ''' return, and results other than these four do nothing.
     ''' </summary>
     Public Sub mergeAssessments()
-        SearchGui.clearAllLists()
+        MainWindowModule.SearchGui.clearAllLists()
         Dim mergeDialog As New MergeOptionsForm()
         mergeDialog.Owner = MainWindow
         Select Case mergeDialog.ShowDialog()
@@ -1275,7 +1275,7 @@ Public Class MainWindowGui
 
                 ' An expanded fill-in pane cannot take attribute ratings in a step-by-step merge,
                 ' so they are dropped after telling the user.
-                If FillInGui.FillInExpanded AndAlso myMergeOptions.MergeType = Merging.MergeOptions.MergeTypes.StepByStepMerge AndAlso myMergeOptions.IncludeAttributeRating Then
+                If MainWindowModule.FillInGui.FillInExpanded AndAlso myMergeOptions.MergeType = Merging.MergeOptions.MergeTypes.StepByStepMerge AndAlso myMergeOptions.IncludeAttributeRating Then
                     MessageBoxes.showInfoMessageBox(My.Resources.mergeMsgCannotMergeAttributeRatings, My.Resources.mergeMerging)
                     myMergeOptions.IncludeAttributeRating = False
                 End If

@@ -399,7 +399,7 @@ Public Class NotesDescFontSizes
     ''' button, including unrecognised ones.
     ''' </summary>
     Public Sub changeFontSizeByButton(ByVal btn As C1.Win.C1Ribbon.RibbonButton)
-        SearchGui.clearAllLists()
+        MainWindowModule.SearchGui.clearAllLists()
 
 
         Dim isCurrentUserFieldFontSizeSelected As Boolean = False ' start value

@@ -181,9 +181,9 @@ Public Class SearchGui
         MainWindow.C1FlexGridFindings.Rows.RemoveRange(0, MainWindow.C1FlexGridFindings.Rows.Count)
 
         'emptying search highlight:
-        PicBoxDrawing.match = ""
+        MainWindowModule.PicBoxDrawing.match = ""
         ' An empty term and an empty list remove all search highlighting from the drawing.
-        PicBoxDrawing.SetHighlightDict(New List(Of Object))
+        MainWindowModule.PicBoxDrawing.SetHighlightDict(New List(Of Object))
     End Sub
 
 #End Region
@@ -512,11 +512,11 @@ Public Class SearchGui
         For Each kvPair As KeyValuePair(Of LayoutNode, String) In highlightdictionary
             highlightDictAsList.Add(kvPair.Key)
         Next
-        PicBoxDrawing.match = match
-        PicBoxDrawing.SetHighlightDict(highlightDictAsList)
+        MainWindowModule.PicBoxDrawing.match = match
+        MainWindowModule.PicBoxDrawing.SetHighlightDict(highlightDictAsList)
 
         'Here a new bufferedimage of the process is created, highlighted and displayed in the picture box. 
-        assTool.CurrentProcess.BufferedFillInImage = PicBoxDrawing.createBufferedImage(MainWindow.FillinContent.PicInfoNotesPane, assTool.CurrentProcess.RootNode, "fillin")
+        assTool.CurrentProcess.BufferedFillInImage = MainWindowModule.PicBoxDrawing.createBufferedImage(MainWindow.FillinContent.PicInfoNotesPane, assTool.CurrentProcess.RootNode, "fillin")
         GC.Collect()  'to reduce memoryuse
         MainWindow.FillinContent.PicInfoNotesPane.Refresh()
 

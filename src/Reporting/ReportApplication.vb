@@ -285,7 +285,7 @@ Public Class ReportApplication
 
                 'Create a new Bitmap and Draw the original metafile
                 'adjusted for the correct screen resolution
-                Dim Bmp As New Bitmap(ChartingComponent.Width * icf, ChartingComponent.Height * icf)
+                Dim Bmp As New Bitmap(CInt(ChartingComponent.Width * icf), CInt(ChartingComponent.Height * icf))
                 Dim g As Graphics = Graphics.FromImage(Bmp)
                 g.DrawImage(mf, 0, 0, Convert.ToSingle(ChartingComponent.Width * icf * dpi_factor), _
                                       Convert.ToSingle(ChartingComponent.Height * icf * dpi_factor))
