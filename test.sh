@@ -5,6 +5,8 @@ cd "$(dirname "$0")"
 dotnet build tests/TorrelioQuestTool.Tests/TorrelioQuestTool.Tests.vbproj -c Release -nologo
 runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 export MONO_IOMAP=all
+# A desktop has a locale; without one Mono gives the invariant culture, which the program cannot use.
+case "${LANG:-C}" in C|C.*|POSIX) export LANG=en_GB.UTF-8 ;; esac
 cd tests/TorrelioQuestTool.Tests/bin/Release/net48
 if [ -n "${DISPLAY:-}" ]; then
   mono "$runner" TorrelioQuestTool.Tests.dll -parallel none -noshadow
