@@ -128,7 +128,7 @@ Namespace BoilerPlates
     ''' </summary>
     Public Class BoilerPlates
 
-        Private pBoilerPlates As List(Of BoilerPlate)
+        Private pBoilerPlates As New List(Of BoilerPlate)
 
         Public Sub New()
 

@@ -255,14 +255,15 @@ Public NotInheritable Class PathConstants
     End Sub
 
     ''' <summary>
-    ''' "C:\App" becomes "C:\App\"; Nothing or "" is returned unchanged.
+    ''' "C:\App" becomes "C:\App\" (the platform's separator, so that image files, which the drawing
+    ''' library opens by the literal path, are found on Mono too); Nothing or "" is returned unchanged.
     ''' </summary>
     Private Shared Function slashify(input As String) As String
         Dim sb As String
 
         sb = input
-        If (Not String.IsNullOrEmpty(sb) AndAlso Not sb.EndsWith("\")) Then
-            sb += "\"
+        If (Not String.IsNullOrEmpty(sb) AndAlso Not sb.EndsWith("\") AndAlso Not sb.EndsWith(IO.Path.DirectorySeparatorChar)) Then
+            sb += IO.Path.DirectorySeparatorChar
         End If
 
         Return sb
