@@ -8,8 +8,10 @@ export MONO_IOMAP=all
 # A desktop has a locale; without one Mono gives the invariant culture, which the program cannot use.
 case "${LANG:-C}" in C|C.*|POSIX) export LANG=en_GB.UTF-8 ;; esac
 cd tests/TorrelioQuestTool.Tests/bin/Release/net48
+# The runner sits beside the program's files, so the program finds its data at its start path.
+cp "$(dirname "$runner")"/* .
 if [ -n "${DISPLAY:-}" ]; then
-  mono "$runner" TorrelioQuestTool.Tests.dll -parallel none -noshadow
+  mono xunit.console.exe TorrelioQuestTool.Tests.dll -parallel none -noshadow
 else
-  xvfb-run -a -s "-screen 0 1600x1000x24" mono "$runner" TorrelioQuestTool.Tests.dll -parallel none -noshadow
+  xvfb-run -a -s "-screen 0 1600x1000x24" mono xunit.console.exe TorrelioQuestTool.Tests.dll -parallel none -noshadow
 fi
