@@ -1280,7 +1280,7 @@ Public Module MainWindowModule
     ''' </summary>
     Public Sub showPopupText(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim label As Label = CType(sender, Label)
+            Dim label As Windows.Forms.Label = CType(sender, Windows.Forms.Label)
 
             Dim referringToPopUpId As String
             Dim popupWindow As PopupForm

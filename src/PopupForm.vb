@@ -48,8 +48,9 @@ Public Class PopupForm
         myGraphics = myBox.CreateGraphics()
         Dim mySize = New SizeF(600, 400) 'given max size
         myMeasureString = myGraphics.MeasureString(contentText, myFont, mySize)
-        Me.Width = CInt(myMeasureString.Width)
-        Me.Height = CInt(myMeasureString.Height + 30)
+        ' Held to MinimumSize here, as .NET does by itself and Mono does not.
+        Me.Width = Math.Max(CInt(myMeasureString.Width), Me.MinimumSize.Width)
+        Me.Height = Math.Max(CInt(myMeasureString.Height + 30), Me.MinimumSize.Height)
         'check size of workingArea
 
         Try
