@@ -106,9 +106,9 @@ Public Class ModelTests
         Dim steps = {New RatingStep With {.LowerThreshold = 51, .Value = 0.67}, New RatingStep With {.LowerThreshold = 0, .Value = 1},
                      New RatingStep With {.LowerThreshold = 0, .Value = 0}, New RatingStep With {.LowerThreshold = 16, .Value = 0.33}}
         Assert.Equal("0,1,0.33,0.67", sortedIds(steps, New RatingStepComparer(RatingStepComparer.PropToSort.MinValue), Function(s) s.Value.ToString(Globalization.CultureInfo.InvariantCulture)))
-        ' the document list is loaded Descending and shown with each Id as its grid row: Id 1 first
+        ' the document list is loaded in Id order, each Id being its grid row: Id 1 first
         Assert.Equal("1,2,3", sortedIds({New DocumentListEntry With {.Id = 3}, New DocumentListEntry With {.Id = 1}, New DocumentListEntry With {.Id = 2}},
-                                         New DocumentListEntryComparer(DocumentListEntryComparer.PropToSort.ProcessOrder, DocumentListEntryComparer.SortOrder.Descending), Function(d) d.Id))
+                                         New DocumentListEntryComparer(DocumentListEntryComparer.PropToSort.ProcessOrder, DocumentListEntryComparer.SortOrder.Ascending), Function(d) d.Id))
     End Sub
 
     <Fact>
