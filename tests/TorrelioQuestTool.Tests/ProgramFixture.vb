@@ -196,10 +196,6 @@ Public Class ProgramFixture
         Answers = {"No", "OK", "Close"}
         Window.BeginInvoke(New MethodInvoker(Sub() Window.Close()))
         _uiThread.Join(TimeSpan.FromMinutes(1))
-        Console.WriteLine("FIXTURE: joined, collecting")
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
-        Console.WriteLine("FIXTURE: collected")
         _closer.Dispose()
     End Sub
 End Class
