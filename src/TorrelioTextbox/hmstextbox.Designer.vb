@@ -14,6 +14,12 @@ Namespace TorrelioTextbox
         ''' </summary>
         Private Sub InitializeComponent()
             'Init all variables
+            m = New ToolStrip()
+            icons = New ImageList()
+            hmspoints = New Label()
+            copyOldTextDropDown = New ToolStripDropDown()
+            copyOldTextDropDownButton = New ToolStripDropDownButton()
+            oldTextDropDownButtonWithTextDictionary = New Dictionary(Of ToolStripButton, Tuple(Of String, String))
             SuspendLayout()
 
             'Activate Selection Mask

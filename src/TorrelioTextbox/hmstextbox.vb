@@ -67,6 +67,12 @@ Namespace TorrelioTextbox
         End Property
 
 #End Region
+        Public Sub New()
+            InitializeComponent()
+            setColors()
+            makemenu()
+        End Sub
+
         Private Sub setColors()
             hmspoints.DataBindings.Add(New Binding("BackColor", ColorManager.Instance(), "TorrelioTextBoxPointBackColor"))
         End Sub

@@ -615,6 +615,8 @@ Namespace C1.Win.C1Ribbon
             If _menuHost Is Nothing Then
                 Dim holder As New Panel()
                 holder.Size = _control.Size
+                ' A menu sizes its entries by their preferred size; the least size keeps the control's own.
+                holder.MinimumSize = _control.Size
                 holder.Controls.Add(_control)
                 _menuHost = New ToolStripControlHost(holder)
                 _menuHost.AutoSize = False
