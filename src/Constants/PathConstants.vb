@@ -231,6 +231,8 @@ Public NotInheritable Class PathConstants
         Dim Path As String
 
         Path = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments)
+        ' Mono knows no common documents folder and gives ""; the user's documents folder stands in.
+        If String.IsNullOrEmpty(Path) Then Path = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         Path = slashify(Path)
         Path += getCustomToolFolderPart()
         Return Path
