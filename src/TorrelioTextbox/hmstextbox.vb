@@ -71,6 +71,9 @@ Namespace TorrelioTextbox
             InitializeComponent()
             setColors()
             makemenu()
+            ' The box grows to its edit lines on focus and shrinks back, hiding its menu, on leave.
+            AddHandler GotFocus, AddressOf getfocus
+            AddHandler LostFocus, AddressOf hmshidemenu
         End Sub
 
         Private Sub setColors()
