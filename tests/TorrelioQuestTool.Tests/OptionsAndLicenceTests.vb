@@ -337,8 +337,9 @@ Public Class OptionsAndLicenceTests
     Public Sub PasswordIsSetChangedAndRemovedAndAskedForOnOpen()
         ActivationFeatures.FeatureCanSaveFiles = True
         ActivationFeatures.FeatureCanSaveFilesWithPassword = True
+        Dim file As String = Nothing
         Try
-            Dim file As String = protectedFile("s3cret")
+            file = protectedFile("s3cret")
             openTyping(file, "s3cret")
             Assert.Equal(file, Tool.Assessment.AssessmentPath)
             Assert.Equal("s3cret", Tool.Assessment.UserData.PassPhrase)
@@ -359,6 +360,7 @@ Public Class OptionsAndLicenceTests
         Finally
             ActivationFeatures.initFeatures()
             ProgramFixture.Run(Sub() Tool.CloseAssessment(False))
+            If file IsNot Nothing Then Directory.Delete(Path.GetDirectoryName(file), True)
         End Try
     End Sub
 
@@ -371,9 +373,13 @@ Public Class OptionsAndLicenceTests
         Finally
             ActivationFeatures.initFeatures()
         End Try
-        Dim dialogs = openTyping(file, "guess")
-        Assert.True(refusals(dialogs) >= 1)
-        Assert.Null(Tool.Assessment)
+        Try
+            Dim dialogs = openTyping(file, "guess")
+            Assert.True(refusals(dialogs) >= 1)
+            Assert.Null(Tool.Assessment)
+        Finally
+            Directory.Delete(Path.GetDirectoryName(file), True)
+        End Try
     End Sub
 
     <Fact>
