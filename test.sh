@@ -5,6 +5,9 @@ cd "$(dirname "$0")"
 dotnet build tests/TorrelioQuestTool.Tests/TorrelioQuestTool.Tests.vbproj -c Release -nologo
 runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 export MONO_IOMAP=all
+# The runner unloads the tests' domain at the end; Mono then finalizes the program's live controls,
+# and its WinForms fails on that after every test has run. Nothing needs the unload.
+export MONO_NO_UNLOAD=1
 # A desktop has a locale; without one Mono gives the invariant culture, which the program cannot use.
 case "${LANG:-C}" in C|C.*|POSIX) export LANG=en_GB.UTF-8 ;; esac
 cd tests/TorrelioQuestTool.Tests/bin/Release/net48

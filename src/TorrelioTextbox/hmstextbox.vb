@@ -133,6 +133,9 @@ Namespace TorrelioTextbox
                 AddHandler foreColorPicker.MouseEnter, AddressOf Me.testMouseOver
                 AddHandler foreColorPicker.MouseLeave, AddressOf Me.testMouseOut
                 Dim foreColorPickerHost As ToolStripControlHost = New ToolStripControlHost(foreColorPicker)
+                ' Mono's host disposes its button when finalized, which can meet the button's own
+                ' finalized buffer and end the program; the menu disposes its items instead.
+                GC.SuppressFinalize(foreColorPickerHost)
                 m.Items.Add(foreColorPickerHost)
 
 
@@ -145,6 +148,7 @@ Namespace TorrelioTextbox
                 AddHandler backgroundColorPicker.MouseEnter, AddressOf Me.testMouseOver
                 AddHandler backgroundColorPicker.MouseLeave, AddressOf Me.testMouseOut
                 Dim backgroundColorPickerHost As ToolStripControlHost = New ToolStripControlHost(backgroundColorPicker)
+                GC.SuppressFinalize(backgroundColorPickerHost)
                 m.Items.Add(backgroundColorPickerHost)
 
                 copyOldTextDropDownButton.Image = ImageNameConstants.getImage("copy-icon.png")

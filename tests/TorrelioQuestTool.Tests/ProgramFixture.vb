@@ -42,67 +42,12 @@ Public Class ProgramFixture
         For Each f As Form In Application.OpenForms
             If TypeOf f Is Torrelio.QuestTool.MainWindow AndAlso Not CType(f, Torrelio.QuestTool.MainWindow)._loading Then
                 _Window = f
-                AddHandler f.FormClosed, AddressOf disposeLeftControls
                 RemoveHandler Application.Idle, AddressOf onIdle
                 _started.Set()
                 Return
             End If
         Next
     End Sub
-
-    ''' <summary>
-    ''' The window's own controls that are not on it when it closes (the contents not shown, tool
-    ''' windows) are disposed while the display is still there: Mono would otherwise finalize them
-    ''' when the test domain unloads, and fail.
-    ''' </summary>
-    Private Shared Sub disposeLeftControls(sender As Object, e As FormClosedEventArgs)
-        Dim seen As New HashSet(Of Object)(New ReferenceComparer())
-        disposeControlsOf(sender, seen, 0)
-        For Each field As FieldInfo In GetType(Torrelio.QuestTool.MainWindowModule).GetFields(BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public)
-            disposeControlsOf(field.GetValue(Nothing), seen, 0)
-        Next
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f IsNot sender Then f.Dispose()
-        Next
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
-    End Sub
-
-    Private Shared Sub disposeControlsOf(value As Object, seen As HashSet(Of Object), depth As Integer)
-        If value Is Nothing OrElse depth > 6 OrElse TypeOf value Is String OrElse value.GetType().IsPrimitive OrElse Not seen.Add(value) Then Return
-        If TypeOf value Is IEnumerable AndAlso Not TypeOf value Is Control Then
-            Try
-                For Each item As Object In CType(value, IEnumerable)
-                    If TypeOf item Is DictionaryEntry Then item = CType(item, DictionaryEntry).Value
-                    disposeControlsOf(item, seen, depth + 1)
-                Next
-            Catch ex As Exception
-            End Try
-        End If
-        Dim t As Type = value.GetType()
-        If t.Assembly Is GetType(Torrelio.QuestTool.MainWindow).Assembly OrElse TypeOf value Is Control Then
-            While t IsNot Nothing AndAlso t IsNot GetType(Object)
-                If t.Assembly Is GetType(Torrelio.QuestTool.MainWindow).Assembly Then
-                    For Each field As FieldInfo In t.GetFields(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly)
-                        disposeControlsOf(field.GetValue(value), seen, depth + 1)
-                    Next
-                End If
-                t = t.BaseType
-            End While
-        End If
-        Dim c As Control = TryCast(value, Control)
-        If c IsNot Nothing AndAlso Not c.IsDisposed Then c.Dispose()
-    End Sub
-
-    Private Class ReferenceComparer
-        Implements IEqualityComparer(Of Object)
-        Public Overloads Function Equals(x As Object, y As Object) As Boolean Implements IEqualityComparer(Of Object).Equals
-            Return x Is y
-        End Function
-        Public Overloads Function GetHashCode(obj As Object) As Integer Implements IEqualityComparer(Of Object).GetHashCode
-            Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(obj)
-        End Function
-    End Class
 
     ''' <summary>Runs a step on the UI thread and returns its result.</summary>
     Public Shared Function Run(Of T)(action As Func(Of T)) As T

@@ -619,6 +619,9 @@ Namespace C1.Win.C1Ribbon
                 holder.MinimumSize = _control.Size
                 holder.Controls.Add(_control)
                 _menuHost = New ToolStripControlHost(holder)
+                ' Mono's host disposes its control when finalized, which can meet the control's
+                ' own finalized buffer and end the process; disposing the menu disposes it instead.
+                GC.SuppressFinalize(_menuHost)
                 _menuHost.AutoSize = False
                 _menuHost.Margin = Padding.Empty
                 _menuHost.Size = holder.Size
