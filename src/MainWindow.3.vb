@@ -78,6 +78,9 @@ Partial Public Class MainWindow
         Logger.log(Me).Debug("Culture set.")
         Logger.log(Me).Debug("Call Initialize component ...")
         Me.InitializeComponent()
+        ' The field initializer of _tmpTab runs before InitializeComponent, while ribbonTabStep1
+        ' is still Nothing.
+        _tmpTab = ribbonTabStep1
         Logger.log(Me).Debug("Initialize Component called.")
         Logger.log(Me).Info("Load the color schemes ...")
         ' Must run before initializeMenuAndContent, which binds the note font to

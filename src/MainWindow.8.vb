@@ -172,7 +172,9 @@ Partial Public Class MainWindow
         ' formatted text. The box is disposed right after copying.
         Dim ClipboardRichTextBox As New RichTextBox
         ClipboardRichTextBox.Rtf = RulesOperator.GetCheckResultForClipBoard(SystemFonts.MenuFont)
-        ClipboardRichTextBox.SelectAll()
+        ' Mono's SelectAll selects nothing after the Rtf is set; Select takes the whole text on
+        ' both platforms.
+        ClipboardRichTextBox.Select(0, ClipboardRichTextBox.TextLength)
         ClipboardRichTextBox.Copy()
         ClipboardRichTextBox.Dispose()
 
