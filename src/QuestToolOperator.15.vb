@@ -21,6 +21,9 @@ Partial Public Class QuestToolOperator
 
         With CType(sender, Control)
             pic = CType(.Parent, PictureBox)
+            ' Mono raises Enter also for a control not yet placed on its pane, as saveChangedUserValue
+            ' already expects of its focus events; there is nothing to scroll then.
+            If IsNothing(pic) Then Exit Sub
             scroll = Nothing
 
             Select Case pic.Name

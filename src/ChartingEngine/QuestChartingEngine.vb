@@ -242,11 +242,11 @@ Public Class QuestChartingEngine
         Show3D = tmpShow3D
         MainWindow.ribbonToggleButtonAnalyzeShow3D.Pressed = tmpShow3D
 
-        ' A True ReportUseStandardSequence turns CustomSequence on and presses the own-sequence
-        ' button.
+        ' A True ReportUseStandardSequence (the reference-model sequence) turns CustomSequence off;
+        ' a False one turns it on and presses the own-sequence button.
         tmpSwitch = questTool.UserSettings.ReportUseStandardSequence
-        CustomSequence = tmpSwitch
-        If (tmpSwitch = True) Then
+        CustomSequence = Not tmpSwitch
+        If (tmpSwitch = False) Then
             MainWindow.ribbonToggleButtonReportsSequenceOwn.Pressed = True
             MainWindow.ribbonToggleButtonReportsSequenceRefModel.Pressed = False
         Else

@@ -2049,7 +2049,9 @@ Namespace MainWindowDependent
                                     previewImagePath = previewImagePath & "\" & reportTemplate.PreviewPictureNameMostImp
                             End Select
                             Try
-                                previewImage = Image.FromFile(previewImagePath)
+                                ' The drawing library opens the literal path, so on Mono the
+                                ' backslashes have to become the platform's separator.
+                                previewImage = Image.FromFile(previewImagePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
                                 MainWindow.ReportsContent.lblNotImplementedYet.Visible = False
                             Catch ex As Exception
                                 'no worries
@@ -2070,7 +2072,7 @@ Namespace MainWindowDependent
                                 Dim lastIndexExt As Integer = previewFile.LastIndexOf(IO.Path.GetExtension(previewFile))
                                 previewFile = previewFile.Substring(0, lastIndexExt)
                                 previewFile = previewFile & ".gif"
-                                previewImage = Image.FromFile(previewFile)
+                                previewImage = Image.FromFile(previewFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
                                 MainWindow.ReportsContent.lblNotImplementedYet.Visible = False
                             End If
                         Catch ex As Exception
@@ -2552,7 +2554,8 @@ Namespace MainWindowDependent
 
                 ' The section title below takes the language's name in the current GUI language; a
                 ' language without that entry fails there.
-                Dim basePath As String = Constants.PathConstants.Instance().ResourcePath + currentGUILang.FolderName + "\"
+                ' The platform's separator, as in GetResourcePathInCurrentLanguage, which it is compared with.
+                Dim basePath As String = Constants.PathConstants.Instance().ResourcePath + currentGUILang.FolderName + IO.Path.DirectorySeparatorChar
                 Dim customPath As String = Constants.PathConstants.Instance().CustomTemplatesPath + currentGUILang.FolderName + "\"
 
 

@@ -114,7 +114,8 @@ Public Class ReportExcelApplication
                 With TemporaryRichTextBoxWithCorrectFormat
                     ' Clears the previous call's content before the new RTF is loaded.
                     .Text = ""
-                    .Rtf = TemporaryRichTextBox.SelectedRtf
+                    ' The whole text is selected; Mono gives no SelectedRtf for a box never shown.
+                    .Rtf = TemporaryRichTextBox.Rtf
                     .SelectAll()
                     ' The bound is inclusive: for 3 characters j runs 0 to 3, and the last pass
                     ' selects at the end of the text.

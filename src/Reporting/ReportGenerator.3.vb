@@ -466,7 +466,12 @@ Partial Public Class ReportGenerator
         ReportPowerPointApp.StatusBarValues.OptionalStatusText = ""
         ' Runs only after SaveAndClose, so the file at SaveFilePath is written before it is opened
         ' with its associated application.
-        Process.Start(ReportPowerPointApp.SaveFilePath)
+        Try
+            Process.Start(ReportPowerPointApp.SaveFilePath)
+        Catch ex As Exception
+            ' A desktop without a program for the file (Mono without one) cannot show it; the report stays written.
+            Logger.log(Me).Info("The report could not be opened: " & ex.Message)
+        End Try
         ' The charting component set up at the start of this method is released only here, after
         ' the file is saved and opened.
         ReportApplication.destroyChartingComponent()

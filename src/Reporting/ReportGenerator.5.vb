@@ -718,7 +718,12 @@ Namespace Reporting
             If openWord Then
                 ' Process.Start with a file path opens the file in the application registered for
                 ' its type. This runs only after the file has been saved.
-                System.Diagnostics.Process.Start(reportApp.SaveFilePath)
+                Try
+                    System.Diagnostics.Process.Start(reportApp.SaveFilePath)
+                Catch ex As Exception
+                    ' A desktop without a program for the file (Mono without one) cannot show it; the report stays written.
+                    Logger.log(Me).Info("The report could not be opened: " & ex.Message)
+                End Try
             End If
 
         End Sub

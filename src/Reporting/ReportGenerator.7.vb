@@ -597,16 +597,9 @@ Partial Public Class ReportGenerator
         End If
 
         If identifier.IsDefaultIdentifier Then
-            Select Case identifier.Identifier
-                Case "ReportToolTitle"
-                    Return My.Application.Info.Title
-                Case "AllProcesses", "AllGeneralQuestions"
-                    Dim texts As New List(Of String)
-                    For Each process As KeyValuePair(Of Integer, String) In getProcessesForReport(ReportIdentifierParameterValues.Selected, reportApp.UserDefinedSequence, identifier.Identifier = "AllGeneralQuestions")
-                        texts.Add(getExcelTextForProcess(process.Value, reportApp))
-                    Next
-                    Return String.Join(Environment.NewLine & Environment.NewLine, texts)
-            End Select
+            If identifier.Identifier = DefaultReportIdentifiers.TOOL_TITLE Then
+                Return My.Application.Info.Title
+            End If
             Return Nothing
         End If
         If identifier.IsProcessIdentifier OrElse identifier.IsGeneralQuestion Then

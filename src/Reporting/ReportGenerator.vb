@@ -460,7 +460,12 @@ Partial Public Class ReportGenerator
 
         ' This opens the index with the program associated with .html files. It runs on the report
         ' thread, before the polling loop in generateThreadedHTMLReport ends.
-        Process.Start(Me.ReportHTMLApp.IndexHtmlFilePath)
+        Try
+            Process.Start(Me.ReportHTMLApp.IndexHtmlFilePath)
+        Catch ex As Exception
+            ' A desktop without a program for the file (Mono without one) cannot show it; the report stays written.
+            log(Me).Info("The report could not be opened: " & ex.Message)
+        End Try
 
         ReportApplication.destroyChartingComponent()
 

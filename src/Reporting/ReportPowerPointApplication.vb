@@ -268,10 +268,10 @@ Namespace Reporting
 
                                 Dim display As String = m.Value
                                 ' replace carriage returns
-                                display = display.Replace(Environment.NewLine(0), "")
+                                display = display.Replace(vbCr, "")
                                 ' CR and LF are removed one at a time, so a marker broken over
                                 ' lines becomes one name.
-                                display = display.Replace(Environment.NewLine(1), "")
+                                display = display.Replace(vbLf, "")
 
                                 ' replace start + end characters
                                 display = display.Replace("{<", "")
@@ -455,9 +455,8 @@ Namespace Reporting
                 ' The annotation is appended to shape 3 as italic text. RawIdentifier is still
                 ' empty, so no marker is replaced.
                 CurrentIdentifierInfo.ShapeName = imageShape.Name
-                ' NewLine(1) is the line feed, so bare LF breaks become full line breaks before
-                ' insertion.
-                chartsAnno = chartsAnno.Replace(Environment.NewLine(1), Environment.NewLine)
+                ' Bare LF breaks become full line breaks before insertion.
+                chartsAnno = chartsAnno.Replace(vbLf, Environment.NewLine)
                 addTextToPowerPoint(chartsAnno, True, 0)
             End If
 
@@ -1081,7 +1080,8 @@ Namespace Reporting
                             ' Treat the bullets items
                             For lineNumber As Integer = 0 To richtextBox.Lines.Length - 1
                                 Dim currentString As String = richtextBox.Lines(lineNumber)
-                                richtextBox.Select(richtextBox.Text.IndexOf(currentString, positionIndex), currentString.Length - 1)
+                                ' An empty line selects nothing; Mono refuses the negative length that .NET takes.
+                                richtextBox.Select(richtextBox.Text.IndexOf(currentString, positionIndex), Math.Max(0, currentString.Length - 1))
                                 positionIndex = positionIndex + currentString.Length
                                 Dim selection As String = richtextBox.SelectedText
                                 If Not (String.IsNullOrEmpty(currentString)) Then
@@ -1371,8 +1371,8 @@ Namespace Reporting
             ' True for a full CRLF, a lone CR or a lone LF. Longer strings that contain them
             ' return False.
             If stringToCheck = System.Environment.NewLine Or _
-                stringToCheck = System.Environment.NewLine(0) Or _
-                stringToCheck = System.Environment.NewLine(1) Then
+                stringToCheck = vbCr Or _
+                stringToCheck = vbLf Then
                 Return True
             Else
                 Return False

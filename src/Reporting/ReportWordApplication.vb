@@ -413,8 +413,8 @@ Public Class ReportWordApplication
             If Not String.IsNullOrEmpty(bookmarkText) Then
                 ' Removes CR and LF. "{<" and ">}" must be removed before the single "<" and ">".
                 ' Otherwise "{<name>}" would leave "{name}" instead of "name".
-                bookmarkText = bookmarkText.Replace(Environment.NewLine.Chars(0), "")
-                bookmarkText = bookmarkText.Replace(Environment.NewLine.Chars(1), "")
+                bookmarkText = bookmarkText.Replace(vbCr, "")
+                bookmarkText = bookmarkText.Replace(vbLf, "")
                 bookmarkText = bookmarkText.Replace("{<", "")
                 bookmarkText = bookmarkText.Replace(">}", "")
                 bookmarkText = bookmarkText.Replace("<", "")
@@ -729,7 +729,8 @@ Public Class ReportWordApplication
                     ' not needed. afterwards, paste back to .Rtf so the thinks are placed correctly
                     With TemporaryRichTextBoxWithCorrectFormat
                         .Text = "" ' just to make sure its empty
-                        .Rtf = TemporaryRichTextBox.SelectedRtf
+                        ' The whole text is selected; Mono gives no SelectedRtf for a box never shown.
+                        .Rtf = TemporaryRichTextBox.Rtf
                         .SelectAll()
                         ' For each character, the box font's family and size are applied while the
                         ' character's own style (bold, italic and so on) is kept.
@@ -1696,7 +1697,7 @@ Public Class ReportWordApplication
     ' Checks if a string is a new line or not
     Private Function isNewLine(ByVal stringToCheck As String) As Boolean
         ' Matches a full CRLF, or a lone CR or LF. A single Char argument is widened to String.
-        If stringToCheck = Environment.NewLine Or stringToCheck = Environment.NewLine.Chars(0) Or stringToCheck = Environment.NewLine.Chars(1) Then
+        If stringToCheck = Environment.NewLine Or stringToCheck = vbCr Or stringToCheck = vbLf Then
             Return True
         Else
             Return False

@@ -105,8 +105,8 @@ Namespace TorrelioTextbox
             ' This is true for the full NewLine pair and also for either of its two chars alone. A
             ' caller passing one char at a time therefore gets true for each half of the pair.
             If stringToCheck = System.Environment.NewLine Or
-                stringToCheck = System.Environment.NewLine.Chars(0) Or
-                stringToCheck = System.Environment.NewLine.Chars(1) Then
+                stringToCheck = vbCr Or
+                stringToCheck = vbLf Then
                 Return True
             Else
                 Return False
