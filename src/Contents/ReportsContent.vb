@@ -157,7 +157,13 @@ Public Class ReportsContent
             psi.FileName = proc
             ' The path is quoted so file names with spaces reach the program as one argument.
             psi.Arguments = "/t """ + fileName + """"
-            System.Diagnostics.Process.Start(psi)
+            Try
+                System.Diagnostics.Process.Start(psi)
+            Catch ex As Exception
+                ' Where the desktop lacks the program, the error shows, as the exception dialog of
+                ' Windows Forms does; Mono ends the program on an exception from a menu click instead.
+                MessageBoxes.showErrorMessageBox(ex.Message)
+            End Try
         End If
     End Sub
 
@@ -212,7 +218,8 @@ Public Class ReportsContent
                     If sCustomDirLastPart.EndsWith("\") Then
                         sCustomDirLastPart = sCustomDirLastPart.Substring(0, sCustomDirLastPart.Length - 1)
                     End If
-                    sCustomDirLastPart = sCustomDirLastPart.Substring(sCustomDirLastPart.LastIndexOf("\") + 1)
+                    ' The platform's separator too, which Mono puts in FileInfo paths.
+                    sCustomDirLastPart = sCustomDirLastPart.Substring(sCustomDirLastPart.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}) + 1)
                     sDirectory = sDirectory + sCustomDirLastPart + "\"
                 End If
                 sFileName = sFileName + " - Kopie"
@@ -315,7 +322,13 @@ Public Class ReportsContent
             End If
         End If
         If Not String.IsNullOrEmpty(sDir) Then
-            System.Diagnostics.Process.Start("explorer.exe", sDir)
+            Try
+                System.Diagnostics.Process.Start("explorer.exe", sDir)
+            Catch ex As Exception
+                ' Where the desktop lacks the program, the error shows, as the exception dialog of
+                ' Windows Forms does; Mono ends the program on an exception from a menu click instead.
+                MessageBoxes.showErrorMessageBox(ex.Message)
+            End Try
         End If
     End Sub
 

@@ -705,14 +705,17 @@ Partial Public Class ReportGenerator
 
     ''' <summary>
     ''' Decrypts an encrypted template (.syw for Word, .syp for PowerPoint) into a temporary file,
-    ''' with the key its report uses, and returns that file's path. The caller deletes it.
+    ''' with the key its report uses, and returns that file's path; a plain template, which the
+    ''' reports read without decrypting, is copied there as it is. The caller deletes the file.
     ''' </summary>
     Public Shared Function getDecrypt(ByVal fileName As String) As String
         Dim tempFile As String = Path.GetTempFileName()
         If fileName.EndsWith(".syp") Then
             EncryptDecryptFile(fileName, tempFile, CreateKey("<ENCRYPTION_KEY>"), CreateIV("<ENCRYPTION_IV>"), CryptoAction.ActionDecrypt)
-        Else
+        ElseIf fileName.EndsWith(".syw") Then
             EncryptDecryptFile(fileName, tempFile, CreateKey("<TEMPLATE_CRYPTO_KEY>"), CreateIV("<TEMPLATE_CRYPTO_IV>"), CryptoAction.ActionDecrypt)
+        Else
+            File.Copy(fileName, tempFile, True)
         End If
         Return tempFile
     End Function

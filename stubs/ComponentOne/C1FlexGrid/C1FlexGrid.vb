@@ -358,10 +358,7 @@ Namespace C1.Win.C1FlexGrid
             Return If(cd Is Nothing, Nothing, cd.Style)
         End Function
 
-        ''' <summary>
-        ''' The style the cell is shown with, not counting the selection, as a copy. A row not yet
-        ''' in the grid gets the style a row added there would have.
-        ''' </summary>
+        ''' <summary>The style the cell is shown with, not counting the selection, as a copy.</summary>
         Public Function GetCellStyleDisplay(row As Integer, col As Integer) As CellStyle
             Return BuildStyle(row, col, False)
         End Function
@@ -374,7 +371,7 @@ Namespace C1.Win.C1FlexGrid
         Friend Function BuildStyle(row As Integer, col As Integer, withSelection As Boolean) As CellStyle
             Dim s As New CellStyle(Nothing, "")
             SyncLock _sync
-                Dim r As Row = If(row < _rows.Count, _rows(row), Nothing)
+                Dim r As Row = _rows(row)
                 Dim column As Column = _cols(col)
                 s.CopyResolved(_styles.Normal)
                 Dim fixedRow As Boolean = row < _rows.Fixed
@@ -384,7 +381,6 @@ Namespace C1.Win.C1FlexGrid
                     s.Overlay(_styles.Alternate, False)
                 End If
                 s.Overlay(If(fixedRow, column._styleFixed, column.Style), False)
-                If r Is Nothing Then Return s
                 s.Overlay(r.Style, False)
                 If r._isNew Then s.Overlay(_styles("NewRow"), False)
                 Dim cd As CellData = Nothing
