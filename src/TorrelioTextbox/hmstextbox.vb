@@ -67,6 +67,15 @@ Namespace TorrelioTextbox
         End Property
 
 #End Region
+        Public Sub New()
+            InitializeComponent()
+            setColors()
+            makemenu()
+            ' The box grows to its edit lines on focus and shrinks back, hiding its menu, on leave.
+            AddHandler GotFocus, AddressOf getfocus
+            AddHandler LostFocus, AddressOf hmshidemenu
+        End Sub
+
         Private Sub setColors()
             hmspoints.DataBindings.Add(New Binding("BackColor", ColorManager.Instance(), "TorrelioTextBoxPointBackColor"))
         End Sub
