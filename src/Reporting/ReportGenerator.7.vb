@@ -597,16 +597,9 @@ Partial Public Class ReportGenerator
         End If
 
         If identifier.IsDefaultIdentifier Then
-            Select Case identifier.Identifier
-                Case "ReportToolTitle"
-                    Return My.Application.Info.Title
-                Case "AllProcesses", "AllGeneralQuestions"
-                    Dim texts As New List(Of String)
-                    For Each process As KeyValuePair(Of Integer, String) In getProcessesForReport(ReportIdentifierParameterValues.Selected, reportApp.UserDefinedSequence, identifier.Identifier = "AllGeneralQuestions")
-                        texts.Add(getExcelTextForProcess(process.Value, reportApp))
-                    Next
-                    Return String.Join(Environment.NewLine & Environment.NewLine, texts)
-            End Select
+            If identifier.Identifier = DefaultReportIdentifiers.TOOL_TITLE Then
+                Return My.Application.Info.Title
+            End If
             Return Nothing
         End If
         If identifier.IsProcessIdentifier OrElse identifier.IsGeneralQuestion Then
@@ -712,14 +705,17 @@ Partial Public Class ReportGenerator
 
     ''' <summary>
     ''' Decrypts an encrypted template (.syw for Word, .syp for PowerPoint) into a temporary file,
-    ''' with the key its report uses, and returns that file's path. The caller deletes it.
+    ''' with the key its report uses, and returns that file's path; a plain template, which the
+    ''' reports read without decrypting, is copied there as it is. The caller deletes the file.
     ''' </summary>
     Public Shared Function getDecrypt(ByVal fileName As String) As String
         Dim tempFile As String = Path.GetTempFileName()
         If fileName.EndsWith(".syp") Then
             EncryptDecryptFile(fileName, tempFile, CreateKey("<ENCRYPTION_KEY>"), CreateIV("<ENCRYPTION_IV>"), CryptoAction.ActionDecrypt)
-        Else
+        ElseIf fileName.EndsWith(".syw") Then
             EncryptDecryptFile(fileName, tempFile, CreateKey("<TEMPLATE_CRYPTO_KEY>"), CreateIV("<TEMPLATE_CRYPTO_IV>"), CryptoAction.ActionDecrypt)
+        Else
+            File.Copy(fileName, tempFile, True)
         End If
         Return tempFile
     End Function
