@@ -294,6 +294,7 @@ Public Class ReportTests
                                    W.ribbonToggleButtonReportsIncludeNotesInReport.Pressed = False
                                    ' the last description is the shortest: display level 1
                                    W.ribbonComboBoxReportsDescription.SelectedIndex = W.ribbonComboBoxReportsDescription.Items.Count - 1
+                                   W.ribbonToggleButtonReportsSequenceOwn.Pressed = True
                                    W.ribbonToggleButtonReportsSequenceRefModel.Pressed = True
                                    W.ReportsContent.TabReportTemplates.SelectedTab = W.ReportsContent.TabReportHTMLSettings
                                End Sub)
