@@ -22,6 +22,10 @@ Partial Public Class QuestToolOperator
         With CType(sender, Control)
             pic = CType(.Parent, PictureBox)
             scroll = Nothing
+            ' An evidence combo whose value is set while the pane is drawn takes the focus before
+            ' it is placed on the pane (Mono lets a control without a parent be focused); there is
+            ' nothing to scroll then.
+            If IsNothing(pic) Then Exit Sub
 
             Select Case pic.Name
                 Case MainWindow.FillinContent.PicInfoNotesPane.Name

@@ -5,7 +5,7 @@ Namespace TorrelioTextbox
         Private hmstoolstrip As ToolStrip
         Private m As ToolStrip
         Private icons As ImageList
-        Private hmspoints As Label
+        Private hmspoints As New Label
         Private copyOldTextDropDown As ToolStripDropDown
         Private copyOldTextDropDownButton As ToolStripDropDownButton
 
