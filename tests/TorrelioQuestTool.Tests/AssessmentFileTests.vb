@@ -65,31 +65,78 @@ Public Class AssessmentFileTests
         Assert.Equal(4, assessment.StandardTextsPD.Processes.Count)
     End Sub
 
-    <Fact>
-    Public Sub NewAssessmentFromAChosenQuestionnaireSet()
+    ''' <summary>Registers a copy of the sample questionnaire as a set of that name, as the options do.</summary>
+    Private Shared Function registerCopyOfTheSampleSet(name As String) As QuestPathItem
         Dim folder As String = Path.Combine(Path.GetTempPath(), "questtool-set-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(folder)
         For Each f As String In Directory.GetFiles(PathConstants.Instance.DefaultQuestionnairePath)
             File.Copy(f, Path.Combine(folder, Path.GetFileName(f)))
         Next
-        Dim item As New QuestPathItem With {.Name = "Copied set", .Path = folder, .IsDefault = False}
+        Dim item As New QuestPathItem With {.Name = name, .Path = folder, .IsDefault = False}
+        ProgramFixture.Run(Sub()
+                               Tool.UserSettings.QuestionnairePaths.Add(item)
+                               MainWindowModule.updateDefaultQuestPath()
+                           End Sub)
+        Return item
+    End Function
+
+    Private Shared Sub unregister(item As QuestPathItem)
+        ProgramFixture.Run(Sub()
+                               Tool.UserSettings.QuestionnairePaths.Remove(item)
+                               MainWindowModule.saveQuestionnairePathList()
+                               MainWindowModule.updateDefaultQuestPath()
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewAssessmentFromAChosenQuestionnaireSet()
+        Dim item As QuestPathItem = registerCopyOfTheSampleSet("Copied set")
         Try
             ProgramFixture.Run(Sub()
-                                   Tool.UserSettings.QuestionnairePaths.Add(item)
-                                   MainWindowModule.updateDefaultQuestPath()
                                    Dim button = Window.ribbonMenuNewList.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().First(Function(b) b.Text = "Copied set")
                                    GetType(C1.Win.C1Ribbon.RibbonButton).GetMethod("PerformUserClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(button, Nothing)
                                End Sub)
-            Assert.Equal(folder, AssessmentConfiguration.CurrentQuestionnaireFolder)
+            Assert.Equal(item.Path, AssessmentConfiguration.CurrentQuestionnaireFolder)
             Assert.NotNull(Tool.Assessment)
             Assert.Equal(4, Tool.Assessment.StandardTextsPD.Processes.Count)
         Finally
-            ProgramFixture.Run(Sub()
-                                   Tool.UserSettings.QuestionnairePaths.Remove(item)
-                                   MainWindowModule.updateDefaultQuestPath()
-                               End Sub)
+            unregister(item)
         End Try
         Assert.Equal(PathConstants.Instance.DefaultQuestionnairePath, AssessmentConfiguration.CurrentQuestionnaireFolder)
+    End Sub
+
+    <Fact>
+    Public Sub NewWithTheSelectionFromAFileAsksForTheFileFirst()
+        Dim dialogs As List(Of String) = Nothing
+        Try
+            ProgramFixture.RunAnswering({"Cancel"}, Sub()
+                                                       Window.LoadSelectedProcessesFromFile = True
+                                                       dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
+                                                   End Sub)
+        Finally
+            ProgramFixture.Run(Sub() Window.LoadSelectedProcessesFromFile = False)
+        End Try
+        Assert.StartsWith("DialogForm", Assert.Single(dialogs))
+        Assert.NotNull(Tool.Assessment)
+        Assert.Equal(4, Tool.Assessment.StandardTextsPD.Processes.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineSetBecomesTheDefaultForNewAssessments()
+        Dim item As QuestPathItem = registerCopyOfTheSampleSet("Command line set")
+        Try
+            ProgramFixture.Run(Sub() MainWindowModule.changeQuestListFromParam("No such set"))
+            Assert.False(item.IsDefault)
+            ProgramFixture.Run(Sub()
+                                   MainWindowModule.changeQuestListFromParam("Command line set")
+                                   Tool.NewAssessment()
+                               End Sub)
+            Assert.True(item.IsDefault)
+            Assert.Equal(item.Path, AssessmentConfiguration.CurrentQuestionnaireFolder)
+            Assert.NotNull(Tool.Assessment)
+        Finally
+            unregister(item)
+        End Try
     End Sub
 
     <Fact>
@@ -129,16 +176,36 @@ Public Class AssessmentFileTests
     <Fact>
     Public Sub SavedFileOpensAgainWithTheSameValues()
         Dim file As String = copyOfDemo("Saved")
+        ' Longer than the six lines the notes box shows, so it gets its "..." mark.
+        Dim longNote As String = "{\rtf1\ansi " & String.Join("\par ", Enumerable.Range(1, 10).Select(Function(i) "Line " & i)) & "}"
         withSaving(Sub()
                        open(file)
                        ProgramFixture.Run(Sub()
                                               MainWindowModule.SaveAssessmentNote("Saved note")
                                               Tool.SaveProcessUserValue("SQ.P002", "CLmax", "1")
+                                              Tool.SaveProcessUserValue("SQ.P001", "NoteStrengths", longNote)
                                               MainWindowModule.FileHandling.SaveAssessment()
                                           End Sub)
-                       open(file)
+                       Assert.Empty(open(file))
                        Assert.Equal("Saved note", Tool.Assessment.UserData.AssessmentNote)
                        Assert.Equal("1", Tool.GetProcessUserValue("CLmax", "SQ.P002"))
+                       Assert.Equal(longNote, Tool.GetProcessUserValue("NoteStrengths", "SQ.P001"))
+                       Assert.Equal({"spec1", "plan2"}, Tool.Assessment.UserData.DocumentList.DocumentListEntries.Select(Function(d) d.DocId))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesTheChosenFileAndWorksOnIt()
+        Dim file As String = copyOfDemo("Original")
+        Dim chosen As String = Path.Combine(Path.GetDirectoryName(file), "Chosen." & Ext)
+        withSaving(Sub()
+                       open(file)
+                       Dim dialogs As List(Of String) = Nothing
+                       ProgramFixture.RunAnswering({"Save"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() Tool.SaveAssessmentAs(chosen)))
+                       Assert.StartsWith("DialogForm", Assert.Single(dialogs))
+                       Assert.True(IO.File.Exists(chosen))
+                       Assert.Equal(chosen, Tool.Assessment.AssessmentPath)
+                       Assert.Equal(chosen, CStr(Tool.UserSettings.RecentFiles(0)))
                    End Sub)
     End Sub
 
@@ -171,17 +238,83 @@ Public Class AssessmentFileTests
     End Sub
 
     <Fact>
-    Public Sub BackupWritesTheAssessmentIntoTheBackupFolder()
+    Public Sub BackupTimerWritesTheAssessmentIntoTheBackupFolderEveryFiveMinutes()
         Dim file As String = copyOfDemo("Backed")
-        withSaving(Sub()
-                       open(file)
-                       ProgramFixture.Run(Sub() MainWindowModule.FileHandling.createAssessmentBackUp())
-                       Tool.BackupAssessmentThread.Join()
-                       Dim backup As String = Path.Combine(Tool.UserSettings.BackupPath, "~Backed." & Process.GetCurrentProcess().Id & ".01." & Ext)
-                       Assert.True(IO.File.Exists(backup))
-                       open(backup)
-                       Assert.StartsWith("Demo assessment", Tool.Assessment.UserData.AssessmentNote)
-                   End Sub)
+        Assert.False(ProgramFixture.Run(Function() Window.TimerBackUp.Enabled))
+        Try
+            withSaving(Sub()
+                           ProgramFixture.Run(Sub() MainWindowModule.updateGuiAfterActivationCheck(False))
+                           Assert.True(ProgramFixture.Run(Function() Window.TimerBackUp.Enabled))
+                           Assert.Equal(300000, ProgramFixture.Run(Function() Window.TimerBackUp.Interval))
+                           open(file)
+                           ProgramFixture.Run(Sub() GetType(Timer).GetMethod("OnTick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Window.TimerBackUp, {EventArgs.Empty}))
+                           Tool.BackupAssessmentThread.Join()
+                           Dim backup As String = Path.Combine(Tool.UserSettings.BackupPath, "~Backed." & Process.GetCurrentProcess().Id & ".01." & Ext)
+                           Assert.True(IO.File.Exists(backup))
+                           open(backup)
+                           Assert.StartsWith("Demo assessment", Tool.Assessment.UserData.AssessmentNote)
+                       End Sub)
+        Finally
+            ProgramFixture.Run(Sub()
+                                   Window.TimerBackUp.Stop()
+                                   MainWindowModule.updateGuiAfterActivationCheck(False)
+                               End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksToSaveThenStoresTheSettingsAndRemovesOnlyItsOwnBackups()
+        Dim file As String = copyOfDemo("Exiting")
+        Dim own As String = Path.Combine(Tool.UserSettings.BackupPath, "~Exiting." & Process.GetCurrentProcess().Id & ".01." & Ext)
+        Dim foreign As String = Path.Combine(Tool.UserSettings.BackupPath, "~Exiting.1.01." & Ext)
+        Try
+            withSaving(Sub()
+                           open(file)
+                           IO.File.WriteAllText(own, "")
+                           IO.File.WriteAllText(foreign, "")
+                           ProgramFixture.Run(Sub() Tool.CurrentAssessmentUserValueChanged = True)
+                           Dim dialogs As List(Of String) = Nothing
+                           ProgramFixture.RunAnswering({"Cancel"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() Window.Close()))
+                           Assert.Single(dialogs)
+                           Assert.True(ProgramFixture.Run(Function() Window.Visible))
+                           Assert.NotNull(Tool.Assessment)
+                           Assert.True(IO.File.Exists(own))
+
+                           Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(RegistryName.Path, True)
+                               key.DeleteValue(RegistryName.KeyRatingType, False)
+                           End Using
+                           Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
+                           Dim handler As MethodInfo = GetType(MainWindow).GetMethod("MainWindow_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           ProgramFixture.RunAnswering({"No"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() handler.Invoke(Window, {Window, closing})))
+                           Assert.Single(dialogs)
+                           Assert.False(closing.Cancel)
+                           Assert.False(IO.File.Exists(own))
+                           Assert.True(IO.File.Exists(foreign))
+                           Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(RegistryName.Path)
+                               Assert.Equal(Tool.UserSettings.RatingType, CStr(key.GetValue(RegistryName.KeyRatingType)))
+                           End Using
+                       End Sub)
+        Finally
+            IO.File.Delete(foreign)
+            ' The handler stopped the screen check as the window would close; the window stays.
+            ProgramFixture.Run(Sub() CType(GetType(MainWindow).GetField("_TimerCheckScreens", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Window), Timer).Start())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LeftoverBackupsStayWhenTheRunningInstancesCannotBeListed()
+        Dim leftover As String = Path.Combine(Tool.UserSettings.BackupPath, "~Leftover.1.01." & Ext)
+        IO.File.WriteAllText(leftover, "")
+        Try
+            Assert.Empty(ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
+            ActivationFeatures.FeatureCanSaveFiles = True
+            ' Mono has no WMI: the check cannot tell whose backups these are and asks nothing.
+            Assert.Empty(ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
+            Assert.True(IO.File.Exists(leftover))
+        Finally
+            ActivationFeatures.initFeatures()
+            IO.File.Delete(leftover)
+        End Try
     End Sub
 
     <Fact>
@@ -234,5 +367,15 @@ Public Class AssessmentFileTests
         Dim missing As String = Path.Combine(Path.GetTempPath(), "questtool-missing." & Ext)
         Assert.Contains(Torrelio.QuestTool.My.Resources.Resources.exceptionInvalidFile, Assert.Single(ProgramFixture.DialogsDuring(Sub() Tool.LoadAssessment(missing))))
         Assert.Null(Tool.Assessment)
+        ' A new assessment has no file name yet: saving asks for one, and cancelling writes nothing.
+        withSaving(Sub()
+                       ProgramFixture.Run(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
+                       Dim result As DialogResult
+                       Dim dialogs As List(Of String) = Nothing
+                       ProgramFixture.RunAnswering({"Cancel"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() result = Tool.SaveAssessment()))
+                       Assert.Equal(DialogResult.Cancel, result)
+                       Assert.StartsWith("DialogForm", Assert.Single(dialogs))
+                       Assert.Equal("", Tool.Assessment.AssessmentPath)
+                   End Sub)
     End Sub
 End Class
