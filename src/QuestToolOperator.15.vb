@@ -25,10 +25,6 @@ Partial Public Class QuestToolOperator
             ' already expects of its focus events; there is nothing to scroll then.
             If IsNothing(pic) Then Exit Sub
             scroll = Nothing
-            ' An evidence combo whose value is set while the pane is drawn takes the focus before
-            ' it is placed on the pane (Mono lets a control without a parent be focused); there is
-            ' nothing to scroll then.
-            If IsNothing(pic) Then Exit Sub
 
             Select Case pic.Name
                 Case MainWindow.FillinContent.PicInfoNotesPane.Name

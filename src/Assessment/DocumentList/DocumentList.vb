@@ -64,10 +64,8 @@ Namespace Assessment.DocumentList
         End Sub
 
         Public Function Compare(ByVal x As DocumentListEntry, ByVal y As DocumentListEntry) As Integer Implements IComparer(Of DocumentListEntry).Compare
-            ' Descending runs down the list as it is shown, Id 1 at the top: the document list
-            ' adds the entries in this order and each Id is its grid row.
-            If pSortOrder = SortOrder.Descending Then Return x.Id.CompareTo(y.Id)
-            Return y.Id.CompareTo(x.Id)
+            If pSortOrder = SortOrder.Descending Then Return y.Id.CompareTo(x.Id)
+            Return x.Id.CompareTo(y.Id)
         End Function
     End Class
 
