@@ -282,14 +282,14 @@ Partial Public Class QuestToolOperator
                             currentRatingScale.Text = STR_ResetValue
                             itemText = currentRatingScale.Name
                             ' Rating field names must hold at least two ';'-separated parts,
-                            ' otherwise GetValue(1) throws. The first two parts are rejoined as
-                            ' the user value key "part0;part1".
+                            ' otherwise GetValue(1) throws. The user value key is the field id
+                            ' before the object id: "part1;part0".
                             itemPath = itemText.Split(CChar(";"))
                             ItemOcId = CStr(itemPath.GetValue(1))
                             oCId = CStr(itemPath.GetValue(0))
                             ' There is no Nothing check, so an entry must already exist for every
                             ' matched rating field or the next line throws.
-                            contentUserValue = CType(currentProcessUserValues.ProcessUserValues(CStr(oCId & ";" & ItemOcId)), UserValue)
+                            contentUserValue = CType(currentProcessUserValues.ProcessUserValues(CStr(ItemOcId & ";" & oCId)), UserValue)
                             contentUserValue.TextValue = STR_ResetValue
 
                         End If

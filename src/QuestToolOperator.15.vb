@@ -22,6 +22,9 @@ Partial Public Class QuestToolOperator
         With CType(sender, Control)
             pic = CType(.Parent, PictureBox)
             scroll = Nothing
+            ' Mono lets a control take the focus before it is placed on a pane; there is nothing to
+            ' scroll then.
+            If IsNothing(pic) Then Exit Sub
 
             Select Case pic.Name
                 Case MainWindow.FillinContent.PicInfoNotesPane.Name

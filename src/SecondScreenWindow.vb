@@ -102,13 +102,14 @@ Public Class SecondScreenWindow
             picBoxScreenOne.Top = -1
             ' The box starts at 0 and is 2 px wider than the space left of the scroll bar, so it
             ' reaches under the bar. BringToFront below keeps the bar on top. Top -1 and Height +2
-            ' overhang one pixel at the top and bottom.
-            picBoxScreenOne.Width = splitContainerSecondScreen.Panel1.Width - scrollBarScreenOne.Width + 2
-            picBoxScreenOne.Height = splitContainerSecondScreen.Panel1.Height + 2
+            ' overhang one pixel at the top and bottom. The panel sizes are read through Size:
+            ' Mono reports a panel's Width and Height as 0 while the window is not yet shown.
+            picBoxScreenOne.Width = splitContainerSecondScreen.Panel1.Size.Width - scrollBarScreenOne.Width + 2
+            picBoxScreenOne.Height = splitContainerSecondScreen.Panel1.Size.Height + 2
             picBoxScreenTwo.Left = 0
             picBoxScreenTwo.Top = -1
-            picBoxScreenTwo.Width = splitContainerSecondScreen.Panel2.Width - scrollBarScreenTwo.Width + 2
-            picBoxScreenTwo.Height = splitContainerSecondScreen.Panel2.Height + 2
+            picBoxScreenTwo.Width = splitContainerSecondScreen.Panel2.Size.Width - scrollBarScreenTwo.Width + 2
+            picBoxScreenTwo.Height = splitContainerSecondScreen.Panel2.Size.Height + 2
             Dim quarter As Integer
             ' Height / 4 is a Double, and assigning it to an Integer rounds half to even. For
             ' example, 602 gives 150 and 606 gives 152. Each panel is kept at least a quarter of

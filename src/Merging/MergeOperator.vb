@@ -499,6 +499,7 @@ Public Class MergeOperator
         checkedKeys.Add("RatingPercentP")
         checkedKeys.Add("ratingPercentPractice")
         checkedKeys.Add("instances")
+        checkedKeys.Add("LastChangedDate")
 
         Dim providesAnswer As Boolean = False
 
