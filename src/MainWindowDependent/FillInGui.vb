@@ -572,7 +572,9 @@ Public Class FillInGui
         CheckBoxNotClearTemp.BackColor = Color.Transparent
         CheckBoxNotApplicableTemp.BackColor = Color.Transparent
         CheckBoxNotRateableTemp.BackColor = Color.Transparent
-        Dim cbHeig As Integer = ColorManager.Instance.FontTool.Font.Height
+        ' One pixel more than the font height: Mono draws a check box's text only when the box is
+        ' taller than the text line.
+        Dim cbHeig As Integer = ColorManager.Instance.FontTool.Font.Height + 1
         ' Check box height follows the tool font height. Below 20 it is unchanged, 20–29 loses 3,
         ' 30–39 loses 8 and 40 or more loses 12. Example: 25 gives 22.
         If cbHeig >= 20 Then
