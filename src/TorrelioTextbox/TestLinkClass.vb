@@ -9,6 +9,25 @@ Namespace TorrelioTextbox
         Inherits RichTextBox
 
         Private _links As New List(Of KeyValuePair(Of Integer, Integer))
+        Private Shared ReadOnly IsMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+
+        ''' <summary>
+        ''' The text as rich text. Mono reads the paragraph mark that ends the text as one more,
+        ''' empty line, so every time the box took its own Rtf back it would grow by a line; that
+        ''' line is taken off again.
+        ''' </summary>
+        Public Shadows Property Rtf As String
+            Get
+                Return MyBase.Rtf
+            End Get
+            Set(ByVal value As String)
+                MyBase.Rtf = value
+                If IsMono AndAlso Text.EndsWith(vbLf) Then
+                    [Select](TextLength - 1, 1)
+                    SelectedText = ""
+                End If
+            End Set
+        End Property
 
         ''' <summary>
         ''' Marks the current selection as a link (True) or removes the links it overlaps (False).

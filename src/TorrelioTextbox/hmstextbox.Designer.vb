@@ -10,8 +10,8 @@ Namespace TorrelioTextbox
         Private copyOldTextDropDownButton As ToolStripDropDownButton
 
         ''' <summary>
-        ''' Builds the box with its formatting toolbar; the box shows the toolbar while it has the
-        ''' focus and sizes itself again when it loses it.
+        ''' Builds the box with its formatting toolbar, which it shows while it has the focus; the box
+        ''' sizes itself again when it loses the focus.
         ''' </summary>
         Public Sub New()
             MyBase.New()
@@ -20,6 +20,9 @@ Namespace TorrelioTextbox
             makemenu()
             AddHandler GotFocus, AddressOf getfocus
             AddHandler LostFocus, AddressOf hmshidemenu
+            ' A drop takes the effect the drag offers, as .NET gives it by default; Mono refuses a
+            ' drop whose effect no DragEnter handler has set.
+            AddHandler DragEnter, Sub(sender As Object, e As DragEventArgs) e.Effect = e.AllowedEffect
         End Sub
 
         ''' <summary>
@@ -37,6 +40,8 @@ Namespace TorrelioTextbox
 
             'Activate Selection Mask
             Me.ShowSelectionMargin = True
+            ' Boiler plates and document ids are dragged into the box.
+            Me.AllowDrop = True
 
             ResumeLayout(False)
         End Sub

@@ -348,6 +348,9 @@ Namespace TorrelioTextbox
             Try
 
                 BorderStyle = BorderStyle.FixedSingle
+                ' A new border recreates the window. .NET gives the new window the focus back, Mono
+                ' does not, and the keys typed next would go nowhere.
+                If Not Focused Then BeginInvoke(New MethodInvoker(Sub() Focus()))
                 intlines = getLinesLength()
                 If privintcountlines = 0 Then
                     If privmaxeditlines < intlines And intlines <= privmaxautosizelines Then

@@ -201,9 +201,9 @@ Public Class FillInTests
         Assert.Equal(New String() {"1", "1", ""}, stored)
     End Sub
 
-    ''' <summary>Job 29: a note is stored as rich text when the box loses focus; a document reference becomes a link.</summary>
+    ''' <summary>Job 29: a note is stored as rich text, with its colours, when the box loses focus.</summary>
     <Fact>
-    Public Sub WritesNotesWithLinks()
+    Public Sub WritesRichTextNotes()
         Dim stored As String = ProgramFixture.Run(
             Function()
                 openFillIn()
@@ -279,6 +279,8 @@ Public Class FillInTests
             Sub()
                 openFillIn()
                 Dim settings = Tool.UserSettings
+                Dim descriptionLevel As Integer = Main.ribbonComboBoxFillinDescription.SelectedIndex
+                Dim notesLevel As Integer = Main.ribbonComboBoxFillinNotes.SelectedIndex
                 Main.ribbonComboBoxFillinDescription.SelectedIndex = 0
                 Main.ribbonComboBoxFillinNotes.SelectedIndex = 0
                 before = {settings.DescriptionIntensity, settings.NotesIntensity, settings.DescriptionFontSize, settings.NotesFontSize}
@@ -289,6 +291,8 @@ Public Class FillInTests
                 after = {settings.DescriptionIntensity, settings.NotesIntensity, settings.DescriptionFontSize, settings.NotesFontSize}
                 MainWindowModule.NotesDescFontSizes.changeFontSizeByButton(Main.ribbonButtonFillinDescFontBigger)
                 MainWindowModule.NotesDescFontSizes.changeFontSizeByButton(Main.ribbonButtonFillinNotesFontSmaller)
+                Main.ribbonComboBoxFillinDescription.SelectedIndex = descriptionLevel
+                Main.ribbonComboBoxFillinNotes.SelectedIndex = notesLevel
             End Sub)
         Assert.Equal("1", after(0))
         Assert.Equal("2", after(1))

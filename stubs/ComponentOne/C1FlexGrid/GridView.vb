@@ -409,9 +409,20 @@ Namespace C1.Win.C1FlexGrid
                 For c As Integer = Math.Max(0, col1) To Math.Min(col2, _cols.Count - 1)
                     If _colX(c) < 0 Then Continue For
                     If (flags And AutoSizeFlags.IgnoreMerged) <> 0 AndAlso IsMerged(r, c) Then Continue For
+                    ' A merged cell is measured once, across the width of all the columns it spans.
+                    Dim width As Integer = _colW(c)
+                    If IsMerged(r, c) Then
+                        Dim group As List(Of Integer) = _shownCols.FindAll(Function(i) (i < _fixedCols) = (c < _fixedCols))
+                        Dim at As Integer = group.IndexOf(c)
+                        If at > 0 AndAlso MergeEnd(r, group, at - 1) >= at Then Continue For
+                        width = 0
+                        For k As Integer = at To MergeEnd(r, group, at)
+                            width += _colW(group(k))
+                        Next
+                    End If
                     Dim s As CellStyle = BuildStyle(r, c, False)
                     Dim glyph, check, content As Rectangle
-                    CellParts(r, c, New Rectangle(0, 0, _colW(c), 100), s, glyph, check, content)
+                    CellParts(r, c, New Rectangle(0, 0, width, 100), s, glyph, check, content)
                     Dim img As Image = GetCellImage(r, c)
                     Dim text As String = If(IsBoolColumn(c), "", GetDataDisplay(r, c))
                     If img IsNot Nothing AndAlso s.Display = DisplayEnum.Stack Then content.Width -= img.Width + 2
