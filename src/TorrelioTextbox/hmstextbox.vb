@@ -67,15 +67,6 @@ Namespace TorrelioTextbox
         End Property
 
 #End Region
-        Public Sub New()
-            InitializeComponent()
-            setColors()
-            makemenu()
-            ' The box grows to its edit lines on focus and shrinks back, hiding its menu, on leave.
-            AddHandler GotFocus, AddressOf getfocus
-            AddHandler LostFocus, AddressOf hmshidemenu
-        End Sub
-
         Private Sub setColors()
             hmspoints.DataBindings.Add(New Binding("BackColor", ColorManager.Instance(), "TorrelioTextBoxPointBackColor"))
         End Sub
@@ -361,6 +352,9 @@ Namespace TorrelioTextbox
             Try
 
                 BorderStyle = BorderStyle.FixedSingle
+                ' A new border recreates the window. .NET gives the new window the focus back, Mono
+                ' does not, and the keys typed next would go nowhere.
+                If Not Focused Then BeginInvoke(New MethodInvoker(Sub() Focus()))
                 intlines = getLinesLength()
                 If privintcountlines = 0 Then
                     If privmaxeditlines < intlines And intlines <= privmaxautosizelines Then
