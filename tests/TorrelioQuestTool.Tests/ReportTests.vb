@@ -226,7 +226,7 @@ Public Class ReportTests
             Assert.True(File.Exists(Path.Combine(pages, "Charts", "chart_PAC.ALL.png")))
             Dim page = File.ReadAllText(Path.Combine(pages, "REQ_1_Requirements_Elicitation.html"))
             Dim rating = userValue("SQ.P001", "RatingBPs;SQ.P001.BP01")
-            Assert.Contains("<b>Obtain stakeholder expectations </b>&nbsp;<img src=""./Pics/ratingField" & rating & ".png"" alt=""" & Tool.getRatingAcronymForPractice(rating) & """/>", page)
+            Assert.Contains("Obtain stakeholder expectations &nbsp;<img src=""./Pics/ratingField" & rating & ".png"" alt=""" & Tool.getRatingAcronymForPractice(rating) & """/>", page)
             Assert.Contains(Net.WebUtility.HtmlEncode(note("SQ.P001", "NoteStrengths;SQ.P001")).Replace(".", "&#46;"), page)
         Finally
             ActivationFeatures.initFeatures()
