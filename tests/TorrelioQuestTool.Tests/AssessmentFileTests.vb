@@ -63,6 +63,10 @@ Public Class AssessmentFileTests
         Dim assessment = MainWindowModule.AssessmentTool.Assessment
         Assert.NotNull(assessment)
         Assert.Equal(4, assessment.StandardTextsPD.Processes.Count)
+        Dim attributes = assessment.StandardTextsCD.ProcessAttributes.Values.Cast(Of Assessment.StandardTextsCapabilityDimension.ProcessAttrib)().OrderBy(Function(a) a.ProcessAttribId)
+        Assert.Equal({"CD.PA01 SL01", "CD.PA02 SL02", "CD.PA03 SL03"}, attributes.Select(Function(a) a.ProcessAttribId & " " & a.Belongs2slider))
+        Dim languages = ProgramFixture.Run(Function() MainWindowModule.AssessmentTool.getAssessmentLanguageList("en-GB"))
+        Assert.Equal({"de-DE", "en-GB"}, languages.Keys)
     End Sub
 
     ''' <summary>Registers a copy of the sample questionnaire as a set of that name, as the options do.</summary>

@@ -171,14 +171,4 @@ Public Class ModelTests
                                Assert.Equal("-1", tool.GetProcessUserValue("CLreached", "GQOrganisation.GQ"))
                            End Sub)
     End Sub
-
-    <Fact>
-    Public Sub NewAssessmentHoldsTheSampleAttributesAndLanguages()
-        ProgramFixture.Run(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
-        Dim assessment = MainWindowModule.AssessmentTool.Assessment
-        Dim attributes = assessment.StandardTextsCD.ProcessAttributes.Values.Cast(Of StandardTextsCapabilityDimension.ProcessAttrib)().OrderBy(Function(a) a.ProcessAttribId)
-        Assert.Equal({"CD.PA01 SL01", "CD.PA02 SL02", "CD.PA03 SL03"}, attributes.Select(Function(a) a.ProcessAttribId & " " & a.Belongs2slider))
-        Dim languages = ProgramFixture.Run(Function() MainWindowModule.AssessmentTool.getAssessmentLanguageList("en-GB"))
-        Assert.Equal({"de-DE", "en-GB"}, languages.Keys)
-    End Sub
 End Class

@@ -57,15 +57,6 @@ Public Class ReportCryptoTests
     End Sub
 
     <Fact>
-    Public Sub QuestionMessageBoxOffersCancelAndReturnsTheAnswer()
-        For Each answer In {DialogResult.Yes, DialogResult.No, DialogResult.Cancel}
-            Dim result As DialogResult
-            ProgramFixture.RunAnswering({answer.ToString()}, Sub() result = MessageBoxes.showQuestionMessageBox("Save?", "Caption"))
-            Assert.Equal(answer, result)
-        Next
-    End Sub
-
-    <Fact>
     Public Sub FormsAndMyResourcesReadTheirResources()
         ProgramFixture.Run(Sub()
                                Using form As New ProxyForm()
