@@ -159,14 +159,51 @@ Namespace C1.Win.C1Ribbon
         End Sub
     End Class
 
-    ''' <summary>Items of a group, menu, tool bar, pane or combo box. Names are looked up as given.</summary>
-    Public Class RibbonItemCollection
-        Inherits Collection(Of RibbonItem)
+    ''' <summary>Items kept for an owner (a ribbon, a status bar or an item), which each change tells.</summary>
+    Public Class RibbonOwnedCollection(Of T As RibbonItem)
+        Inherits Collection(Of T)
 
         Private ReadOnly _owner As Object
 
         Friend Sub New(owner As Object)
             _owner = owner
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As T)
+            MyBase.InsertItem(index, item)
+            item.Parent = _owner
+            RibbonLayout.OwnerChanged(_owner)
+        End Sub
+
+        Protected Overrides Sub SetItem(index As Integer, item As T)
+            RibbonLayout.Release(Me(index), _owner)
+            MyBase.SetItem(index, item)
+            item.Parent = _owner
+            RibbonLayout.OwnerChanged(_owner)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            Dim item As T = Me(index)
+            MyBase.RemoveItem(index)
+            RibbonLayout.Release(item, _owner)
+            RibbonLayout.OwnerChanged(_owner)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            For Each item As T In Me
+                RibbonLayout.Release(item, _owner)
+            Next
+            MyBase.ClearItems()
+            RibbonLayout.OwnerChanged(_owner)
+        End Sub
+    End Class
+
+    ''' <summary>Items of a group, menu, tool bar, pane or combo box. Names are looked up as given.</summary>
+    Public Class RibbonItemCollection
+        Inherits RibbonOwnedCollection(Of RibbonItem)
+
+        Friend Sub New(owner As Object)
+            MyBase.New(owner)
         End Sub
 
         ''' <summary>Adds a button whose Text and Name are the given text.</summary>
@@ -203,111 +240,23 @@ Namespace C1.Win.C1Ribbon
                 item.Dispose()
             Next
         End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, item As RibbonItem)
-            MyBase.InsertItem(index, item)
-            item.Parent = _owner
-            RibbonLayout.OwnerChanged(_owner)
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As RibbonItem)
-            RibbonLayout.Release(Me(index), _owner)
-            MyBase.SetItem(index, item)
-            item.Parent = _owner
-            RibbonLayout.OwnerChanged(_owner)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Dim item As RibbonItem = Me(index)
-            MyBase.RemoveItem(index)
-            RibbonLayout.Release(item, _owner)
-            RibbonLayout.OwnerChanged(_owner)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each item As RibbonItem In Me
-                RibbonLayout.Release(item, _owner)
-            Next
-            MyBase.ClearItems()
-            RibbonLayout.OwnerChanged(_owner)
-        End Sub
     End Class
 
     ''' <summary>The tabs of a ribbon, in the order they are shown.</summary>
     Public Class RibbonTabCollection
-        Inherits Collection(Of RibbonTab)
-
-        Private ReadOnly _owner As C1Ribbon
+        Inherits RibbonOwnedCollection(Of RibbonTab)
 
         Friend Sub New(owner As C1Ribbon)
-            _owner = owner
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, item As RibbonTab)
-            MyBase.InsertItem(index, item)
-            item.Parent = _owner
-            _owner.ItemsChanged()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As RibbonTab)
-            RibbonLayout.Release(Me(index), _owner)
-            MyBase.SetItem(index, item)
-            item.Parent = _owner
-            _owner.ItemsChanged()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Dim item As RibbonTab = Me(index)
-            MyBase.RemoveItem(index)
-            RibbonLayout.Release(item, _owner)
-            _owner.ItemsChanged()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each item As RibbonTab In Me
-                RibbonLayout.Release(item, _owner)
-            Next
-            MyBase.ClearItems()
-            _owner.ItemsChanged()
+            MyBase.New(owner)
         End Sub
     End Class
 
     ''' <summary>The groups of a tab, shown left to right.</summary>
     Public Class RibbonGroupCollection
-        Inherits Collection(Of RibbonGroup)
-
-        Private ReadOnly _owner As RibbonTab
+        Inherits RibbonOwnedCollection(Of RibbonGroup)
 
         Friend Sub New(owner As RibbonTab)
-            _owner = owner
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, item As RibbonGroup)
-            MyBase.InsertItem(index, item)
-            item.Parent = _owner
-            _owner.OnChildChanged()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As RibbonGroup)
-            RibbonLayout.Release(Me(index), _owner)
-            MyBase.SetItem(index, item)
-            item.Parent = _owner
-            _owner.OnChildChanged()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Dim item As RibbonGroup = Me(index)
-            MyBase.RemoveItem(index)
-            RibbonLayout.Release(item, _owner)
-            _owner.OnChildChanged()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each item As RibbonGroup In Me
-                RibbonLayout.Release(item, _owner)
-            Next
-            MyBase.ClearItems()
-            _owner.OnChildChanged()
+            MyBase.New(owner)
         End Sub
     End Class
 
