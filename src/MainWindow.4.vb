@@ -75,11 +75,8 @@ Partial Public Class MainWindow
                 C1DockingTab1.Visible = True
                 assessmentStepsTabChangedv2(CurrentContent)
             Else
-                ' The dock is shared with the rule checker, so it stays while that page is shown.
-                If Not C1DockingTabPageRuleChecker.TabVisible Then
-                    C1CommandDock1.Visible = False
-                    C1DockingTab1.Visible = False
-                End If
+                C1CommandDock1.Visible = False
+                C1DockingTab1.Visible = False
                 ' A boilerplates page that is currently selected keeps its tab.
                 If C1DockingTabPageboilerplates IsNot Nothing And Not C1DockingTabPageboilerplates.IsSelected Then
                     C1DockingTabPageboilerplates.Visible = False

@@ -24,7 +24,7 @@ Partial Public Class MainWindow
         ' that it runs whether or not a rule was updated.
         flexgridAllRules.BeginUpdate()
         flexgridAllRules.SetData(flexgridAllRules.Row, flexgridAllRules.Col, flexgridAllRules.GetData(flexgridAllRules.Row, flexgridAllRules.Col).ToString().Replace(vbCrLf, "<br>"))
-        ' The comment is stored only on the AppliedAt entry of the rule row's process. Other
+        ' The comment is stored only on the AppliedAt entry of the process shown now. Other
         ' processes keep their own comments.
         Dim currentProcessId As String = AssessmentTool.CurrentProcess.ProcessId
         ' Marker rows for rules passed everywhere carry a string in UserData instead of a rule and
@@ -34,9 +34,6 @@ Partial Public Class MainWindow
             Dim ruleRow As RuleCheckFlexGridRow
             ruleRow = flexgridAllRules.Rows(flexgridAllRules.Row - 1).UserData
             If Not ruleRow Is Nothing Then
-                ' After a check of all processes the row may belong to another process than the
-                ' one shown.
-                currentProcessId = ruleRow.RelatedProcess.ProcessId
                 Dim rule As Rule = ruleRow.RelatedRule
                 Dim appliedAt As AppliedAt = rule.AppliedAtList.Find(Function(a As AppliedAt)
                                                                          Return a.ProcessId = currentProcessId

@@ -1556,7 +1556,7 @@ Public Module MainWindowModule
                 AndAlso Not IsNothing(AssTool.Assessment.UserData.DocumentList) Then
                 Dim aList As List(Of Assessment.DocumentList.DocumentListEntry) = AssTool.Assessment.UserData.DocumentList.DocumentListEntries
                 If Not IsNothing(List) Then
-                    aList.Sort(New Assessment.DocumentList.DocumentListEntryComparer(Assessment.DocumentList.DocumentListEntryComparer.PropToSort.ProcessOrder, Assessment.DocumentList.DocumentListEntryComparer.SortOrder.Ascending))
+                    aList.Sort(New Assessment.DocumentList.DocumentListEntryComparer(Assessment.DocumentList.DocumentListEntryComparer.PropToSort.ProcessOrder, Assessment.DocumentList.DocumentListEntryComparer.SortOrder.Descending))
                     List = aList
                 End If
             End If

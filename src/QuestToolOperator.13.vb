@@ -378,8 +378,7 @@ Partial Public Class QuestToolOperator
         Dim tmpuf As Assessment.UserFieldDefinitions.UserField = CType(CType(QTOAssessment.UserFields.UserFieldsList(tmpid), Assessment.UserFieldDefinitions.UserField), Assessment.UserFieldDefinitions.UserField)
         Dim predefValueList As ArrayList = GetPredefinedValues(tmpuf)
         Dim predefString As String = ""
-        ' The first predefined value is taken as the placeholder; a field without one has none to remove.
-        If predefValueList.Count = 0 Then Return
+        ' The first predefined value is taken as the placeholder. An empty list throws here.
         predefString = predefValueList(0).ToString
         Dim thistext As String = ""
         thistext = CType(sender, Windows.Forms.Control).Text

@@ -25,9 +25,6 @@ Partial Public Class QuestToolOperator
             ' already expects of its focus events; there is nothing to scroll then.
             If IsNothing(pic) Then Exit Sub
             scroll = Nothing
-            ' Mono lets a control take the focus before it is placed on a pane; there is nothing to
-            ' scroll then.
-            If IsNothing(pic) Then Exit Sub
 
             Select Case pic.Name
                 Case MainWindow.FillinContent.PicInfoNotesPane.Name

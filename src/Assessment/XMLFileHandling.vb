@@ -49,7 +49,7 @@ Namespace Assessment
         ''' </summary>
         Public Shared Function toXml(ByVal objectToSerialize As Object) As String
             Dim serializer As New XmlSerializer(objectToSerialize.GetType())
-            Dim settings As New XmlWriterSettings With {.Indent = True, .Encoding = New UTF8Encoding(False), .NewLineHandling = NewLineHandling.Entitize}
+            Dim settings As New XmlWriterSettings With {.Encoding = New UTF8Encoding(False), .NewLineHandling = NewLineHandling.Entitize}
             Using stream As New MemoryStream(), writer As XmlWriter = XmlWriter.Create(stream, settings)
                 serializer.Serialize(writer, objectToSerialize)
                 writer.Flush()

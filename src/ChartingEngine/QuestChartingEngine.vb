@@ -609,14 +609,14 @@ Public Class QuestChartingEngine
                     seriesList.Add(s)
                 Next
             Case QuestChart.DataValue.Percent
-                ' As in the Reached case, series 0 gets PercentColor and carries the percentage,
-                ' and series 1 is transparent.
+                ' Here series 0 is the transparent one and series 1 gets PercentColor, the reverse
+                ' of the Reached case.
                 seriesAmount = 2
                 For i As Integer = 0 To seriesAmount - 1
                     Dim s As New ChartingSeries()
                     s.SeriesNumber = setIndex * seriesAmount + i
                     s.SeriesName = "percent" & (setIndex * seriesAmount + i)
-                    If (i = 1) Then
+                    If (i = 0) Then
                         Dim alphaColor As New ChartColor()
                         alphaColor.Alpha = 0
                         alphaColor.Blue = 100
@@ -930,8 +930,8 @@ Public Class QuestChartingEngine
                                                     Dim secondSerie As ChartingSeries = chartSeriesSet.SeriesList(1)
                                                     If Not String.IsNullOrEmpty(value) Then
                                                         ' CInt needs a numeric value. For example, 85 gives
-                                                        ' 0.85 on SeriesList(0) and 0.15 on SeriesList(1),
-                                                        ' the transparent series.
+                                                        ' 0.85 on SeriesList(0), the transparent series, and
+                                                        ' 0.15 on SeriesList(1).
                                                         currentData.SeriesValues.Add(firstSerie.SeriesNumber, CInt(value) / 100)
                                                         currentData.SeriesValues.Add(secondSerie.SeriesNumber, 1 - (CInt(value) / 100))
                                                         Select Case ShowValues

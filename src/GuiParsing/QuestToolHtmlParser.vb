@@ -2143,13 +2143,7 @@ nextstep:   If CInt(currentNode.FormatHeight) > 0 Then
 
                 ChildNode.ParentNode.FormatHeight = CInt(ChildNode.ParentNode.FormatHeight) + newHeight
                 ' Add height (only when height is positive)
-                If newHeight > 0 Then
-                    If ChildNode.ParentNode.PositioningBehavior.Equals("horizontal") Then
-                        AddHeightToParents(ChildNode.ParentNode, CInt(ChildNode.ParentNode.FormatHeight))
-                    Else
-                        AddHeightToParents(ChildNode.ParentNode, newHeight)
-                    End If
-                End If
+                If newHeight > 0 Then AddHeightToParents(ChildNode.ParentNode, newHeight)
 
             End If
 

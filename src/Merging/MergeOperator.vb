@@ -499,7 +499,6 @@ Public Class MergeOperator
         checkedKeys.Add("RatingPercentP")
         checkedKeys.Add("ratingPercentPractice")
         checkedKeys.Add("instances")
-        checkedKeys.Add("LastChangedDate")
 
         Dim providesAnswer As Boolean = False
 

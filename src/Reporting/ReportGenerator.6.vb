@@ -281,7 +281,7 @@ Partial Public Class ReportGenerator
     End Function
 
 
-    ''' Removes the user data id (the prefix that the report identifiers leave out) from an identifier which starts with the given process id
+    ''' Removes the first two parts of an identifier which starts with the given process id
     Private Function removePrefixFromIdentifier(ByVal identifier As String, ByVal currentProcessId As String) As String
 
         Dim idStrings As List(Of String)
@@ -292,11 +292,10 @@ Partial Public Class ReportGenerator
         Dim i As Integer
 
         ' Identifiers that do not start with currentProcessId give an empty string. Matching ones
-        ' lose the dot-separated parts of the user data id, for example "a.b.c.d" becomes "c.d"
-        ' with the user data id "a.b". A matching identifier needs at least one part more, or
-        ' Item(0) throws.
+        ' lose their first two dot-separated parts, for example "a.b.c.d" becomes "c.d". A
+        ' matching identifier needs at least three parts, or Item(0) throws.
         If (identifier.StartsWith(currentProcessId)) Then
-            idStrings.RemoveRange(0, dataID.Split(delim).Length)
+            idStrings.RemoveRange(0, 2)
             shortedIdentifier = idStrings.Item(0)
             If (idStrings.Count > 1) Then
                 For i = 1 To idStrings.Count - 1

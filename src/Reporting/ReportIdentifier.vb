@@ -388,8 +388,8 @@ Namespace Reporting
         ''' <summary>
         ''' The prefix is set to the user data id whether or not the identifier starts with it, and
         ''' later lookups prepend it anyway, so the prefix is optional in templates. It is matched
-        ''' against as many leading parts as it has. Example: prefix "a.b" turns "a.b.P1.practice"
-        ''' into parts ["P1", "practice"] and CoreIdentifier "P1.practice".
+        ''' only against the first two parts. Example: prefix "a.b" turns "a.b.P1.practice" into
+        ''' parts ["P1", "practice"] and CoreIdentifier "P1.practice".
         ''' </summary>
         Private Sub setPrefix(ByVal idfArray As List(Of String))
 
@@ -397,12 +397,11 @@ Namespace Reporting
 
             '' -1. first check the true prefix
             '' e.g. impr.process.practice.BP.2
-            Dim prefixParts As Integer = Prefix.Split(SEP).Length
-            If idfArray.Count >= prefixParts Then
-                Dim prefixP2 As String = String.Join(SEP, idfArray.GetRange(0, prefixParts))
+            If idfArray.Count > 1 Then
+                Dim prefixP2 As String = idfArray(0) & SEP & idfArray(1)
                 If Prefix.Equals(prefixP2) Then
                     '' -2, delete prefix from idfArray
-                    idfArray.RemoveRange(0, prefixParts)
+                    idfArray.RemoveRange(0, 2)
                     '' -3, delete prefix from identifier
                     IFRcoreIdentifier = CoreIdentifier.Replace(prefixP2 & SEP, "")
                 End If

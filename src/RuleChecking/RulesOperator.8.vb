@@ -32,14 +32,14 @@ Partial Public Module RulesOperator
 
             templateFlexGridRow.RelatedRule = currentRule
             ' The checks below count a rule only at the processes it has an entry for, so a rule
-            ' met here for the first time gets its entry before them. CheckAppliedAtBeforeAdding
-            ' gives the new entry its first status.
+            ' met here for the first time gets its entry before them; CheckAppliedAtBeforeAdding
+            ' then gives it its first status.
             If Not currentRule.AppliedAtList.Exists(Function(a) a.ProcessID = currentProcess.ProcessId) Then
                 Dim newAppliedAt As New AppliedAt With {.ProcessID = currentProcess.ProcessId}
                 ' apply ruleset mapping
                 If Not String.IsNullOrEmpty(currentRule.RuleSet) AndAlso EnvironmentMapping.ContainsKey(currentRule.RuleSet) Then
-                    ' EnvironmentMapping gives an index into SpecificEnvironmentsField, and that
-                    ' index must lie within the array. For example, a rule set mapped to 2 with
+                    ' EnvironmentMapping gives an index into SpecificEnvironmentsField, and that index
+                    ' must lie within the array. For example, a rule set mapped to 2 with
                     ' SpecificEnvironmentsField(2) = False is stored with Ignored "1".
                     newAppliedAt.Ignored = If(SpecificEnvironmentsField(EnvironmentMapping(currentRule.RuleSet)), "0", "1")
                 End If
@@ -330,26 +330,36 @@ Partial Public Module RulesOperator
     Private Sub CheckAppliedAtBeforeAdding(ByVal type As String, ByVal rulefield As Rule,
                                            ByVal currentProcess As StandardTextsProcessDimension.Process,
                                            ByVal processid As String, ByVal status As RuleStatus)
+        Dim found As Boolean = False
         Dim appliedAtField As New AppliedAt
 
         For Each entry In rulefield.AppliedAtList
             If entry.ProcessID = currentProcess.ProcessId Then
+                found = Not String.IsNullOrEmpty(entry.Status)
                 ' If several entries share the process ID, the last one wins.
                 appliedAtField = entry
             End If
         Next
 
-        ' Applicable is written on every check, new entry or not.
+        ' Applicable is written before the found or not-found split, so both paths set it.
         If type = "NotApplicable" Then
             appliedAtField.Applicable = "0"
         Else
             appliedAtField.Applicable = "1"
         End If
 
-        ' The status argument only reaches entries made for this check that the checks left
-        ' without a status. Entries that already have one keep their own Status.
-        If String.IsNullOrEmpty(appliedAtField.Status) Then appliedAtField.Status = status.ToString()
-        AddflexgridAllRulesListEntry(type, "", rulefield, processid, appliedAtField.Comment, currentProcess)
+        ' The status argument only reaches newly created entries that the checks left without a
+        ' Status. Entries that already have one keep their own Status.
+        If Not found Then
+            appliedAtField.ProcessID = currentProcess.ProcessId
+            appliedAtField.Status = status.ToString()
+
+            ' A freshly created entry has no comment yet, so an empty comment is passed. Existing
+            ' entries pass their stored Comment.
+            AddflexgridAllRulesListEntry(type, "", rulefield, processid, "", currentProcess)
+        Else
+            AddflexgridAllRulesListEntry(type, "", rulefield, processid, appliedAtField.Comment, currentProcess)
+        End If
     End Sub
 
     Public Sub ShowRuleCheckSummary()

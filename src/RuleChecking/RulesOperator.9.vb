@@ -356,8 +356,8 @@ Partial Public Module RulesOperator
                         Case RulesOperator.RuleCategory.Indetermined
                             If application.Status = RuleStatus.Indetermined.ToString Then
                                 ' A point counts as undetermined only while both the check and the
-                                ' user leave it undetermined and the rule applies there, as the rule
-                                ' list counts it.
+                                ' user leave it undetermined (an empty user status, as the rule list
+                                ' counts it) and the rule applies there.
                                 If application.Applicable <> "0" AndAlso (String.IsNullOrEmpty(application.UserStatus) OrElse application.UserStatus = RuleStatus.Indetermined.ToString) Then InsertData = True : ProcAssessed = True
                             End If
 

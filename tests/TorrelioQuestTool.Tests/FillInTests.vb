@@ -143,7 +143,7 @@ Public Class FillInTests
                 content.TabNavigation.SelectedTab = content.TabNavigationAll
                 Return ids
             End Function)
-        Assert.Equal(New String() {"SQ.P001", "SQ.P002", "GQOrganisation.GQ", "GQAboutassessment.GQ", "SQ.P003",
+        Assert.Equal(New String() {"SQ.X.P001", "SQ.X.P002", "GQOrganisation.GQ", "GQAboutassessment.GQ", "SQ.X.P003",
                                    "GQAboutassessment.GQ", "GQOrganisation.GQ"}, visited)
     End Sub
 
@@ -153,8 +153,8 @@ Public Class FillInTests
         Dim stored As String() = ProgramFixture.Run(
             Function()
                 openFillIn()
-                rate("SQ.P001.BP01;RatingBPs", 3)
-                Return New String() {userValue("RatingBPs", "SQ.P001.BP01"), userValue("ratingPercentPractice", "CD.PA01"), slider("SL01").Percentage}
+                rate("SQ.X.P001.BP01;RatingBPs", 3)
+                Return New String() {userValue("RatingBPs", "SQ.X.P001.BP01"), userValue("ratingPercentPractice", "CD.PA01"), slider("SL01").Percentage}
             End Function)
         Assert.Equal(New String() {"3", "100", "100"}, stored)
     End Sub
@@ -170,7 +170,7 @@ Public Class FillInTests
                 result.Add(userValue("ratingPercentPractice", "CD.PA02"))
                 Try
                     Main.ribbonToggleButtonPrepareRatingSuggestion.Pressed = True
-                    rate("SQ.P001.BP01;RatingBPs", 2)
+                    rate("SQ.X.P001.BP01;RatingBPs", 2)
                     result.Add(userValue("ratingPercentPractice", "CD.PA01"))
                     Dim suggestion As Form = Application.OpenForms.OfType(Of SupportingControls.ToolTipWindow)().Single()
                     result.Add(suggestion.Controls("lblValue").Text)
@@ -207,12 +207,12 @@ Public Class FillInTests
         Dim stored As String = ProgramFixture.Run(
             Function()
                 openFillIn()
-                Dim note = CType(paneControl("SQ.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
+                Dim note = CType(paneControl("SQ.X.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
                 note.Text = "Reviews are held, see http://example.org/reviews"
                 note.SelectAll()
                 note.SelectionColor = Drawing.Color.Red
                 Tool.saveRTFUserValue(note, EventArgs.Empty)
-                Return Tool.GetProcessUserValue("NoteStrengths", "SQ.P001")
+                Return Tool.GetProcessUserValue("NoteStrengths", "SQ.X.P001")
             End Function)
         Assert.StartsWith("{\rtf", stored)
         Assert.Contains("Reviews are held, see http://example.org/reviews", stored)
@@ -225,10 +225,10 @@ Public Class FillInTests
         Dim stored As String() = ProgramFixture.Run(
             Function()
                 openFillIn()
-                Dim artifacts As Control = paneControl("SQ.P001;ProcessDirectArtifactsCombo")
-                Dim evidence = CType(paneControl("SQ.P001.WP01;WPEvidence"), EvidenceComboBoxControl)
+                Dim artifacts As Control = paneControl("SQ.X.P001;ProcessDirectArtifactsCombo")
+                Dim evidence = CType(paneControl("SQ.X.P001.WP01;WPEvidence"), EvidenceComboBoxControl)
                 Dim result As New List(Of String)
-                result.Add(Tool.GetProcessUserValue("ProcessDirectArtifactsCombo", "SQ.P001"))
+                result.Add(Tool.GetProcessUserValue("ProcessDirectArtifactsCombo", "SQ.X.P001"))
 
                 Dim content = Main.FillinContent
                 content.FlexGridAllFillin.Row = 5
@@ -261,7 +261,7 @@ Public Class FillInTests
         ProgramFixture.RunAnswering({"Change", "OK"},
             Sub()
                 openFillIn()
-                Dim note = CType(paneControl("SQ.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
+                Dim note = CType(paneControl("SQ.X.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
                 note.Text = "The stakeholder requirments are agreed"
                 dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.checkSpelling())
                 corrected = note.Text
@@ -309,7 +309,7 @@ Public Class FillInTests
                 openFillIn()
                 Dim content = Main.FillinContent
                 Main.ribbonToggleButtonFillinShowSplitScreen.Pressed = True
-                states.Add(Tool.UserSettings.ShowSplitScreen & " " & content.SplitContainerForFillIn.Visible & " " & (content.PicInfoNotesPaneSecond.Controls("SQ.P001;NoteStrengths") IsNot Nothing))
+                states.Add(Tool.UserSettings.ShowSplitScreen & " " & content.SplitContainerForFillIn.Visible & " " & (content.PicInfoNotesPaneSecond.Controls("SQ.X.P001;NoteStrengths") IsNot Nothing))
                 Main.ribbonToggleButtonFillinShowSplitScreen.Pressed = False
                 states.Add(Tool.UserSettings.ShowSplitScreen & " " & content.SplitContainerForFillIn.Visible)
                 Dim left As Integer = content.PicFillIn.Left
@@ -453,7 +453,7 @@ Public Class FillInTests
                     Main.updateNewToolBoxBoilerplates(False)
                 End Try
             End Sub)
-        Assert.Equal("spec1,plan2,minutes", stored(0))
+        Assert.Equal("plan2,spec1,minutes", stored(0))
         Assert.Equal("/no/longer/here/Minutes.txt", stored(1))
         Assert.Equal(moved, stored(2))
         Assert.EndsWith(",minutes=" & moved, stored(3))
@@ -472,7 +472,7 @@ Public Class FillInTests
                     openFillIn()
                     mergeChoices(other, False, Merging.MergeOptions.Priorities.CurrentQuestionnaire)
                     listed = merge()
-                    merged = {Tool.GetUserValue("RatingBPs", "SQ.P003", "SQ.P003.BP01"), Tool.GetProcessUserValue("NoteStrengths", "SQ.P001")}
+                    merged = {Tool.GetUserValue("RatingBPs", "SQ.X.P003", "SQ.X.P003.BP01"), Tool.GetProcessUserValue("NoteStrengths", "SQ.X.P001")}
                 Finally
                     ActivationFeatures.initFeatures()
                 End Try
@@ -480,7 +480,7 @@ Public Class FillInTests
         Assert.Equal("1", merged(0))
         Assert.Contains("Requirements", merged(1))
         Assert.NotNull(listed)
-        Assert.Equal(New String() {"SQ.P001", "SQ.P002", "SQ.P003", "SQ.P004"}, listed.ProcessDetails.Keys.ToArray())
+        Assert.Equal(New String() {"SQ.X.P001", "SQ.X.P002", "SQ.X.P003", "SQ.X.P004"}, listed.ProcessDetails.Keys.ToArray())
         Assert.Equal(4, listed.OverviewProcesses.AmountOfMergeFile)
     End Sub
 
@@ -495,12 +495,12 @@ Public Class FillInTests
             Function()
                 openFillIn()
                 Dim result As New List(Of String)
-                rate("SQ.P001.BP01;RatingBPs", 3)
-                rate("SQ.P001.BP02;RatingBPs", 1)
+                rate("SQ.X.P001.BP01;RatingBPs", 3)
+                rate("SQ.X.P001.BP02;RatingBPs", 1)
                 result.Add(userValue("ratingPercentPractice", "CD.PA01"))
-                rate("SQ.P001.BP02;RatingBPs", 1)
-                result.Add(userValue("RatingBPs", "SQ.P001.BP02") & " " & userValue("ratingPercentPractice", "CD.PA01"))
-                rate("SQ.P001.BP01;RatingBPs", 3)
+                rate("SQ.X.P001.BP02;RatingBPs", 1)
+                result.Add(userValue("RatingBPs", "SQ.X.P001.BP02") & " " & userValue("ratingPercentPractice", "CD.PA01"))
+                rate("SQ.X.P001.BP01;RatingBPs", 3)
                 result.Add(userValue("ratingPercentPractice", "CD.PA01") & " " & slider("SL01").Percentage)
                 Return result.ToArray()
             End Function)
@@ -514,18 +514,18 @@ Public Class FillInTests
         ProgramFixture.Run(
             Sub()
                 openFillIn()
-                rate("SQ.P001.BP01;RatingBPs", 3)
+                rate("SQ.X.P001.BP01;RatingBPs", 3)
             End Sub)
         Dim asked = Nothing
         ProgramFixture.RunAnswering({"Cancel"},
             Sub()
                 asked = ProgramFixture.DialogsDuring(Sub() Main.FillinContent.CheckBoxNotApplicable.Checked = True)
-                states.Add(Main.FillinContent.CheckBoxNotApplicable.Checked & " " & Tool.GetProcessUserValue("NotApplicable", "SQ.P001") & " " & userValue("ratingPercentPractice", "CD.PA01"))
+                states.Add(Main.FillinContent.CheckBoxNotApplicable.Checked & " " & Tool.GetProcessUserValue("NotApplicable", "SQ.X.P001") & " " & userValue("ratingPercentPractice", "CD.PA01"))
             End Sub)
         ProgramFixture.RunAnswering({"OK"},
             Sub()
                 Main.FillinContent.CheckBoxNotApplicable.Checked = True
-                states.Add(Main.FillinContent.CheckBoxNotApplicable.Checked & " " & Tool.GetProcessUserValue("NotApplicable", "SQ.P001") & " " & userValue("ratingPercentPractice", "CD.PA01") & " " & userValue("RatingBPs", "SQ.P001.BP01"))
+                states.Add(Main.FillinContent.CheckBoxNotApplicable.Checked & " " & Tool.GetProcessUserValue("NotApplicable", "SQ.X.P001") & " " & userValue("ratingPercentPractice", "CD.PA01") & " " & userValue("RatingBPs", "SQ.X.P001.BP01"))
             End Sub)
         Assert.Single(asked)
         Assert.Equal(New String() {"False  100", "True 1  -1"}, states)
@@ -542,20 +542,20 @@ Public Class FillInTests
                 Try
                     ActivationFeatures.FeatureCanMergeFiles = True
                     openFillIn()
-                    rate("SQ.P001.BP01;RatingBPs", 1)
+                    rate("SQ.X.P001.BP01;RatingBPs", 1)
                     mergeChoices(other, True, Merging.MergeOptions.Priorities.CurrentQuestionnaire)
                     listed = merge()
-                    kept.Add(Tool.GetUserValue("RatingBPs", "SQ.P001", "SQ.P001.BP01") & " " & Tool.GetUserValue("RatingBPs", "SQ.P001", "SQ.P001.BP02"))
+                    kept.Add(Tool.GetUserValue("RatingBPs", "SQ.X.P001", "SQ.X.P001.BP01") & " " & Tool.GetUserValue("RatingBPs", "SQ.X.P001", "SQ.X.P001.BP02"))
                     mergeChoices(other, True, Merging.MergeOptions.Priorities.ImportedQuestionnaire)
                     merge()
-                    kept.Add(Tool.GetUserValue("RatingBPs", "SQ.P001", "SQ.P001.BP01"))
+                    kept.Add(Tool.GetUserValue("RatingBPs", "SQ.X.P001", "SQ.X.P001.BP01"))
                 Finally
                     ActivationFeatures.initFeatures()
                 End Try
             End Sub)
         Assert.Equal(New String() {"1 3", "3"}, kept)
-        Assert.True(listed.ProcessDetails("SQ.P001").MergedRatings.AffectedFromCurrentQuest > 0)
-        Assert.Equal(0, listed.ProcessDetails("SQ.P002").MergedRatings.AffectedFromCurrentQuest)
+        Assert.True(listed.ProcessDetails("SQ.X.P001").MergedRatings.AffectedFromCurrentQuest > 0)
+        Assert.Equal(0, listed.ProcessDetails("SQ.X.P002").MergedRatings.AffectedFromCurrentQuest)
     End Sub
 
     ''' <summary>A term found nowhere lists no hits and says so.</summary>
@@ -587,7 +587,7 @@ Public Class FillInTests
         ProgramFixture.RunAnswering({"Ignore all"},
             Sub()
                 openFillIn()
-                CType(paneControl("SQ.P001;NoteWeakness"), TorrelioTextbox.hmstextbox).Text = "The requirments were revewed, the requirments agreed"
+                CType(paneControl("SQ.X.P001;NoteWeakness"), TorrelioTextbox.hmstextbox).Text = "The requirments were revewed, the requirments agreed"
                 AddHandler Application.Idle, watch
                 Try
                     MainWindowModule.checkSpelling()

@@ -91,7 +91,7 @@ Public Class ModelTests
                                                          New HierarchyElementComparer(HierarchyElementComparer.PropToSort.Name), Function(e) e.ElementId))
         Assert.Equal("ES1,ES2", sortedIds({New EquivalentStagingDefinition With {.EquivalentStagingId = "ES2"}, New EquivalentStagingDefinition With {.EquivalentStagingId = "ES1"}},
                                            New EquivalentStagingDefinitionComparer(EquivalentStagingDefinitionComparer.PropToSort.TechnicalName), Function(e) e.EquivalentStagingId))
-        Assert.Equal("SQ.P001,SQ.P003", sortedIds({New StagingElement With {.ProcessId = "SQ.P003"}, New StagingElement With {.ProcessId = "SQ.P001"}},
+        Assert.Equal("SQ.X.P001,SQ.X.P003", sortedIds({New StagingElement With {.ProcessId = "SQ.X.P003"}, New StagingElement With {.ProcessId = "SQ.X.P001"}},
                                                    New StagingElementComparer(StagingElementComparer.PropToSort.Name), Function(e) e.ProcessId))
         Dim hierarchies As New ArrayList From {New Hierarchy With {.HierarchieId = "HL2"}, New Hierarchy With {.HierarchieId = "HL1"}}
         hierarchies.Sort(New HierarchyComparer(HierarchyComparer.PropToSort.Name))
@@ -153,19 +153,19 @@ Public Class ModelTests
     Public Sub DemoRatingsAreFoundByTheUserValueLookups()
         ProgramFixture.Run(Sub()
                                MainWindowModule.FileHandling.openDemoFile()
-                               MainWindowModule.AssessmentTool.LoadCurrentFillInProcess("SQ.P001")
+                               MainWindowModule.AssessmentTool.LoadCurrentFillInProcess("SQ.X.P001")
                            End Sub)
         Dim tool = MainWindowModule.AssessmentTool
         ProgramFixture.Run(Sub()
                                ' REQ.1, REQ.2, DEV.1, MGT.1: PA 1.1 from the base practices, the capability level reached
-                               Assert.Equal({"100", "67", "16", "100"}, {"SQ.P001", "SQ.P002", "SQ.P003", "SQ.P004"}.Select(Function(p) tool.getAttributeRatingBySliderId("SL01", p)))
-                               Assert.Equal({"2", "1", "0", "2"}, {"SQ.P001", "SQ.P002", "SQ.P003", "SQ.P004"}.Select(Function(p) tool.GetProcessUserValue("CLreached", p)))
-                               Assert.Equal({"100", "100"}, {"SL02", "SL03"}.Select(Function(s) tool.getAttributeRatingBySliderId(s, "SQ.P004")))
+                               Assert.Equal({"100", "67", "16", "100"}, {"SQ.X.P001", "SQ.X.P002", "SQ.X.P003", "SQ.X.P004"}.Select(Function(p) tool.getAttributeRatingBySliderId("SL01", p)))
+                               Assert.Equal({"2", "1", "0", "2"}, {"SQ.X.P001", "SQ.X.P002", "SQ.X.P003", "SQ.X.P004"}.Select(Function(p) tool.GetProcessUserValue("CLreached", p)))
+                               Assert.Equal({"100", "100"}, {"SL02", "SL03"}.Select(Function(s) tool.getAttributeRatingBySliderId(s, "SQ.X.P004")))
                                ' a practice of the current process and a generic practice each find their attribute's slider
-                               Assert.Equal(New KeyValuePair(Of String, String)("SL01", "100"), tool.getAttributeRating("SQ.P001.BP01"))
+                               Assert.Equal(New KeyValuePair(Of String, String)("SL01", "100"), tool.getAttributeRating("SQ.X.P001.BP01"))
                                Assert.Equal("SL02", tool.getAttributeRating("CD.PA02.GP01").Key)
-                               Assert.Equal("0", tool.GetUserValue("RatingBPs", "SQ.P003", "SQ.P003.BP02"))
-                               Assert.Equal("", tool.GetProcessUserValue("NoSuchField", "SQ.P001"))
+                               Assert.Equal("0", tool.GetUserValue("RatingBPs", "SQ.X.P003", "SQ.X.P003.BP02"))
+                               Assert.Equal("", tool.GetProcessUserValue("NoSuchField", "SQ.X.P001"))
                                ' general questions: their own store, and no capability level
                                Assert.Equal("Example Corporation", tool.GetProcessUserValue("GQORcompany", "GQOrganisation.GQ"))
                                Assert.Equal("-1", tool.GetProcessUserValue("CLreached", "GQOrganisation.GQ"))

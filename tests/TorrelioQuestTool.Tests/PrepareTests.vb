@@ -8,8 +8,8 @@ Imports Torrelio.Activation
 Imports Torrelio.QuestTool
 
 ''' <summary>
-''' Step 1, Prepare (jobs 14 to 24 of jobs.md) on the sample questionnaire: processes SQ.P001 to
-''' SQ.P004 in this reference order, general questions GQAboutassessment.GQ and GQOrganisation.GQ,
+''' Step 1, Prepare (jobs 14 to 24 of jobs.md) on the sample questionnaire: processes SQ.X.P001 to
+''' SQ.X.P004 in this reference order, general questions GQAboutassessment.GQ and GQOrganisation.GQ,
 ''' capability levels 1 and 2. A user's action is given to the program as it comes from the
 ''' control: the grid's AfterEdit after a cell was changed, a ribbon button's click, a combo box's
 ''' selection, a control's Click or LostFocus.
@@ -95,10 +95,10 @@ Public Class PrepareTests
     Public Sub Job14_AnUncheckedProcessLeavesTheAssessment()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.P002"), 0, CheckEnum.Unchecked)
-                               Assert.Equal("0", Tool.GetProcessUserValue("assessed", "SQ.P002"))
-                               Assert.Equal("1", Tool.GetProcessUserValue("assessed", "SQ.P001"))
-                               Assert.DoesNotContain("SQ.P002", Tool.AllProcessesToAssess.Values)
+                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P002"), 0, CheckEnum.Unchecked)
+                               Assert.Equal("0", Tool.GetProcessUserValue("assessed", "SQ.X.P002"))
+                               Assert.Equal("1", Tool.GetProcessUserValue("assessed", "SQ.X.P001"))
+                               Assert.DoesNotContain("SQ.X.P002", Tool.AllProcessesToAssess.Values)
                                Assert.Equal(3, AssessmentConfiguration.SelectedProcessesAmount)
                                Assert.Equal(CheckEnum.TSGrayed, AllGrid.GetCellCheck(0, 0))
                            End Sub)
@@ -108,10 +108,10 @@ Public Class PrepareTests
     Public Sub Job15_TheTargetLevelOfAProcessIsStored()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.P003"), 2, "CL 1")
-                               Assert.Equal("1", Tool.GetProcessUserValue("CLmax", "SQ.P003"))
-                               Assert.Equal("CL 1", AllGrid(RowOf(AllGrid, "SQ.P003"), 2))
-                               Assert.Equal("CL 2", AllGrid(RowOf(AllGrid, "SQ.P001"), 2))
+                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P003"), 2, "CL 1")
+                               Assert.Equal("1", Tool.GetProcessUserValue("CLmax", "SQ.X.P003"))
+                               Assert.Equal("CL 1", AllGrid(RowOf(AllGrid, "SQ.X.P003"), 2))
+                               Assert.Equal("CL 2", AllGrid(RowOf(AllGrid, "SQ.X.P001"), 2))
                            End Sub)
     End Sub
 
@@ -119,12 +119,12 @@ Public Class PrepareTests
     Public Sub Job16_ASecondInstanceIsAssessedAsAProcessOfItsOwn()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.P001"), 6, "(2)")
-                               Assert.Equal("2", Tool.GetProcessUserValue("instances", "SQ.P001"))
-                               Assert.Equal("2", Tool.GetProcessUserValue("instances", "SQ.P001a"))
+                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P001"), 6, "(2)")
+                               Assert.Equal("2", Tool.GetProcessUserValue("instances", "SQ.X.P001"))
+                               Assert.Equal("2", Tool.GetProcessUserValue("instances", "SQ.X.P001a"))
                                Assert.Equal(5, Tool.SortedProcesses.Count)
-                               Assert.Contains("SQ.P001a", Tool.AllProcessesToAssess.Values)
-                               Assert.Equal("(2)", AllGrid(RowOf(AllGrid, "SQ.P001a"), 6))
+                               Assert.Contains("SQ.X.P001a", Tool.AllProcessesToAssess.Values)
+                               Assert.Equal("(2)", AllGrid(RowOf(AllGrid, "SQ.X.P001a"), 6))
                            End Sub)
     End Sub
 
@@ -138,7 +138,7 @@ Public Class PrepareTests
                                    Assert.Equal("1", Tool.Assessment.UserData.MaxCapabilityLevel)
                                    Assert.Equal("1", RegistryValue(RegistryName.KeyMaxCL))
                                    Assert.Equal("CL 1", AllGrid(0, 2))
-                                   Assert.Equal("CL 1", AllGrid(RowOf(AllGrid, "SQ.P004"), 2))
+                                   Assert.Equal("CL 1", AllGrid(RowOf(AllGrid, "SQ.X.P004"), 2))
                                Finally
                                    UserSelects(Main.ribbonComboBoxPrepareHighestCapabilityLevel, "2")
                                End Try
@@ -149,15 +149,15 @@ Public Class PrepareTests
     Public Sub Job18_TheSortButtonsMoveTheSelectedProcess()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserClicksRow(AllGrid, "SQ.P001")
+                               UserClicksRow(AllGrid, "SQ.X.P001")
                                Assert.False(Main.ribbonButtonPrepareSortUp.Enabled)
                                Assert.True(Main.ribbonButtonPrepareSortDown.Enabled)
                                UserClicks(Main.ribbonButtonPrepareSortDown)
-                               Assert.Equal("2", Order("SQ.P001"))
-                               Assert.Equal("1", Order("SQ.P002"))
-                               Assert.Equal("SQ.P002", AllGrid(1, 3))
-                               Assert.Equal("SQ.P001", AllGrid(2, 3))
-                               Assert.Equal("SQ.P001", Tool.AllProcessesToAssess(2))
+                               Assert.Equal("2", Order("SQ.X.P001"))
+                               Assert.Equal("1", Order("SQ.X.P002"))
+                               Assert.Equal("SQ.X.P002", AllGrid(1, 3))
+                               Assert.Equal("SQ.X.P001", AllGrid(2, 3))
+                               Assert.Equal("SQ.X.P001", Tool.AllProcessesToAssess(2))
                            End Sub)
     End Sub
 
@@ -165,14 +165,14 @@ Public Class PrepareTests
     Public Sub Job18_DroppingAProcessHigherUpMovesIt()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserClicksRow(AllGrid, "SQ.P004")
+                               UserClicksRow(AllGrid, "SQ.X.P004")
                                Dim drag As New DragEventArgs(New DataObject(DataFormats.Text, "row"), 0, 0, 0, DragDropEffects.Move, DragDropEffects.None)
                                MainWindowModule.FlexGridGui.checkDragDropForFlex(AllGrid, drag)
                                Assert.Equal(DragDropEffects.Move, drag.Effect)
                                ' Dropped on the first process from three rows below: it goes second.
-                               MainWindowModule.FlexGridGui.doDragDropForFlex(RowOf(AllGrid, "SQ.P001"), AllGrid.RowSel, drag)
-                               Assert.Equal({"1", "3", "4", "2"}, {Order("SQ.P001"), Order("SQ.P002"), Order("SQ.P003"), Order("SQ.P004")})
-                               Assert.Equal("SQ.P004", AllGrid(2, 3))
+                               MainWindowModule.FlexGridGui.doDragDropForFlex(RowOf(AllGrid, "SQ.X.P001"), AllGrid.RowSel, drag)
+                               Assert.Equal({"1", "3", "4", "2"}, {Order("SQ.X.P001"), Order("SQ.X.P002"), Order("SQ.X.P003"), Order("SQ.X.P004")})
+                               Assert.Equal("SQ.X.P004", AllGrid(2, 3))
                            End Sub)
     End Sub
 
@@ -184,13 +184,13 @@ Public Class PrepareTests
                                For i As Integer = 1 To 5
                                    UserClicks(Main.ribbonButtonPrepareSortUp)
                                Next
-                               UserClicksRow(AllGrid, "SQ.P002")
+                               UserClicksRow(AllGrid, "SQ.X.P002")
                                UserClicks(Main.ribbonButtonPrepareSortDown)
                                Assert.Equal("1", Order("GQOrganisation.GQ"))
                                Tool.SaveProcessUserValue("GQAboutassessment.GQ", "answered", "1")
 
                                UserClicks(Main.ribbonButtonPrepareResetOrder)
-                               Dim expected = {"SQ.P001", "SQ.P002", "SQ.P003", "SQ.P004", "GQAboutassessment.GQ", "GQOrganisation.GQ"}
+                               Dim expected = {"SQ.X.P001", "SQ.X.P002", "SQ.X.P003", "SQ.X.P004", "GQAboutassessment.GQ", "GQOrganisation.GQ"}
                                For i As Integer = 0 To expected.Length - 1
                                    Assert.Equal(CStr(i + 1), Order(expected(i)))
                                    Assert.Equal(expected(i), AllGrid(i + 1, 3))
@@ -258,11 +258,11 @@ Public Class PrepareTests
                                    Assert.Equal("de-DE", AssessmentConfiguration.CurrentAssessmentLanguageId)
                                    Assert.Equal("de-DE", Tool.Assessment.GlobalAssessmentSettings.StartingLanguage)
                                    Assert.Equal("de-DE", Main.ribbonComboBoxFillinAssessmentLanguage.SelectedItem.Name)
-                                   Assert.StartsWith("REQ.1 Anforderungserhebung", CStr(AllGrid(RowOf(AllGrid, "SQ.P001"), 1)))
+                                   Assert.StartsWith("REQ.1 Anforderungserhebung", CStr(AllGrid(RowOf(AllGrid, "SQ.X.P001"), 1)))
                                Finally
                                    UserSelects(Main.ribbonComboBoxPrepareAssessmentLanguage, "en-GB")
                                End Try
-                               Assert.StartsWith("REQ.1 Requirements Elicitation", CStr(AllGrid(RowOf(AllGrid, "SQ.P001"), 1)))
+                               Assert.StartsWith("REQ.1 Requirements Elicitation", CStr(AllGrid(RowOf(AllGrid, "SQ.X.P001"), 1)))
                            End Sub)
     End Sub
 
@@ -270,9 +270,9 @@ Public Class PrepareTests
     Public Sub Job24_AProcessDescriptionAndItsPopupAreShown()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserClicksRow(AllGrid, "SQ.P002")
+                               UserClicksRow(AllGrid, "SQ.X.P002")
                                Dim pane As PictureBox = Main.PrepareContent.picDescription
-                               Assert.Equal("SQ.P002", Tool.CurrentPreviewProcess.ProcessId)
+                               Assert.Equal("SQ.X.P002", Tool.CurrentPreviewProcess.ProcessId)
                                Assert.True(pane.Visible)
                                Dim link As Label = pane.Controls.OfType(Of Label)().First(Function(l) l.Text = "REQ.2.BP1")
                                Raise(link, "OnClick")
@@ -293,11 +293,11 @@ Public Class PrepareTests
     Public Sub ResetOrderPutsAnInstanceRightAfterItsProcess()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.P002"), 6, "(2)")
-                               UserClicksRow(AllGrid, "SQ.P004")
+                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P002"), 6, "(2)")
+                               UserClicksRow(AllGrid, "SQ.X.P004")
                                UserClicks(Main.ribbonButtonPrepareSortUp)
                                UserClicks(Main.ribbonButtonPrepareResetOrder)
-                               Dim expected = {"SQ.P001", "SQ.P002", "SQ.P002a", "SQ.P003", "SQ.P004", "GQAboutassessment.GQ", "GQOrganisation.GQ"}
+                               Dim expected = {"SQ.X.P001", "SQ.X.P002", "SQ.X.P002a", "SQ.X.P003", "SQ.X.P004", "GQAboutassessment.GQ", "GQOrganisation.GQ"}
                                For i As Integer = 0 To expected.Length - 1
                                    Assert.Equal(CStr(i + 1), Order(expected(i)))
                                Next
@@ -312,7 +312,7 @@ Public Class PrepareTests
                                    NewAssessment()
                                    pane = Main.PrepareContent.picDescription
                                    ActivationFeatures.FeatureViewAllProcesses = True
-                                   UserClicksRow(AllGrid, "SQ.P004")
+                                   UserClicksRow(AllGrid, "SQ.X.P004")
                                    Assert.False(Main.TimerHidePicPrepare.Enabled)
                                    Assert.True(pane.Visible)
                                End Sub)
@@ -320,9 +320,9 @@ Public Class PrepareTests
             ProgramFixture.Run(Sub() ActivationFeatures.initFeatures())
         End Try
         ProgramFixture.Run(Sub()
-                               UserClicksRow(AllGrid, "SQ.P003")
+                               UserClicksRow(AllGrid, "SQ.X.P003")
                                Assert.False(Main.TimerHidePicPrepare.Enabled)
-                               UserClicksRow(AllGrid, "SQ.P004")
+                               UserClicksRow(AllGrid, "SQ.X.P004")
                                Assert.True(pane.Visible)
                                Assert.True(Main.TimerHidePicPrepare.Enabled)
                            End Sub)
@@ -335,7 +335,7 @@ Public Class PrepareTests
         Assert.True(hidden)
         Assert.True(ProgramFixture.Run(Function() Main.PrepareContent.lblDemoVersionPrepare.Visible))
         ProgramFixture.Run(Sub()
-                               UserClicksRow(AllGrid, "SQ.P001")
+                               UserClicksRow(AllGrid, "SQ.X.P001")
                                Assert.True(pane.Visible)
                                Assert.False(Main.PrepareContent.lblDemoVersionPrepare.Visible)
                            End Sub)
@@ -352,12 +352,12 @@ Public Class PrepareTests
                                Assert.Equal("CL 2", AllGrid(0, 2))
 
                                ' A process's target level above a lowered highest level is dropped.
-                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.P003"), 2, "CL 2")
-                               Assert.Equal("2", Tool.GetProcessUserValue("CLmax", "SQ.P003"))
+                               UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P003"), 2, "CL 2")
+                               Assert.Equal("2", Tool.GetProcessUserValue("CLmax", "SQ.X.P003"))
                                Try
                                    UserSelects(Main.ribbonComboBoxPrepareHighestCapabilityLevel, "1")
-                                   Assert.Equal("", Tool.GetProcessUserValue("CLmax", "SQ.P003"))
-                                   Assert.Equal("CL 1", AllGrid(RowOf(AllGrid, "SQ.P003"), 2))
+                                   Assert.Equal("", Tool.GetProcessUserValue("CLmax", "SQ.X.P003"))
+                                   Assert.Equal("CL 1", AllGrid(RowOf(AllGrid, "SQ.X.P003"), 2))
                                Finally
                                    UserSelects(Main.ribbonComboBoxPrepareHighestCapabilityLevel, "2")
                                End Try

@@ -170,9 +170,9 @@ Public Class ReportTests
             ' each process through the generic part template, its practices with their rating pictures and its notes
             Assert.Contains("REQ.1 Requirements Elicitation", text)
             Assert.Contains("MGT.1 Project Management", text)
-            Dim rating = Path.GetFileName(GlobalControlsHolder.TemporaryRatingFields("ratingField" & userValue("SQ.P001", "RatingBPs;SQ.P001.BP01")))
+            Dim rating = Path.GetFileName(GlobalControlsHolder.TemporaryRatingFields("ratingField" & userValue("SQ.X.P001", "RatingBPs;SQ.X.P001.BP01")))
             Assert.Contains(text, Function(p) p.StartsWith("REQ.1.BP1 Obtain stakeholder expectations") AndAlso p.Contains("[" & rating & "]"))
-            Assert.Contains(note("SQ.P001", "NoteStrengths;SQ.P001"), text)
+            Assert.Contains(note("SQ.X.P001", "NoteStrengths;SQ.X.P001"), text)
             ' general questions, charts, the document list and the tool title in the header
             Assert.Contains(text, Function(p) p.Contains("Example Corporation"))
             Assert.Contains("Process attributes of all processes", text)
@@ -203,7 +203,7 @@ Public Class ReportTests
             Assert.Contains("GQ 2 Organisational unit", titles)
             Assert.Contains("Process attributes of all processes", titles)
             Dim processSlide = slides.Single(Function(s) s.SelectSingleNode("*[1]").InnerText.Contains("Requirements Elicitation") AndAlso s.GetAttribute("layout") = "ppLayoutText" AndAlso s.SelectSingleNode("*[1]").InnerText.StartsWith("REQ.1"))
-            Assert.Contains(note("SQ.P001", "NoteStrengths;SQ.P001"), processSlide.InnerText)
+            Assert.Contains(note("SQ.X.P001", "NoteStrengths;SQ.X.P001"), processSlide.InnerText)
             Assert.Contains("Example Corporation", xml.DocumentElement.InnerText)
             Assert.Equal(4, titles.Where(Function(t) t.StartsWith("Process: ")).Count())
             Assert.DoesNotContain("Process", slides.Select(Function(s) s.GetAttribute("name")))
@@ -225,9 +225,9 @@ Public Class ReportTests
             Assert.True(File.Exists(Path.Combine(pages, "style.css")))
             Assert.True(File.Exists(Path.Combine(pages, "Charts", "chart_PAC.ALL.png")))
             Dim page = File.ReadAllText(Path.Combine(pages, "REQ_1_Requirements_Elicitation.html"))
-            Dim rating = userValue("SQ.P001", "RatingBPs;SQ.P001.BP01")
+            Dim rating = userValue("SQ.X.P001", "RatingBPs;SQ.X.P001.BP01")
             Assert.Contains("Obtain stakeholder expectations &nbsp;<img src=""./Pics/ratingField" & rating & ".png"" alt=""" & Tool.getRatingAcronymForPractice(rating) & """/>", page)
-            Assert.Contains(Net.WebUtility.HtmlEncode(note("SQ.P001", "NoteStrengths;SQ.P001")).Replace(".", "&#46;"), page)
+            Assert.Contains(Net.WebUtility.HtmlEncode(note("SQ.X.P001", "NoteStrengths;SQ.X.P001")).Replace(".", "&#46;"), page)
         Finally
             ActivationFeatures.initFeatures()
         End Try
@@ -248,8 +248,8 @@ Public Class ReportTests
             Assert.Equal("Process", cell(1, 3, 1))
             Assert.Equal("REQ.1", cell(1, 4, 1))
             Assert.Equal("Requirements Elicitation", cell(1, 4, 2))
-            Assert.StartsWith("REQ.1.BP1  Obtain stakeholder expectations  " & Tool.getRatingAcronymForPractice(userValue("SQ.P001", "RatingBPs;SQ.P001.BP01")), cell(1, 4, 3))
-            Assert.Equal(note("SQ.P001", "NoteStrengths;SQ.P001"), cell(1, 4, 4))
+            Assert.StartsWith("REQ.1.BP1  Obtain stakeholder expectations  " & Tool.getRatingAcronymForPractice(userValue("SQ.X.P001", "RatingBPs;SQ.X.P001.BP01")), cell(1, 4, 3))
+            Assert.Equal(note("SQ.X.P001", "NoteStrengths;SQ.X.P001"), cell(1, 4, 4))
             Assert.Equal("Example Corporation", cell(2, 1, 2))
         Finally
             ActivationFeatures.initFeatures()
@@ -392,7 +392,7 @@ Public Class ReportTests
             Assert.Contains("P001.AnyPD.PD", lines)
             Assert.Contains("P001.BP01.RatingBPs", lines)
             Assert.Contains("GQOrganisation.GQ.GQORcompany", lines)
-            Assert.Contains("CHART.PRC.SQ.P001 group=""PRC""", lines)
+            Assert.Contains("CHART.PRC.SQ.X.P001 group=""PRC""", lines)
             Assert.Contains("RuleCheckResult", lines)
             ' every identifier listed for a process is one a template may use
             Dim invalid = ProgramFixture.Run(Function() lines.Where(Function(l) l.StartsWith("P00")).Where(Function(l) Not New ReportIdentifier(l, Tool).IsValid).ToList())
@@ -411,9 +411,9 @@ Public Class ReportTests
                 ' a layout area of a process; the user data id in front is optional
                 Dim layout = idf("P001.BP.PD")
                 Assert.True(layout.IsLayoutIdentifier)
-                Assert.Equal("SQ.P001", layout.ProcessId)
+                Assert.Equal("SQ.X.P001", layout.ProcessId)
                 Assert.Equal("BP.PD", layout.Identifier)
-                Assert.True(idf("SQ.P001.PT.ProcessName").IsSpecificIdentifier)
+                Assert.True(idf("SQ.X.P001.PT.ProcessName").IsSpecificIdentifier)
                 ' a rating with its substitutes, general questions (also without the question's id)
                 Assert.True(idf("P001.BP01.RatingBPChar").IsSpecificIdentifier)
                 Assert.True(idf("GQOrganisation.GQ.GQORcompany").IsSpecificIdentifier)
@@ -429,7 +429,7 @@ Public Class ReportTests
                 ' charts: a process chart gets its group, a chart id keeps the one given
                 Dim processChart = idf("P001.ProcessChart")
                 Assert.True(processChart.IsChartsIdentifier)
-                Assert.Equal("PRC.SQ.P001", processChart.Identifier)
+                Assert.Equal("PRC.SQ.X.P001", processChart.Identifier)
                 Assert.Equal("PRC", processChart.ParamList(ReportIdentifierParameters.Group))
                 Dim chart = idf("CHART.PAC.ALL group=PAC.ALL")
                 Assert.Equal("PAC.ALL", chart.Identifier)

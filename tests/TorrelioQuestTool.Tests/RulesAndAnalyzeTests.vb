@@ -35,9 +35,11 @@ Public Class RulesAndAnalyzeTests
         m.Invoke(target, args)
     End Sub
 
-    ''' <summary>Licence flag on as the test's own call, the program's update after activation, the demo, step 2.</summary>
+    ''' <summary>Licence flags on as the test's own call (the rule checker's dock is shown with the
+    ''' boilerplates and document list), the program's update after activation, the demo, step 2.</summary>
     Private Shared Sub OpenDemoWithRuleChecker()
         ActivationFeatures.FeatureRuleChecking = True
+        ActivationFeatures.FeatureCanUseBoilerPlatesDocList = True
         ProgramFixture.Run(Sub()
                                MainWindowModule.updateGuiAfterActivationCheck(False)
                                MainWindowModule.FileHandling.openDemoFile()
@@ -109,30 +111,32 @@ Public Class RulesAndAnalyzeTests
             OpenDemoWithRuleChecker()
             ProgramFixture.Run(Sub() Click(Main.ribbonButtonRuleCheckAllProcesses))
             Dim results = RuleResults()
-            Assert.Contains("R01@SQ.P003=Error", results)
-            Assert.Contains("R03@SQ.P003=Warning", results)
-            Assert.Contains("R05@SQ.P002=Warning", results)
-            Assert.Contains("R06@SQ.P002=Indetermined", results)
-            Assert.Contains("R01@SQ.P001=Satisfied", results)
-            Assert.Contains("R02@SQ.P002=Satisfied", results)
-            Assert.Contains("R04@SQ.P003=na", results)
-            Assert.Equal({"R01@SQ.P003=Error", "R05@SQ.P002=Warning", "R03@SQ.P003=Warning"}.OrderBy(Function(s) s), RuleResults(True).OrderBy(Function(s) s))
+            Assert.Contains("R01@SQ.X.P003=Error", results)
+            Assert.Contains("R03@SQ.X.P003=Warning", results)
+            Assert.Contains("R05@SQ.X.P002=Warning", results)
+            Assert.Contains("R06@SQ.X.P002=Indetermined", results)
+            Assert.Contains("R01@SQ.X.P001=Satisfied", results)
+            Assert.Contains("R02@SQ.X.P002=Satisfied", results)
+            Assert.Contains("R04@SQ.X.P003=na", results)
+            Assert.Equal({"R01@SQ.X.P003=Error", "R05@SQ.X.P002=Warning", "R03@SQ.X.P003=Warning"}.OrderBy(Function(s) s), RuleResults(True).OrderBy(Function(s) s))
             Assert.Equal("1 Error", ProgramFixture.Run(Function() Main.toolstripAllRules.ToolStripMenuItemError.Text))
             Assert.Equal("2 Warnings", ProgramFixture.Run(Function() Main.toolstripAllRules.ToolStripMenuItemWarning.Text))
+            ' the first check counts its new rule entries, so it does not also report "no violation found"
+            Assert.DoesNotContain("PassedAllCheckAllProcesses", ProgramFixture.Run(Function() Enumerable.Range(0, Main.flexgridAllRules.Rows.Count).Select(Function(r) CStr(Main.flexgridAllRules.Rows(r).UserData?.ToString())).ToList()))
 
             ' PA 1.1 of DEV.1 slid up to 90 %, then Refresh checks all processes again
             ProgramFixture.Run(Sub()
-                                   MainWindowModule.AssessmentTool.SaveProcessAttributeUserValue("ratingPercentPractice", "90", "SL01", "SQ.P003")
+                                   MainWindowModule.AssessmentTool.SaveProcessAttributeUserValue("ratingPercentPractice", "90", "SL01", "SQ.X.P003")
                                    Main.btnRuleCheckerRefresh.PerformClick()
                                End Sub)
-            Assert.Contains("R01@SQ.P003=Satisfied", RuleResults())
+            Assert.Contains("R01@SQ.X.P003=Satisfied", RuleResults())
 
             ProgramFixture.Run(Sub()
-                                   MainWindowModule.AssessmentTool.LoadCurrentFillInProcess("SQ.P003")
+                                   MainWindowModule.AssessmentTool.LoadCurrentFillInProcess("SQ.X.P003")
                                    Click(Main.ribbonButtonRuleCheckCurrentProcess)
                                End Sub)
             results = RuleResults()
-            Assert.Equal({"R01@SQ.P003=Satisfied", "R03@SQ.P003=Warning", "R04@SQ.P003=na", "R05@SQ.P003=na", "R06@SQ.P003=na"}, results.OrderBy(Function(s) s))
+            Assert.Equal({"R01@SQ.X.P003=Satisfied", "R03@SQ.X.P003=Warning", "R04@SQ.X.P003=na", "R05@SQ.X.P003=na", "R06@SQ.X.P003=na"}, results.OrderBy(Function(s) s))
         Finally
             ActivationFeatures.initFeatures()
         End Try
@@ -142,33 +146,37 @@ Public Class RulesAndAnalyzeTests
     Public Sub OverriddenAndCommentedRuleResultsAreKeptAfterSaveAndOpen()
         Try
             OpenDemoWithRuleChecker()
-            ProgramFixture.Run(Sub() Click(Main.ribbonButtonRuleCheckAllProcesses))
+            ' REQ.2 is the process shown, which keeps the comments typed in the result list
+            ProgramFixture.Run(Sub()
+                                   MainWindowModule.AssessmentTool.LoadCurrentFillInProcess("SQ.X.P002")
+                                   Click(Main.ribbonButtonRuleCheckAllProcesses)
+                               End Sub)
             ProgramFixture.Run(Sub()
                                    ' Actions > rules that cannot be determined set to satisfied (R06, an error rule)
                                    Main.toolstripAllRules.ToolStripMenuItemRulToSat.PerformClick()
                                    ' a double click on the R05 row at REQ.2 opens its notes cell; the assessor types a comment
                                    Dim g = Main.flexgridAllRules
-                                   g.Row = RuleRow("R05", "SQ.P002")
+                                   g.Row = RuleRow("R05", "SQ.X.P002")
                                    Raise(g, "OnDoubleClick", EventArgs.Empty)
                                    Dim editor = g.Controls.OfType(Of TextBox)().Single()
                                    editor.Text = "Plan exists, not yet released"
                                    Raise(g, "EndEdit", True, True)
                                End Sub)
-            Assert.Contains("R06@SQ.P002=Satisfied", RuleResults())
+            Assert.Contains("R06@SQ.X.P002=Satisfied", RuleResults())
             Dim path As String = SaveAndReopen("rules-override")
             Try
                 Dim rules = MainWindowModule.AssessmentTool.Assessment.AssessmentRules
-                Dim r06 = rules.Single(Function(r) r.ID = "R06").AppliedAtList.Single(Function(a) a.ProcessID = "SQ.P002")
+                Dim r06 = rules.Single(Function(r) r.ID = "R06").AppliedAtList.Single(Function(a) a.ProcessID = "SQ.X.P002")
                 Assert.Equal("Satisfied", r06.UserStatus)
                 Dim r05 = rules.Single(Function(r) r.ID = "R05").AppliedAtList
-                Assert.Equal("Plan exists, not yet released", r05.Single(Function(a) a.ProcessID = "SQ.P002").Comment)
-                Assert.Empty(r05.Where(Function(a) a.ProcessID <> "SQ.P002" AndAlso Not String.IsNullOrEmpty(a.Comment)))
+                Assert.Equal("Plan exists, not yet released", r05.Single(Function(a) a.ProcessID = "SQ.X.P002").Comment)
+                Assert.Empty(r05.Where(Function(a) a.ProcessID <> "SQ.X.P002" AndAlso Not String.IsNullOrEmpty(a.Comment)))
                 ProgramFixture.Run(Sub()
                                        Main.ribbonMain.SelectedTab = Main.ribbonTabStep2
                                        Click(Main.ribbonButtonRuleCheckAllProcesses)
                                    End Sub)
-                Assert.Contains("R06@SQ.P002=Satisfied", RuleResults())
-                Assert.Contains("Plan exists, not yet released", ProgramFixture.Run(Function() CStr(Main.flexgridAllRules(RuleRow("R05", "SQ.P002") + 1, 1))))
+                Assert.Contains("R06@SQ.X.P002=Satisfied", RuleResults())
+                Assert.Contains("Plan exists, not yet released", ProgramFixture.Run(Function() CStr(Main.flexgridAllRules(RuleRow("R05", "SQ.X.P002") + 1, 1))))
             Finally
                 IO.File.Delete(path)
             End Try
@@ -186,7 +194,7 @@ Public Class RulesAndAnalyzeTests
                                    Main.toolstripAllRules.ToolStripMenuItemError.PerformClick()
                                    Main.toolstripAllRules.ToolStripMenuItemIndetermined.PerformClick()
                                End Sub)
-            Assert.Equal({"R03@SQ.P003=Warning", "R05@SQ.P002=Warning", "R06@SQ.P002=Indetermined"}, RuleResults(True).OrderBy(Function(s) s))
+            Assert.Equal({"R03@SQ.X.P003=Warning", "R05@SQ.X.P002=Warning", "R06@SQ.X.P002=Indetermined"}, RuleResults(True).OrderBy(Function(s) s))
 
             ' the demo is rated for agile development (AGE); unticking it makes the agile rule R06 not apply
             Dim gq As String = Nothing
@@ -197,7 +205,7 @@ Public Class RulesAndAnalyzeTests
                                End Sub)
             Assert.False(RulesOperator.SpecificEnvironments(1))
             Assert.Equal("0", gq)
-            Assert.Contains("R06@SQ.P002=ignored", RuleResults())
+            Assert.Contains("R06@SQ.X.P002=ignored", RuleResults())
             Assert.DoesNotContain(RuleResults(True), Function(r) r.StartsWith("R06"))
         Finally
             ProgramFixture.Run(Sub()
@@ -254,7 +262,7 @@ Public Class RulesAndAnalyzeTests
                                MainWindowModule.FileHandling.openDemoFile()
                                RulesOperator.TryParseXMLRuleFile(AssessmentConfiguration.QuestionnaireFileRules)
                                Dim rule As New Rule With {.ID = "T1", .RaiseIf = New RaiseIf With {.ElementAType = "PA", .ElementAID = "1", .Compare = compare, .ElementBType = "Value", .ElementBID = value}}
-                               Dim process = MainWindowModule.AssessmentTool.RuleCheckTestFunction("SQ.P001")
+                               Dim process = MainWindowModule.AssessmentTool.RuleCheckTestFunction("SQ.X.P001")
                                ' the flexgrid row the compare writes its texts into exists after a check
                                RulesOperator.CheckCurrentProcess("REQ.1", process, "2")
                                passes = RulesOperator.CheckElementCompare(rule.RaiseIf, process, rule.ID, rule)
@@ -269,7 +277,7 @@ Public Class RulesAndAnalyzeTests
                                                        MainWindowModule.FileHandling.openDemoFile()
                                                        RulesOperator.TryParseXMLRuleFile(AssessmentConfiguration.QuestionnaireFileRules)
                                                        Dim rule As New Rule With {.ID = "T1", .RaiseIf = New RaiseIf With {.ElementAType = "BP", .ElementAID = "REQ.1.BP.1", .Compare = "=<", .ElementBType = "Value", .ElementBID = "L"}, .Scope = "REQ.1"}
-                                                       Dim process = MainWindowModule.AssessmentTool.RuleCheckTestFunction("SQ.P001")
+                                                       Dim process = MainWindowModule.AssessmentTool.RuleCheckTestFunction("SQ.X.P001")
                                                        RulesOperator.CheckCurrentProcess("REQ.1", process, "2")
                                                        passes = RulesOperator.CheckElementCompare(rule.RaiseIf, process, rule.ID, rule)
                                                    End Sub)
@@ -301,21 +309,21 @@ Public Class RulesAndAnalyzeTests
             ProgramFixture.Run(Sub()
                                    Assert.True(RulesOperator.TryParseXMLRuleFileForced(file))
                                    ' R.. of the demo are gone; an ignored application is kept ignored
-                                   RulesOperator.RulesAvailableInXml.Single(Function(r) r.ID = "B4").AppliedAtList.Add(New AppliedAt With {.ProcessID = "SQ.P001", .Ignored = "1", .Status = "Raised"})
+                                   RulesOperator.RulesAvailableInXml.Single(Function(r) r.ID = "B4").AppliedAtList.Add(New AppliedAt With {.ProcessID = "SQ.X.P001", .Ignored = "1", .Status = "Raised"})
                                    Click(Main.ribbonButtonRuleCheckAllProcesses)
                                End Sub)
             Dim results = RuleResults()
-            Assert.Contains("B1@SQ.P002=Satisfied", results)      ' raise condition does not hold
-            Assert.Contains("B2@SQ.P002=Error", results)          ' holds, no apply condition
-            Assert.Contains("B3@SQ.P002=Indetermined", results)   ' holds, but the rule is not determinable
-            Assert.Contains("B4@SQ.P002=na", results)             ' holds, but its apply condition (PA 1.1 is F) does not
-            Assert.Contains("B4@SQ.P001=ignored", results)        ' does not hold at REQ.1, which is ignored there
-            Assert.Contains("B5@SQ.P003=na", results)             ' apply condition fails: PA 2.1 of DEV.1 not rated
-            Assert.Contains("B5@SQ.P002=Error", results)          ' holds, PA 2.1 (P) below PA 1.1 (L), and applies
-            Assert.Contains("B6@SQ.P002=na", results)             ' needs capability level 3, the assessment goes to 2
-            Assert.DoesNotContain(results, Function(r) r.StartsWith("B7@SQ.P002"))
-            Assert.Contains("B7@SQ.P003=Error", results)
-            Assert.Contains("B8@SQ.P002=Error", results)          ' element against element: BP2 = BP1 = L
+            Assert.Contains("B1@SQ.X.P002=Satisfied", results)      ' raise condition does not hold
+            Assert.Contains("B2@SQ.X.P002=Error", results)          ' holds, no apply condition
+            Assert.Contains("B3@SQ.X.P002=Indetermined", results)   ' holds, but the rule is not determinable
+            Assert.Contains("B4@SQ.X.P002=na", results)             ' holds, but its apply condition (PA 1.1 is F) does not
+            Assert.Contains("B4@SQ.X.P001=ignored", results)        ' does not hold at REQ.1, which is ignored there
+            Assert.Contains("B5@SQ.X.P003=na", results)             ' apply condition fails: PA 2.1 of DEV.1 not rated
+            Assert.Contains("B5@SQ.X.P002=Error", results)          ' holds, PA 2.1 (P) below PA 1.1 (L), and applies
+            Assert.Contains("B6@SQ.X.P002=na", results)             ' needs capability level 3, the assessment goes to 2
+            Assert.DoesNotContain(results, Function(r) r.StartsWith("B7@SQ.X.P002"))
+            Assert.Contains("B7@SQ.X.P003=Error", results)
+            Assert.Contains("B8@SQ.X.P002=Error", results)          ' element against element: BP2 = BP1 = L
         Finally
             IO.File.Delete(file)
             ActivationFeatures.initFeatures()
@@ -365,26 +373,26 @@ Public Class RulesAndAnalyzeTests
     ''' <summary>The process chart shows each attribute's percentage, read from the ratings, on its series.</summary>
     <Fact>
     Public Sub ProcessChartsCarryTheAttributeRatingsAndNextMovesToTheNextChart()
-        OpenDemoOnAnalyze("PRC.SQ.P002")
+        OpenDemoOnAnalyze("PRC.SQ.X.P002")
         ProgramFixture.Run(Sub()
                                Dim tool = MainWindowModule.AssessmentTool
                                Dim chart = Main.AnalyzeContent.ChartingComponent
-                               Assert.Equal("PRC.SQ.P002", Main.StatusLabelAnalyzeCurrentChartId.Text)
+                               Assert.Equal("PRC.SQ.X.P002", Main.StatusLabelAnalyzeCurrentChartId.Text)
                                For pa As Integer = 1 To 3
-                                   Dim rating As Double = CDbl(tool.GetUserValue("ratingPercentPractice", "SQ.P002", "CD.PA0" & pa)) / 100
+                                   Dim rating As Double = CDbl(tool.GetUserValue("ratingPercentPractice", "SQ.X.P002", "CD.PA0" & pa)) / 100
                                    Assert.Equal(rating, SeriesY(chart, 2 * (pa - 1)), 6)
                                    Assert.Equal(1 - rating, SeriesY(chart, 2 * (pa - 1) + 1), 6)
                                Next
                                Assert.Equal({0.67, 0.33, 0.67}, {SeriesY(chart, 0), SeriesY(chart, 2), SeriesY(chart, 4)})
                                Click(Main.ribbonButtonAnalyzeNavNext)
-                               Assert.Equal("PRC.SQ.P003", Main.StatusLabelAnalyzeCurrentChartId.Text)
+                               Assert.Equal("PRC.SQ.X.P003", Main.StatusLabelAnalyzeCurrentChartId.Text)
                                Assert.Equal(0.16, SeriesY(chart, 0), 6)
                            End Sub)
     End Sub
 
     <Fact>
     Public Sub DisplayOptionsRedrawTheChartAndAreKept()
-        OpenDemoOnAnalyze("PRC.SQ.P001")
+        OpenDemoOnAnalyze("PRC.SQ.X.P001")
         ProgramFixture.Run(Sub()
                                Dim chart = Main.AnalyzeContent.ChartingComponent
                                Dim labels = Function() Enumerable.Range(0, chart.ChartLabels.LabelsCollection.Count).Select(Function(i) chart.ChartLabels.LabelsCollection(i)).Where(Function(l) l.Visible AndAlso l.Text <> "").Select(Function(l) l.Text).ToList()
@@ -457,16 +465,16 @@ Public Class RulesAndAnalyzeTests
 
     <Fact>
     Public Sub FullScreenChartWindowShowsAndFollowsTheChart()
-        OpenDemoOnAnalyze("PRC.SQ.P001")
+        OpenDemoOnAnalyze("PRC.SQ.X.P001")
         ProgramFixture.Run(Sub()
                                Click(Main.ribbonToggleButtonAnalyzeFullScreen)
                                Dim window = Main.ChartsFullScreenWindow
                                Try
                                    Assert.True(window.Visible)
                                    Assert.Equal(1.0, SeriesY(window.ChartingComponent, 0))
-                                   Assert.Equal("PRC.SQ.P001", window.StatusLabelCurrentChartId.Text)
+                                   Assert.Equal("PRC.SQ.X.P001", window.StatusLabelCurrentChartId.Text)
                                    Click(window.ribbonButtonAnalyzeNavNext)
-                                   Assert.Equal("PRC.SQ.P002", window.StatusLabelCurrentChartId.Text)
+                                   Assert.Equal("PRC.SQ.X.P002", window.StatusLabelCurrentChartId.Text)
                                    Assert.Equal(0.67, SeriesY(window.ChartingComponent, 0), 6)
                                    Assert.Equal(0.67, SeriesY(Main.AnalyzeContent.ChartingComponent, 0), 6)
                                Finally

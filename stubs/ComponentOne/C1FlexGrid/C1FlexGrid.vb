@@ -474,7 +474,6 @@ Namespace C1.Win.C1FlexGrid
                 colSel = col
             End If
             If row = _row AndAlso col = _col AndAlso rowSel = _rowSel AndAlso colSel = _colSel Then Return
-            Dim before As CellRange = Selection
             _row = row
             _col = col
             _rowSel = rowSel
@@ -482,7 +481,7 @@ Namespace C1.Win.C1FlexGrid
             Changed()
             If raise Then
                 RaiseEvent SelChange(Me, EventArgs.Empty)
-                RaiseEvent AfterSelChange(Me, New RangeEventArgs(before, Selection))
+                RaiseEvent AfterSelChange(Me, New RangeEventArgs())
             End If
         End Sub
 

@@ -29,29 +29,9 @@ Namespace C1.Win.C1FlexGrid
         Public Property Cancel As Boolean
     End Class
 
-    ''' <summary>The selection before and after a change, for AfterSelChange.</summary>
+    ''' <summary>The arguments of AfterSelChange.</summary>
     Public Class RangeEventArgs
         Inherits EventArgs
-
-        Private ReadOnly _oldRange As CellRange
-        Private ReadOnly _newRange As CellRange
-
-        Public Sub New(oldRange As CellRange, newRange As CellRange)
-            _oldRange = oldRange
-            _newRange = newRange
-        End Sub
-
-        Public ReadOnly Property OldRange As CellRange
-            Get
-                Return _oldRange
-            End Get
-        End Property
-
-        Public ReadOnly Property NewRange As CellRange
-            Get
-                Return _newRange
-            End Get
-        End Property
     End Class
 
     ''' <summary>A row dragged by its fixed header cell: Row is where it was, Position where it went.</summary>

@@ -44,13 +44,6 @@ Namespace C1.Win.C1SpellChecker
             End SyncLock
         End Function
 
-        ''' <summary>Number of words in the lists.</summary>
-        Public ReadOnly Property WordCount As Integer
-            Get
-                Return _words.RootCount
-            End Get
-        End Property
-
         ''' <summary>True when the word is in the lists, also capitalised or in capitals
         ''' (list "word" allows "Word" and "WORD"). Words with digits count as right.</summary>
         Public Function IsCorrect(word As String) As Boolean
