@@ -361,6 +361,13 @@ Partial Public Class QuestToolOperator
                 ' SortedList.Remove does nothing when the key is absent, so this line never fails.
                 procBoilerID.Remove("Faktor")
 
+                ' The processes the file does not name are unselected, the ones it names selected.
+                For Each processId As String In QTOSortedProcesses.Values
+                    SaveProcessUserValue(processId, "assessed", "0")
+                Next
+                For Each key As String In procBoilerID.Keys
+                    SelectProcessesFromFileinNewAssessment(key.Remove(key.LastIndexOf("."c)))
+                Next
                 FlexGridGui.updatePrepareNavigationTrees(True)
 
             ' Cancel or Abort leaves the navigation trees untouched.
@@ -378,6 +385,14 @@ Partial Public Class QuestToolOperator
         Dim flexGrid As C1.Win.C1FlexGrid.C1FlexGrid
         flexGrid = MainWindow.PrepareContent.FlexGridAllPrepare
 
+        ' Checks the process's row and saves it as the grid's own check box does.
+        For row As Integer = 0 To flexGrid.Rows.Count - 1
+            If CStr(flexGrid.Item(row, 3)) = processID Then
+                flexGrid.Row = row
+                flexGrid.SetCellCheck(row, 0, C1.Win.C1FlexGrid.CheckEnum.Checked)
+                FlexGridGui.saveProcessUserValue(flexGrid, New C1.Win.C1FlexGrid.RowColEventArgs(row, 0))
+            End If
+        Next
     End Sub
     Private Sub newAssessmentHelper()
         Me.log.Info("New Assessment called ...")

@@ -110,19 +110,24 @@ Public Class AssessmentFileTests
     End Sub
 
     <Fact>
-    Public Sub NewWithTheSelectionFromAFileAsksForTheFileFirst()
+    Public Sub NewWithTheSelectionFromAFileSelectsTheProcessesItNames()
+        ' the number after the first dot is the process's: practices of SQ.P002 and, twice, SQ.P004
+        Dim csv As String = Path.Combine(Path.GetTempPath(), "questtool-selection-" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".csv")
+        IO.File.WriteAllLines(csv, {"1#X.2.BP1;Plan", "2#X.4.BP1;Track", "3#X.4.BP2;Report"})
         Dim dialogs As List(Of String) = Nothing
         Try
-            ProgramFixture.RunAnswering({"Cancel"}, Sub()
-                                                       Window.LoadSelectedProcessesFromFile = True
-                                                       dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
-                                                   End Sub)
+            ProgramFixture.RunAnswering({"Open"}, Sub()
+                                                     Window.LoadSelectedProcessesFromFile = True
+                                                     dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
+                                                 End Sub, csv)
         Finally
             ProgramFixture.Run(Sub() Window.LoadSelectedProcessesFromFile = False)
+            IO.File.Delete(csv)
         End Try
         Assert.StartsWith("DialogForm", Assert.Single(dialogs))
-        Assert.NotNull(Tool.Assessment)
-        Assert.Equal(4, Tool.Assessment.StandardTextsPD.Processes.Count)
+        Assert.Equal({"0", "1", "0", "1"}, {"SQ.P001", "SQ.P002", "SQ.P003", "SQ.P004"}.Select(Function(p) Tool.GetProcessUserValue("assessed", p)))
+        Assert.Equal("2", ProgramFixture.Run(Function() Window.PrepareContent.LblAmountSelected.Text))
+        Assert.Equal({"SQ.P002", "SQ.P004", "GQAboutassessment.GQ", "GQOrganisation.GQ"}, Tool.AllProcessesToAssess.Values)
     End Sub
 
     <Fact>

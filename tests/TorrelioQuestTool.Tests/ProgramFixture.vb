@@ -19,6 +19,8 @@ Public Class ProgramFixture
 
     ''' <summary>Button texts pressed in open dialogs, in order of preference.</summary>
     Public Shared Property Answers As String() = {"Close", "No", "OK", "Keep"}
+    ''' <summary>Typed into a dialog's editable combo box (a file dialog's name) before a button is pressed.</summary>
+    Public Shared Property FileName As String
     ''' <summary>Type name and text of every dialog answered so far.</summary>
     Public Shared ReadOnly Property Dialogs As New List(Of String)
 
@@ -69,13 +71,15 @@ Public Class ProgramFixture
     End Sub
 
     ''' <summary>Runs a step with other answers for the dialogs it opens.</summary>
-    Public Shared Sub RunAnswering(answers As String(), action As Action)
+    Public Shared Sub RunAnswering(answers As String(), action As Action, Optional fileName As String = Nothing)
         Dim before As String() = ProgramFixture.Answers
         ProgramFixture.Answers = answers
+        ProgramFixture.FileName = fileName
         Try
             Run(action)
         Finally
             ProgramFixture.Answers = before
+            ProgramFixture.FileName = Nothing
         End Try
     End Sub
 
@@ -98,7 +102,11 @@ Public Class ProgramFixture
     Private Shared Sub answer(f As Form)
         If f.IsDisposed OrElse Not f.Visible Then Return
         Dim buttons As New List(Of Button)
-        collectButtons(f, buttons)
+        Dim boxes As New List(Of ComboBox)
+        collect(f, buttons, boxes)
+        For Each box As ComboBox In boxes
+            If FileName IsNot Nothing AndAlso box.DropDownStyle = ComboBoxStyle.DropDown Then box.Text = FileName
+        Next
         Dim text As String = f.Text
         Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If message IsNot Nothing Then text &= ": " & CStr(message.GetValue(f))
@@ -116,10 +124,11 @@ Public Class ProgramFixture
         f.DialogResult = DialogResult.Cancel
     End Sub
 
-    Private Shared Sub collectButtons(parent As Control, buttons As List(Of Button))
+    Private Shared Sub collect(parent As Control, buttons As List(Of Button), boxes As List(Of ComboBox))
         For Each c As Control In parent.Controls
             If TypeOf c Is Button Then buttons.Add(CType(c, Button))
-            collectButtons(c, buttons)
+            If TypeOf c Is ComboBox Then boxes.Add(CType(c, ComboBox))
+            collect(c, buttons, boxes)
         Next
     End Sub
 
