@@ -237,6 +237,7 @@ Public Class PrepareContent
 
     Private Sub FlexGridAllPrepare_MouseMove(sender As Object, e As MouseEventArgs) Handles FlexGridAllPrepare.MouseMove
         MainWindowModule.FlexGridGui.showToolTipLabel(sender, e.Button)
+        MainWindowModule.FlexGridGui.showMovingButtons(sender, e.Button)
         Dim grid As C1FlexGrid = sender
         If (grid.MouseRow > -1 And grid.MouseCol = 1) Then
             Try

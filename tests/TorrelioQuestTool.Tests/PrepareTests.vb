@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Drawing
 Imports System.Threading
 Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
@@ -75,8 +76,8 @@ Public Class PrepareTests
         combo.SelectedIndex = combo.Items.IndexOf(name)
     End Sub
 
-    Private Shared Sub Raise(c As Control, onEvent As String)
-        GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
+    Private Shared Sub Raise(c As Control, onEvent As String, Optional e As EventArgs = Nothing)
+        GetType(Control).GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {If(e, EventArgs.Empty).GetType()}, Nothing).Invoke(c, {If(e, EventArgs.Empty)})
     End Sub
 
     Private Shared Function Order(id As String) As String
@@ -146,30 +147,32 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job18_TheSortButtonsMoveTheSelectedProcess()
+    Public Sub Job18_HoverButtonsRibbonButtonsAndADropMoveAProcess()
         ProgramFixture.Run(Sub()
                                NewAssessment()
-                               UserClicksRow(AllGrid, "SQ.P001")
-                               Assert.False(Main.ribbonButtonPrepareSortUp.Enabled)
-                               Assert.True(Main.ribbonButtonPrepareSortDown.Enabled)
-                               UserClicks(Main.ribbonButtonPrepareSortDown)
-                               Assert.Equal("2", Order("SQ.P001"))
-                               Assert.Equal("1", Order("SQ.P002"))
+                               ' the pointer rests on REQ.2's name: its up button puts it first
+                               Dim cell As Rectangle = AllGrid.GetCellRect(RowOf(AllGrid, "SQ.P002"), 1, False)
+                               Dim spot As New Point(cell.X + 5, cell.Y + cell.Height \ 2)
+                               Cursor.Position = AllGrid.PointToScreen(spot)
+                               Raise(AllGrid, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, spot.X, spot.Y, 0))
+                               Dim up = CType(AllGrid.Controls("BtnUp"), Button)
+                               Assert.True(up.Visible)
+                               Raise(up, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+                               Assert.Equal({"2", "1"}, {Order("SQ.P001"), Order("SQ.P002")})
                                Assert.Equal("SQ.P002", AllGrid(1, 3))
-                               Assert.Equal("SQ.P001", AllGrid(2, 3))
-                               Assert.Equal("SQ.P001", Tool.AllProcessesToAssess(2))
-                           End Sub)
-    End Sub
 
-    <Fact>
-    Public Sub Job18_DroppingAProcessHigherUpMovesIt()
-        ProgramFixture.Run(Sub()
-                               NewAssessment()
+                               ' the ribbon's down button moves the selected first process back
+                               UserClicksRow(AllGrid, "SQ.P002")
+                               Assert.False(Main.ribbonButtonPrepareSortUp.Enabled)
+                               UserClicks(Main.ribbonButtonPrepareSortDown)
+                               Assert.Equal({"1", "2"}, {Order("SQ.P001"), Order("SQ.P002")})
+                               Assert.Equal("SQ.P002", Tool.AllProcessesToAssess(2))
+
+                               ' dropped on the first process from three rows below, MGT.1 goes second
                                UserClicksRow(AllGrid, "SQ.P004")
                                Dim drag As New DragEventArgs(New DataObject(DataFormats.Text, "row"), 0, 0, 0, DragDropEffects.Move, DragDropEffects.None)
                                MainWindowModule.FlexGridGui.checkDragDropForFlex(AllGrid, drag)
                                Assert.Equal(DragDropEffects.Move, drag.Effect)
-                               ' Dropped on the first process from three rows below: it goes second.
                                MainWindowModule.FlexGridGui.doDragDropForFlex(RowOf(AllGrid, "SQ.P001"), AllGrid.RowSel, drag)
                                Assert.Equal({"1", "3", "4", "2"}, {Order("SQ.P001"), Order("SQ.P002"), Order("SQ.P003"), Order("SQ.P004")})
                                Assert.Equal("SQ.P004", AllGrid(2, 3))
