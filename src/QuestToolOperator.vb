@@ -451,10 +451,9 @@ Partial Public Class QuestToolOperator
                     ' This is a substring match: every key that contains the name is updated, not
                     ' only an exact match.
                     If CType(value, Torrelio.QuestTool.Assessment.UserInput.UserValueListEntry).Key.Contains(specificEnv) Then
-                        ' CInt converts the rule value to a whole number before it is stored as
-                        ' text, so the text field always holds an integer string.
+                        ' A ticked environment is stored as "1", an unticked one as "0".
                         CType(value, Torrelio.QuestTool.Assessment.UserInput.UserValueListEntry).Value.TextValue =
-                            CStr(CInt(RulesOperator.SpecificEnvironments(allSpecificEnvironments.IndexOf(specificEnv))))
+                            If(RulesOperator.SpecificEnvironments(allSpecificEnvironments.IndexOf(specificEnv)), "1", "0")
                     End If
                 Next
             Next

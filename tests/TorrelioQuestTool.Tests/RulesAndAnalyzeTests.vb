@@ -199,6 +199,12 @@ Public Class RulesAndAnalyzeTests
             Assert.Equal("0", gq)
             Assert.Contains("R06@SQ.P002=ignored", RuleResults())
             Assert.DoesNotContain(RuleResults(True), Function(r) r.StartsWith("R06"))
+            ' ticked again, the answer reads "1" as the demo and the HTML report have it
+            ProgramFixture.Run(Sub()
+                                   Main.toolstripAllRules.ToolStripMenuItemAGE.PerformClick()
+                                   gq = MainWindowModule.AssessmentTool.GetProcessUserValue("GQAAChkAGL", "GQAboutassessment.GQ")
+                               End Sub)
+            Assert.Equal("1", gq)
         Finally
             ProgramFixture.Run(Sub()
                                    Main.toolstripAllRules.ToolStripMenuItemError.PerformClick()
