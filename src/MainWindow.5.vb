@@ -252,6 +252,8 @@ Partial Public Class MainWindow
                 AnalyzeGui.copySettings(Me, _ChartsFullScreenWindow, False)
                 _ChartsFullScreenWindow.Close()
                 _ChartsFullScreenWindow = Nothing
+                ' The window's own FormClosing set the flag; cleared for the next window.
+                FullScreenClosedByOther = False
             ElseIf (Not IsNothing(_ChartsFullScreenWindow)) And FullScreenClosedByOther Then
                 ' get size (move to correct screen). make it invisible?
                 AnalyzeGui.copySettings(Me, _ChartsFullScreenWindow, False)

@@ -480,6 +480,11 @@ Public Class RulesAndAnalyzeTests
                                End Try
                                Assert.False(window.Visible)
                                Assert.False(Main.ribbonToggleButtonAnalyzeFullScreen.Pressed)
+                               ' opened again, the ribbon toggle closes the new window too
+                               Click(Main.ribbonToggleButtonAnalyzeFullScreen)
+                               window = Main.ChartsFullScreenWindow
+                               Click(Main.ribbonToggleButtonAnalyzeFullScreen)
+                               Assert.False(window.Visible)
                            End Sub)
     End Sub
 
