@@ -311,18 +311,29 @@ Public Class AssessmentFileTests
     End Sub
 
     <Fact>
-    Public Sub LeftoverBackupsStayWhenTheRunningInstancesCannotBeListed()
-        Dim leftover As String = Path.Combine(Tool.UserSettings.BackupPath, "~Leftover.1.01." & Ext)
+    Public Sub LeftoverBackupsOfEndedInstancesAreOfferedForDeletion()
+        ' The tests' program runs inside the test runner, so a second instance, started as a user
+        ' does, is the running one whose backup must stay.
+        Dim start As New ProcessStartInfo("mono", "TorrelioQuestTool.exe") With {.UseShellExecute = False, .WorkingDirectory = PathConstants.Instance.StartupPath}
+        start.EnvironmentVariables("HOME") = Path.Combine(Path.GetTempPath(), "questtool-second-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim running As Process = Process.Start(start)
+        Dim leftover As String = Path.Combine(Tool.UserSettings.BackupPath, "~Old.1.01." & Ext)
+        Dim kept As String = Path.Combine(Tool.UserSettings.BackupPath, "~Running." & running.Id & ".01." & Ext)
         IO.File.WriteAllText(leftover, "")
+        IO.File.WriteAllText(kept, "")
         Try
             Assert.Empty(ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
             ActivationFeatures.FeatureCanSaveFiles = True
-            ' Mono has no WMI: the check cannot tell whose backups these are and asks nothing.
-            Assert.Empty(ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
-            Assert.True(IO.File.Exists(leftover))
+            Dim dialogs As List(Of String) = Nothing
+            ProgramFixture.RunAnswering({"Delete"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
+            Assert.StartsWith("BackupFilesDialog", Assert.Single(dialogs))
+            Assert.False(IO.File.Exists(leftover))
+            Assert.True(IO.File.Exists(kept))
         Finally
             ActivationFeatures.initFeatures()
+            running.Kill()
             IO.File.Delete(leftover)
+            IO.File.Delete(kept)
         End Try
     End Sub
 

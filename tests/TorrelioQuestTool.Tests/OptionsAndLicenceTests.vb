@@ -594,6 +594,8 @@ Public Class OptionsAndLicenceTests
         Assert.Equal(PathConstants.Instance.StartupPath, info.lblPathsInstallPath.Text)
         Assert.Equal(PathConstants.Instance.DefaultQuestionnairePath, info.lblPathsQuestionnairePath.Text)
         Assert.Contains(Environment.Version.ToString(), info.lblSystemInfoFrameworkInfo.Text)
+        ' a processor with its clock speed, not the note that none could be read
+        Assert.Matches(" - \d+(\.\d+)? GHz", info.lblSystemInfoProcessorInfo.Text)
         Assert.Contains(info.lblToolInfoVersion.Text, copied)
         Assert.Contains(PathConstants.Instance.StartupPath, copied)
         Assert.Contains(Environment.OSVersion.VersionString, copied)
