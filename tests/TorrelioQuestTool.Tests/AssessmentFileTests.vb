@@ -110,19 +110,24 @@ Public Class AssessmentFileTests
     End Sub
 
     <Fact>
-    Public Sub NewWithTheSelectionFromAFileAsksForTheFileFirst()
+    Public Sub NewWithTheSelectionFromAFileSelectsTheProcessesItNames()
+        ' the number after the first dot is the process's: practices of SQ.X.P002 and, twice, SQ.X.P004
+        Dim csv As String = Path.Combine(Path.GetTempPath(), "questtool-selection-" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".csv")
+        IO.File.WriteAllLines(csv, {"1#X.2.BP1;Plan", "2#X.4.BP1;Track", "3#X.4.BP2;Report"})
         Dim dialogs As List(Of String) = Nothing
         Try
-            ProgramFixture.RunAnswering({"Cancel"}, Sub()
-                                                       Window.LoadSelectedProcessesFromFile = True
-                                                       dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
-                                                   End Sub)
+            ProgramFixture.RunAnswering({"Open"}, Sub()
+                                                     Window.LoadSelectedProcessesFromFile = True
+                                                     dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.LoadNewAssessment())
+                                                 End Sub, csv)
         Finally
             ProgramFixture.Run(Sub() Window.LoadSelectedProcessesFromFile = False)
+            IO.File.Delete(csv)
         End Try
         Assert.StartsWith("DialogForm", Assert.Single(dialogs))
-        Assert.NotNull(Tool.Assessment)
-        Assert.Equal(4, Tool.Assessment.StandardTextsPD.Processes.Count)
+        Assert.Equal({"0", "1", "0", "1"}, {"SQ.X.P001", "SQ.X.P002", "SQ.X.P003", "SQ.X.P004"}.Select(Function(p) Tool.GetProcessUserValue("assessed", p)))
+        Assert.Equal("2", ProgramFixture.Run(Function() Window.PrepareContent.LblAmountSelected.Text))
+        Assert.Equal({"SQ.X.P002", "SQ.X.P004", "GQAboutassessment.GQ", "GQOrganisation.GQ"}, Tool.AllProcessesToAssess.Values)
     End Sub
 
     <Fact>
@@ -306,18 +311,29 @@ Public Class AssessmentFileTests
     End Sub
 
     <Fact>
-    Public Sub LeftoverBackupsStayWhenTheRunningInstancesCannotBeListed()
-        Dim leftover As String = Path.Combine(Tool.UserSettings.BackupPath, "~Leftover.1.01." & Ext)
+    Public Sub LeftoverBackupsOfEndedInstancesAreOfferedForDeletion()
+        ' The tests' program runs inside the test runner, so a second instance, started as a user
+        ' does, is the running one whose backup must stay.
+        Dim start As New ProcessStartInfo("mono", "TorrelioQuestTool.exe") With {.UseShellExecute = False, .WorkingDirectory = PathConstants.Instance.StartupPath}
+        start.EnvironmentVariables("HOME") = Path.Combine(Path.GetTempPath(), "questtool-second-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim running As Process = Process.Start(start)
+        Dim leftover As String = Path.Combine(Tool.UserSettings.BackupPath, "~Old.1.01." & Ext)
+        Dim kept As String = Path.Combine(Tool.UserSettings.BackupPath, "~Running." & running.Id & ".01." & Ext)
         IO.File.WriteAllText(leftover, "")
+        IO.File.WriteAllText(kept, "")
         Try
             Assert.Empty(ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
             ActivationFeatures.FeatureCanSaveFiles = True
-            ' Mono has no WMI: the check cannot tell whose backups these are and asks nothing.
-            Assert.Empty(ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
-            Assert.True(IO.File.Exists(leftover))
+            Dim dialogs As List(Of String) = Nothing
+            ProgramFixture.RunAnswering({"Delete"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.FileHandling.checkForOldBackupFiles()))
+            Assert.StartsWith("BackupFilesDialog", Assert.Single(dialogs))
+            Assert.False(IO.File.Exists(leftover))
+            Assert.True(IO.File.Exists(kept))
         Finally
             ActivationFeatures.initFeatures()
+            running.Kill()
             IO.File.Delete(leftover)
+            IO.File.Delete(kept)
         End Try
     End Sub
 

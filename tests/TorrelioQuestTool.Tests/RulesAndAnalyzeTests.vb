@@ -207,6 +207,12 @@ Public Class RulesAndAnalyzeTests
             Assert.Equal("0", gq)
             Assert.Contains("R06@SQ.X.P002=ignored", RuleResults())
             Assert.DoesNotContain(RuleResults(True), Function(r) r.StartsWith("R06"))
+            ' ticked again, the answer reads "1" as the demo and the HTML report have it
+            ProgramFixture.Run(Sub()
+                                   Main.toolstripAllRules.ToolStripMenuItemAGE.PerformClick()
+                                   gq = MainWindowModule.AssessmentTool.GetProcessUserValue("GQAAChkAGL", "GQAboutassessment.GQ")
+                               End Sub)
+            Assert.Equal("1", gq)
         Finally
             ProgramFixture.Run(Sub()
                                    Main.toolstripAllRules.ToolStripMenuItemError.PerformClick()
@@ -482,6 +488,11 @@ Public Class RulesAndAnalyzeTests
                                End Try
                                Assert.False(window.Visible)
                                Assert.False(Main.ribbonToggleButtonAnalyzeFullScreen.Pressed)
+                               ' opened again, the ribbon toggle closes the new window too
+                               Click(Main.ribbonToggleButtonAnalyzeFullScreen)
+                               window = Main.ChartsFullScreenWindow
+                               Click(Main.ribbonToggleButtonAnalyzeFullScreen)
+                               Assert.False(window.Visible)
                            End Sub)
     End Sub
 
