@@ -416,7 +416,9 @@ Namespace TorrelioTextbox
                 menushow()
 
                 Dim fuckedUpString As String = Text
-                Me.Select(TextLength, 1)
+                ' An empty box gets an empty selection: .NET clips the one past the end to it, Mono
+                ' fails on it at the colour calls.
+                Me.Select(TextLength, If(TextLength = 0, 0, 1))
 
                 'self-explaining -- just to check if setting of color was made
                 If Text = "" Then
