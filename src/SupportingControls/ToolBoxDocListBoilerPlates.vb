@@ -2027,11 +2027,12 @@ Public Class ToolBoxDocListBoilerPlates
 
             For Each line As String In arrays
                 ' Each boilerplate after the first starts with the line break written after its
-                ' "|". That character is skipped.
+                ' "|". That character is skipped. Under Mono the rich text also ends each one with
+                ' line breaks of its own, which are left out.
                 If line.StartsWith(vbLf) Then
-                    rtb.Select(index + 1, line.Length - 1)
+                    rtb.Select(index + 1, line.Substring(1).TrimEnd(CChar(vbLf)).Length)
                 Else
-                    rtb.Select(index, line.Length)
+                    rtb.Select(index, line.TrimEnd(CChar(vbLf)).Length)
                 End If
                 ' Example: text "A|\nB" gives "A" at index 0, length 1. The index then moves to 2
                 ' (the segment plus its "|"), and "B" is selected at 3, length 1.

@@ -382,17 +382,16 @@ Public Class FillInTests
         Assert.True(CInt(found(4)) > CInt(found(2)), String.Join(" | ", found))
     End Sub
 
-    ''' <summary>Job 36 (licence flag): a boilerplate typed into the list is written to the boilerplate file, and export/import round-trip it.</summary>
+    ''' <summary>Job 36 (licence flag): boilerplates typed into the list are written to the boilerplate file; one dragged into an empty note is saved with it; the list goes to the clipboard and comes back from it.</summary>
     <Fact>
     Public Sub ManagesBoilerplateTextBlocks()
         Dim listFile As String = tempFile("boilerplates.bmq")
-        Dim exportFile As String = tempFile("exported.bmq")
         File.Delete(listFile)
-        File.Delete(exportFile)
         Dim previousPath As String = Nothing
         Dim saved As List(Of String) = Nothing
-        Dim exported As List(Of String) = Nothing
-        ProgramFixture.Run(
+        Dim reloaded As List(Of String) = Nothing
+        Dim note As String = Nothing
+        ProgramFixture.RunAnswering({"OK", "Yes"},
             Sub()
                 previousPath = Tool.UserSettings.BoilerPlatesPath
                 Try
@@ -404,17 +403,30 @@ Public Class FillInTests
                     Dim box = MainWindowModule.ToolBoxDocListBoilerPlatesForC1DockingTab
                     Dim grid = CType(box.Controls.Find("flexGridBoilerPlates", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
                     editCell(grid, grid.Rows.Count - 1, 1, "Interviews confirmed the practice.")
+                    editCell(grid, grid.Rows.Count - 1, 1, "Work products were shown.")
                     saved = Tool.getBoilerPlates(listFile).BoilerPlatesList.Select(Function(b) b.Text).ToList()
-                    Tool.saveBoilerPlates(box.BoilerPlateList, exportFile)
-                    exported = Tool.getBoilerPlates(exportFile).BoilerPlatesList.Select(Function(b) b.Text).ToList()
+                    ' As at the next start, the list comes from the file with its rich text.
+                    Tool.loadBoilerPlates()
+                    MainWindowModule.loadBoilerPlates()
+                    Dim target As Control = paneControl("SQ.P001;NoteStrengths")
+                    target.Focus()
+                    Application.DoEvents()
+                    Dim onDragDrop As MethodInfo = GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    onDragDrop.Invoke(target, {New DragEventArgs(New DataObject(DataFormats.Text, grid(0, 2)), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
+                    note = Tool.GetProcessUserValue("NoteStrengths", "SQ.P001")
+                    box.CopyToClipboardStripMenuItem.PerformClick()
+                    box.DeleteListToolStripMenuItem.PerformClick()
+                    box.LoadFromClipboardStripMenuItem.PerformClick()
+                    reloaded = box.BoilerPlateList.Select(Function(b) b.Text).ToList()
                 Finally
                     Tool.UserSettings.BoilerPlatesPath = previousPath
                     ActivationFeatures.initFeatures()
                     Main.updateNewToolBoxBoilerplates(False)
                 End Try
             End Sub)
-        Assert.Contains("Interviews confirmed the practice.", saved)
-        Assert.Equal(saved, exported)
+        Assert.Equal(New String() {"Interviews confirmed the practice.", "Work products were shown."}, saved)
+        Assert.Contains("Interviews confirmed the practice.", note)
+        Assert.Equal(saved, reloaded)
     End Sub
 
     ''' <summary>Job 37 (licence flag): a document typed into the list is stored with the assessment, its broken link is repaired from the assessment's folder, and the list exports and imports.</summary>
