@@ -1386,12 +1386,14 @@ Public Class MergeOperator
         'add firstRTFValue to the text
         textBox.Select(textBox.Text.Length, 1)
         abusedTextbox.Rtf = firstRTFValue
+        ' Mono selects nothing on the first SelectAll after a new Rtf; the second selects it all.
+        abusedTextbox.SelectAll()
         abusedTextbox.SelectAll()
         textBox.SelectedRtf = abusedTextbox.SelectedRtf
         ' RichTextBox text ends lines with a line feed, the second character of
-        ' Environment.NewLine on Windows. A newline is added unless the text already ends with
-        ' one, so after nonempty text the merge-file part starts on its own line.
-        If Not String.IsNullOrEmpty(textBox.Text) AndAlso Not textBox.Text.EndsWith(CStr(System.Environment.NewLine.Chars(1))) Then
+        ' Environment.NewLine on Windows and all of it on Linux. A newline is added unless the text
+        ' already ends with one, so after nonempty text the merge-file part starts on its own line.
+        If Not String.IsNullOrEmpty(textBox.Text) AndAlso Not textBox.Text.EndsWith(vbLf) Then
             textBox.SelectedText = System.Environment.NewLine
         End If
 
@@ -1410,6 +1412,8 @@ Public Class MergeOperator
         'add secondRTFValue to the text
         textBox.Select(textBox.Text.Length, 1)
         abusedTextbox.Rtf = secondRTFValue
+        ' Mono selects nothing on the first SelectAll after a new Rtf; the second selects it all.
+        abusedTextbox.SelectAll()
         abusedTextbox.SelectAll()
         textBox.SelectedRtf = abusedTextbox.SelectedRtf
 

@@ -471,7 +471,7 @@ Public Class FillInTests
         Assert.EndsWith(",minutes=" & moved, stored(3))
     End Sub
 
-    ''' <summary>Job 38 (licence flag): an automatic merge of the demo assessment brings its ratings and notes in and lists every process it merged.</summary>
+    ''' <summary>Job 38 (licence flag): an automatic merge of the demo assessment brings its ratings in, combines its notes with the current ones and lists every process it merged.</summary>
     <Fact>
     Public Sub MergesAnotherAssessmentIntoThisOne()
         Dim other As String = demoCopy("merge.ass")
@@ -482,7 +482,11 @@ Public Class FillInTests
                 Try
                     ActivationFeatures.FeatureCanMergeFiles = True
                     openFillIn()
-                    mergeChoices(other, False, Merging.MergeOptions.Priorities.CurrentQuestionnaire)
+                    Dim note = CType(paneControl("SQ.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
+                    note.Text = "Own findings"
+                    Tool.saveRTFUserValue(note, EventArgs.Empty)
+                    mergeChoices(other, True, Merging.MergeOptions.Priorities.CurrentQuestionnaire)
+                    Tool.UserSettings.Merging.CombineNotes = True
                     listed = merge()
                     merged = {Tool.GetUserValue("RatingBPs", "SQ.P003", "SQ.P003.BP01"), Tool.GetProcessUserValue("NoteStrengths", "SQ.P001")}
                 Finally
@@ -490,6 +494,7 @@ Public Class FillInTests
                 End Try
             End Sub)
         Assert.Equal("1", merged(0))
+        Assert.Contains("Own findings", merged(1))
         Assert.Contains("Requirements", merged(1))
         Assert.NotNull(listed)
         Assert.Equal(New String() {"SQ.P001", "SQ.P002", "SQ.P003", "SQ.P004"}, listed.ProcessDetails.Keys.ToArray())
