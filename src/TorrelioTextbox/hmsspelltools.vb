@@ -253,6 +253,9 @@ Public Class hmsspelltools
                             ReDim Preserve Me.arrAlwaysIgnore(i1 + 1)
                     End Select
 skipword:
+                    ' Saves the box as its focus loss does; under Mono the box gets no focus back
+                    ' after the dialog, so no focus loss would save the correction.
+                    AssessmentTool.saveRTFUserValue(box, EventArgs.Empty)
                 Next
 
             Catch ex As Exception

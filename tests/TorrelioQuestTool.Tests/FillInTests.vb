@@ -253,7 +253,7 @@ Public Class FillInTests
         Assert.Equal("1", stored(4))
     End Sub
 
-    ''' <summary>Job 31: the spell check (Word stand-in proofing) offers the dictionary word and changes it in the note.</summary>
+    ''' <summary>Job 31: the spell check (Word stand-in proofing) offers the dictionary word and changes it in each note; the corrections are kept on the way to the next process and back.</summary>
     <Fact>
     Public Sub SpellCheckCorrectsAMisspelledWordInANote()
         Dim corrected As String = Nothing
@@ -261,13 +261,19 @@ Public Class FillInTests
         ProgramFixture.RunAnswering({"Change", "OK"},
             Sub()
                 openFillIn()
-                Dim note = CType(paneControl("SQ.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
-                note.Text = "The stakeholder requirments are agreed"
+                Dim strengths = CType(paneControl("SQ.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
+                Dim weakness = CType(paneControl("SQ.P001;NoteWeakness"), TorrelioTextbox.hmstextbox)
+                strengths.Text = "The stakeholder requirments are agreed"
+                weakness.Text = "The plan was revewed"
+                Tool.saveRTFUserValue(strengths, EventArgs.Empty)
+                Tool.saveRTFUserValue(weakness, EventArgs.Empty)
                 dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.checkSpelling())
-                corrected = note.Text
+                MainWindowModule.goToNextProcess()
+                MainWindowModule.goToPreviousProcess()
+                corrected = paneControl("SQ.P001;NoteStrengths").Text & " / " & paneControl("SQ.P001;NoteWeakness").Text
             End Sub)
         Assert.Contains(dialogs, Function(d) d.StartsWith("frm_hmsspelledit"))
-        Assert.Equal("The stakeholder requirements are agreed", corrected)
+        Assert.Equal("The stakeholder requirements are agreed / The plan was reviewed", corrected)
     End Sub
 
     ''' <summary>Job 32: detail level of descriptions and notes, and the font size buttons.</summary>
