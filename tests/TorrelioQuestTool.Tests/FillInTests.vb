@@ -253,7 +253,7 @@ Public Class FillInTests
         Assert.Equal("1", stored(4))
     End Sub
 
-    ''' <summary>Job 31: the spell check (Word stand-in proofing) offers the dictionary word and changes it in the note.</summary>
+    ''' <summary>Job 31: the spell check (Word stand-in proofing) offers the dictionary word and changes it in each note; the corrections are kept on the way to the next process and back.</summary>
     <Fact>
     Public Sub SpellCheckCorrectsAMisspelledWordInANote()
         Dim corrected As String = Nothing
@@ -261,13 +261,19 @@ Public Class FillInTests
         ProgramFixture.RunAnswering({"Change", "OK"},
             Sub()
                 openFillIn()
-                Dim note = CType(paneControl("SQ.X.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
-                note.Text = "The stakeholder requirments are agreed"
+                Dim strengths = CType(paneControl("SQ.X.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
+                Dim weakness = CType(paneControl("SQ.X.P001;NoteWeakness"), TorrelioTextbox.hmstextbox)
+                strengths.Text = "The stakeholder requirments are agreed"
+                weakness.Text = "The plan was revewed"
+                Tool.saveRTFUserValue(strengths, EventArgs.Empty)
+                Tool.saveRTFUserValue(weakness, EventArgs.Empty)
                 dialogs = ProgramFixture.DialogsDuring(Sub() MainWindowModule.checkSpelling())
-                corrected = note.Text
+                MainWindowModule.goToNextProcess()
+                MainWindowModule.goToPreviousProcess()
+                corrected = paneControl("SQ.X.P001;NoteStrengths").Text & " / " & paneControl("SQ.X.P001;NoteWeakness").Text
             End Sub)
         Assert.Contains(dialogs, Function(d) d.StartsWith("frm_hmsspelledit"))
-        Assert.Equal("The stakeholder requirements are agreed", corrected)
+        Assert.Equal("The stakeholder requirements are agreed / The plan was reviewed", corrected)
     End Sub
 
     ''' <summary>Job 32: detail level of descriptions and notes, and the font size buttons.</summary>
@@ -382,17 +388,16 @@ Public Class FillInTests
         Assert.True(CInt(found(4)) > CInt(found(2)), String.Join(" | ", found))
     End Sub
 
-    ''' <summary>Job 36 (licence flag): a boilerplate typed into the list is written to the boilerplate file, and export/import round-trip it.</summary>
+    ''' <summary>Job 36 (licence flag): boilerplates typed into the list are written to the boilerplate file; one dragged into an empty note is saved with it; the list goes to the clipboard and comes back from it.</summary>
     <Fact>
     Public Sub ManagesBoilerplateTextBlocks()
         Dim listFile As String = tempFile("boilerplates.bmq")
-        Dim exportFile As String = tempFile("exported.bmq")
         File.Delete(listFile)
-        File.Delete(exportFile)
         Dim previousPath As String = Nothing
         Dim saved As List(Of String) = Nothing
-        Dim exported As List(Of String) = Nothing
-        ProgramFixture.Run(
+        Dim reloaded As List(Of String) = Nothing
+        Dim note As String = Nothing
+        ProgramFixture.RunAnswering({"OK", "Yes"},
             Sub()
                 previousPath = Tool.UserSettings.BoilerPlatesPath
                 Try
@@ -404,17 +409,30 @@ Public Class FillInTests
                     Dim box = MainWindowModule.ToolBoxDocListBoilerPlatesForC1DockingTab
                     Dim grid = CType(box.Controls.Find("flexGridBoilerPlates", True)(0), C1.Win.C1FlexGrid.C1FlexGrid)
                     editCell(grid, grid.Rows.Count - 1, 1, "Interviews confirmed the practice.")
+                    editCell(grid, grid.Rows.Count - 1, 1, "Work products were shown.")
                     saved = Tool.getBoilerPlates(listFile).BoilerPlatesList.Select(Function(b) b.Text).ToList()
-                    Tool.saveBoilerPlates(box.BoilerPlateList, exportFile)
-                    exported = Tool.getBoilerPlates(exportFile).BoilerPlatesList.Select(Function(b) b.Text).ToList()
+                    ' As at the next start, the list comes from the file with its rich text.
+                    Tool.loadBoilerPlates()
+                    MainWindowModule.loadBoilerPlates()
+                    Dim target As Control = paneControl("SQ.X.P001;NoteStrengths")
+                    target.Focus()
+                    Application.DoEvents()
+                    Dim onDragDrop As MethodInfo = GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    onDragDrop.Invoke(target, {New DragEventArgs(New DataObject(DataFormats.Text, grid(0, 2)), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
+                    note = Tool.GetProcessUserValue("NoteStrengths", "SQ.X.P001")
+                    box.CopyToClipboardStripMenuItem.PerformClick()
+                    box.DeleteListToolStripMenuItem.PerformClick()
+                    box.LoadFromClipboardStripMenuItem.PerformClick()
+                    reloaded = box.BoilerPlateList.Select(Function(b) b.Text).ToList()
                 Finally
                     Tool.UserSettings.BoilerPlatesPath = previousPath
                     ActivationFeatures.initFeatures()
                     Main.updateNewToolBoxBoilerplates(False)
                 End Try
             End Sub)
-        Assert.Contains("Interviews confirmed the practice.", saved)
-        Assert.Equal(saved, exported)
+        Assert.Equal(New String() {"Interviews confirmed the practice.", "Work products were shown."}, saved)
+        Assert.Contains("Interviews confirmed the practice.", note)
+        Assert.Equal(saved, reloaded)
     End Sub
 
     ''' <summary>Job 37 (licence flag): a document typed into the list is stored with the assessment, its broken link is repaired from the assessment's folder, and the list exports and imports.</summary>
@@ -459,7 +477,7 @@ Public Class FillInTests
         Assert.EndsWith(",minutes=" & moved, stored(3))
     End Sub
 
-    ''' <summary>Job 38 (licence flag): an automatic merge of the demo assessment brings its ratings and notes in and lists every process it merged.</summary>
+    ''' <summary>Job 38 (licence flag): an automatic merge of the demo assessment brings its ratings in, combines its notes with the current ones and lists every process it merged.</summary>
     <Fact>
     Public Sub MergesAnotherAssessmentIntoThisOne()
         Dim other As String = demoCopy("merge.ass")
@@ -470,7 +488,11 @@ Public Class FillInTests
                 Try
                     ActivationFeatures.FeatureCanMergeFiles = True
                     openFillIn()
-                    mergeChoices(other, False, Merging.MergeOptions.Priorities.CurrentQuestionnaire)
+                    Dim note = CType(paneControl("SQ.X.P001;NoteStrengths"), TorrelioTextbox.hmstextbox)
+                    note.Text = "Own findings"
+                    Tool.saveRTFUserValue(note, EventArgs.Empty)
+                    mergeChoices(other, True, Merging.MergeOptions.Priorities.CurrentQuestionnaire)
+                    Tool.UserSettings.Merging.CombineNotes = True
                     listed = merge()
                     merged = {Tool.GetUserValue("RatingBPs", "SQ.X.P003", "SQ.X.P003.BP01"), Tool.GetProcessUserValue("NoteStrengths", "SQ.X.P001")}
                 Finally
@@ -478,6 +500,7 @@ Public Class FillInTests
                 End Try
             End Sub)
         Assert.Equal("1", merged(0))
+        Assert.Contains("Own findings", merged(1))
         Assert.Contains("Requirements", merged(1))
         Assert.NotNull(listed)
         Assert.Equal(New String() {"SQ.X.P001", "SQ.X.P002", "SQ.X.P003", "SQ.X.P004"}, listed.ProcessDetails.Keys.ToArray())
