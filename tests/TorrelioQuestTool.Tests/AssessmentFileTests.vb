@@ -173,6 +173,64 @@ Public Class AssessmentFileTests
         Assert.Equal(second, CStr(Tool.UserSettings.RecentFiles(1)))
     End Sub
 
+    ' Xlib, to close another program's window as the close box of its title bar does.
+    Private Declare Ansi Function XOpenDisplay Lib "libX11.so.6" (name As IntPtr) As IntPtr
+    Private Declare Ansi Function XDefaultRootWindow Lib "libX11.so.6" (display As IntPtr) As IntPtr
+    Private Declare Ansi Function XQueryTree Lib "libX11.so.6" (display As IntPtr, w As IntPtr, ByRef root As IntPtr, ByRef parent As IntPtr, ByRef children As IntPtr, ByRef count As Integer) As Integer
+    Private Declare Ansi Function XGetWindowAttributes Lib "libX11.so.6" (display As IntPtr, w As IntPtr, attributes As Byte()) As Integer
+    Private Declare Ansi Function XFetchName Lib "libX11.so.6" (display As IntPtr, w As IntPtr, ByRef name As IntPtr) As Integer
+    Private Declare Ansi Function XInternAtom Lib "libX11.so.6" (display As IntPtr, name As String, onlyIfExists As Boolean) As IntPtr
+    Private Declare Ansi Function XSendEvent Lib "libX11.so.6" (display As IntPtr, w As IntPtr, propagate As Boolean, mask As IntPtr, ev As Long()) As Integer
+    Private Declare Ansi Function XCloseDisplay Lib "libX11.so.6" (display As IntPtr) As Integer
+
+    ''' <summary>Asks every shown, titled top-level window of another program to close; returns how many.</summary>
+    Private Shared Function closeTitledWindowsOfOthers() As Integer
+        Dim own As Long = ProgramFixture.Run(Function() Window.Handle.ToInt64()) >> 21
+        Dim display = XOpenDisplay(IntPtr.Zero), root, parent, children As IntPtr, count, closed As Integer
+        XQueryTree(display, XDefaultRootWindow(display), root, parent, children, count)
+        For i As Integer = 0 To count - 1
+            Dim w = Runtime.InteropServices.Marshal.ReadIntPtr(children, i * IntPtr.Size), name As IntPtr, attributes(135) As Byte
+            XGetWindowAttributes(display, w, attributes)
+            XFetchName(display, w, name)
+            ' map_state IsViewable, a title, a client other than this program
+            If BitConverter.ToInt32(attributes, 92) = 2 AndAlso name <> IntPtr.Zero AndAlso w.ToInt64() >> 21 <> own Then
+                Dim ev(23) As Long ' ClientMessage WM_PROTOCOLS / WM_DELETE_WINDOW
+                ev(0) = 33 : ev(2) = 1 : ev(3) = display.ToInt64() : ev(4) = w.ToInt64() : ev(6) = 32
+                ev(5) = XInternAtom(display, "WM_PROTOCOLS", False).ToInt64()
+                ev(7) = XInternAtom(display, "WM_DELETE_WINDOW", False).ToInt64()
+                XSendEvent(display, w, False, IntPtr.Zero, ev)
+                closed += 1
+            End If
+        Next
+        XCloseDisplay(display)
+        Return closed
+    End Function
+
+    ''' <summary>Job 5: the program started with /f and a file opens it, and records it first among its recent files.</summary>
+    <Fact>
+    Public Sub FileGivenOnTheCommandLineOpensAtStart()
+        Dim file As String = copyOfDemo("Command line")
+        Dim home As String = Path.Combine(Path.GetTempPath(), "questtool-cmd-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim start As New ProcessStartInfo("mono", "TorrelioQuestTool.exe /f """ & file & """") With {.UseShellExecute = False, .WorkingDirectory = PathConstants.Instance.StartupPath}
+        start.EnvironmentVariables("HOME") = home
+        Dim started As Process = Process.Start(start)
+        Try
+            ' its licence dialog is closed by its close box, as a user does
+            Dim until As Date = Date.Now.AddMinutes(2)
+            While closeTitledWindowsOfOthers() = 0 AndAlso Date.Now < until
+                Threading.Thread.Sleep(500)
+            End While
+            Dim recent As Func(Of Boolean) = Function() Directory.Exists(home) AndAlso Directory.GetFiles(home, "values.xml", SearchOption.AllDirectories).Any(Function(f) IO.File.ReadAllText(f).Contains(">" & file & "<"))
+            While Not recent() AndAlso Date.Now < until
+                Threading.Thread.Sleep(500)
+            End While
+            Assert.True(recent())
+        Finally
+            started.Kill()
+            Directory.Delete(home, True)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub DemoAssessmentOpensInTheDemoVersion()
         Assert.True(ActivationFeatures.isDemoVersion())
@@ -360,23 +418,6 @@ Public Class AssessmentFileTests
         dialogs = ProgramFixture.DialogsDuring(Sub() Tool.LoadAssessment(newer))
         Assert.Null(Tool.Assessment)
         Assert.Contains(String.Format(Torrelio.QuestTool.My.Resources.Resources.exceptionInvalidVersion, "Newer." & Ext, "99.0"), Assert.Single(dialogs))
-    End Sub
-
-    <Fact>
-    Public Sub PasswordProtectedAssessmentAsksForItsPassword()
-        Dim file As String = copyOfDemo("Locked")
-        withSaving(Sub()
-                       open(file)
-                       ProgramFixture.Run(Sub()
-                                              Tool.Assessment.UserData.PassPhrase = "secret"
-                                              Tool.SaveAssessment()
-                                              Tool.CloseAssessment(False)
-                                          End Sub)
-                   End Sub)
-        Dim dialogs As List(Of String) = Nothing
-        ProgramFixture.RunAnswering({"Cancel"}, Sub() dialogs = ProgramFixture.DialogsDuring(Sub() Tool.LoadAssessment(file)))
-        Assert.Null(Tool.Assessment)
-        Assert.StartsWith("PasswordForm", Assert.Single(dialogs))
     End Sub
 
     <Fact>

@@ -404,42 +404,46 @@ Public Class ReportTests
 
     <Fact>
     Public Sub IdentifiersNameTheirPartAndTakeParameters()
-        openDemoOnReportStep()
-        ProgramFixture.Run(
-            Sub()
-                Dim idf = Function(text As String) New ReportIdentifier(text, Tool)
-                ' a layout area of a process; the user data id in front is optional
-                Dim layout = idf("P001.BP.PD")
-                Assert.True(layout.IsLayoutIdentifier)
-                Assert.Equal("SQ.X.P001", layout.ProcessId)
-                Assert.Equal("BP.PD", layout.Identifier)
-                Assert.True(idf("SQ.X.P001.PT.ProcessName").IsSpecificIdentifier)
-                ' a rating with its substitutes, general questions (also without the question's id)
-                Assert.True(idf("P001.BP01.RatingBPChar").IsSpecificIdentifier)
-                Assert.True(idf("GQOrganisation.GQ.GQORcompany").IsSpecificIdentifier)
-                Dim shortened = idf("GQORcompany")
-                Assert.True(shortened.IsSpecificIdentifier)
-                Assert.Equal("GQOrganisation.GQ", shortened.ProcessId)
-                Assert.True(idf("GQOrganisation.GQ").IsGeneralQuestion)
-                ' parameters: lower case, their quotes dropped
-                Dim all = idf("AllProcesses show=""Answered"" processlist=P001;P003")
-                Assert.True(all.IsDefaultIdentifier)
-                Assert.Equal("answered", all.ParamList(ReportIdentifierParameters.Show))
-                Assert.Equal("p001;p003", all.ParamList(ReportIdentifierParameters.ProcessList))
-                ' charts: a process chart gets its group, a chart id keeps the one given
-                Dim processChart = idf("P001.ProcessChart")
-                Assert.True(processChart.IsChartsIdentifier)
-                Assert.Equal("PRC.SQ.X.P001", processChart.Identifier)
-                Assert.Equal("PRC", processChart.ParamList(ReportIdentifierParameters.Group))
-                Dim chart = idf("CHART.PAC.ALL group=PAC.ALL")
-                Assert.Equal("PAC.ALL", chart.Identifier)
-                Assert.Equal("pac.all", chart.ParamList(ReportIdentifierParameters.Group))
-                Assert.False(idf("CHART.PAC").IsValid)
-                ' unknown processes and fields
-                Assert.False(idf("P009.PT.ProcessName").IsValid)
-                Assert.False(idf("P001.Unknown").IsValid)
-                Assert.False(idf(" ").IsValid)
-            End Sub)
+        Try
+            openDemoOnReportStep()
+            ProgramFixture.Run(
+                Sub()
+                    Dim idf = Function(text As String) New ReportIdentifier(text, Tool)
+                    ' a layout area of a process; the user data id in front is optional
+                    Dim layout = idf("P001.BP.PD")
+                    Assert.True(layout.IsLayoutIdentifier)
+                    Assert.Equal("SQ.X.P001", layout.ProcessId)
+                    Assert.Equal("BP.PD", layout.Identifier)
+                    Assert.True(idf("SQ.X.P001.PT.ProcessName").IsSpecificIdentifier)
+                    ' a rating with its substitutes, general questions (also without the question's id)
+                    Assert.True(idf("P001.BP01.RatingBPChar").IsSpecificIdentifier)
+                    Assert.True(idf("GQOrganisation.GQ.GQORcompany").IsSpecificIdentifier)
+                    Dim shortened = idf("GQORcompany")
+                    Assert.True(shortened.IsSpecificIdentifier)
+                    Assert.Equal("GQOrganisation.GQ", shortened.ProcessId)
+                    Assert.True(idf("GQOrganisation.GQ").IsGeneralQuestion)
+                    ' parameters: lower case, their quotes dropped
+                    Dim all = idf("AllProcesses show=""Answered"" processlist=P001;P003")
+                    Assert.True(all.IsDefaultIdentifier)
+                    Assert.Equal("answered", all.ParamList(ReportIdentifierParameters.Show))
+                    Assert.Equal("p001;p003", all.ParamList(ReportIdentifierParameters.ProcessList))
+                    ' charts: a process chart gets its group, a chart id keeps the one given
+                    Dim processChart = idf("P001.ProcessChart")
+                    Assert.True(processChart.IsChartsIdentifier)
+                    Assert.Equal("PRC.SQ.X.P001", processChart.Identifier)
+                    Assert.Equal("PRC", processChart.ParamList(ReportIdentifierParameters.Group))
+                    Dim chart = idf("CHART.PAC.ALL group=PAC.ALL")
+                    Assert.Equal("PAC.ALL", chart.Identifier)
+                    Assert.Equal("pac.all", chart.ParamList(ReportIdentifierParameters.Group))
+                    Assert.False(idf("CHART.PAC").IsValid)
+                    ' unknown processes and fields
+                    Assert.False(idf("P009.PT.ProcessName").IsValid)
+                    Assert.False(idf("P001.Unknown").IsValid)
+                    Assert.False(idf(" ").IsValid)
+                End Sub)
+        Finally
+            ActivationFeatures.initFeatures()
+        End Try
     End Sub
 
     <Fact>
