@@ -544,7 +544,7 @@ Namespace C1.Win.C1Ribbon
         Inherits RibbonItem
 
         Private ReadOnly _control As Control
-        Private _menuHost As ToolStripControlHost
+        Private _holder As Panel
 
         Public Sub New(control As Control)
             _control = control
@@ -558,24 +558,25 @@ Namespace C1.Win.C1Ribbon
 
         ''' <summary>
         ''' The menu entry showing the control. The control sits in a panel of its own size, so
-        ''' its Dock setting works, and the entry is kept so reopening a menu reuses it.
+        ''' its Dock setting works. Every opening of a menu gets a new entry around the kept panel:
+        ''' Mono's menu takes the panel out of an entry that is added again, and shows it empty.
         ''' </summary>
         Friend Function MenuHost() As ToolStripControlHost
-            If _menuHost Is Nothing Then
-                Dim holder As New Panel()
-                holder.Size = _control.Size
+            If _holder Is Nothing Then
+                _holder = New Panel()
+                _holder.Size = _control.Size
                 ' A menu sizes its entries by their preferred size; the least size keeps the control's own.
-                holder.MinimumSize = _control.Size
-                holder.Controls.Add(_control)
-                _menuHost = New ToolStripControlHost(holder)
-                ' Mono's host disposes its control when finalized, which can meet the control's
-                ' own finalized buffer and end the process; disposing the menu disposes it instead.
-                GC.SuppressFinalize(_menuHost)
-                _menuHost.AutoSize = False
-                _menuHost.Margin = Padding.Empty
-                _menuHost.Size = holder.Size
+                _holder.MinimumSize = _control.Size
+                _holder.Controls.Add(_control)
             End If
-            Return _menuHost
+            Dim host As New ToolStripControlHost(_holder)
+            ' Mono's host disposes its control when finalized, which can meet the control's
+            ' own finalized buffer and end the process; disposing the menu disposes it instead.
+            GC.SuppressFinalize(host)
+            host.AutoSize = False
+            host.Margin = Padding.Empty
+            host.Size = _holder.Size
+            Return host
         End Function
     End Class
 
