@@ -24,9 +24,8 @@ Partial Public Class MainWindow
         ' that it runs whether or not a rule was updated.
         flexgridAllRules.BeginUpdate()
         flexgridAllRules.SetData(flexgridAllRules.Row, flexgridAllRules.Col, flexgridAllRules.GetData(flexgridAllRules.Row, flexgridAllRules.Col).ToString().Replace(vbCrLf, "<br>"))
-        ' The comment is stored only on the AppliedAt entry of the process shown now. Other
+        ' The comment is stored only on the AppliedAt entry of the row's own process. Other
         ' processes keep their own comments.
-        Dim currentProcessId As String = AssessmentTool.CurrentProcess.ProcessId
         ' Marker rows for rules passed everywhere carry a string in UserData instead of a rule and
         ' are skipped. UserData must not be Nothing here, because ToString is called on it. With
         ' no detail rows there is no detail cell to draw an icon on.
@@ -36,7 +35,7 @@ Partial Public Class MainWindow
             If Not ruleRow Is Nothing Then
                 Dim rule As Rule = ruleRow.RelatedRule
                 Dim appliedAt As AppliedAt = rule.AppliedAtList.Find(Function(a As AppliedAt)
-                                                                         Return a.ProcessId = currentProcessId
+                                                                         Return a.ProcessId = ruleRow.RelatedProcess.ProcessId
                                                                      End Function)
                 ' The comment is read from the grid after the "<br>" replacement. Its being empty
                 ' or not picks the commented or plain icon below.
