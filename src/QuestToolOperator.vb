@@ -343,7 +343,7 @@ Partial Public Class QuestToolOperator
         newUserSettings.Merging.IncludeAttributeRating = CBool(getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyIncludeAttributeRating, "False"))
 
         newUserSettings.Merging.OnlyWhenFirstIsEmpty = CBool(getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyOnlyWhenFirstIsEmpty, "False"))
-        newUserSettings.Merging.PriorityAutoMerge = getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyOnlyWhenFirstIsEmpty, Torrelio.QuestTool.Merging.MergeOptions.Priorities.CurrentQuestionnaire.ToString())
+        newUserSettings.Merging.PriorityAutoMerge = getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyPriortyAutomaticMerge, Torrelio.QuestTool.Merging.MergeOptions.Priorities.CurrentQuestionnaire.ToString())
         newUserSettings.Merging.AppendValuesToFirstProcess = CBool(getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyAppendValuesToFirstProcess, "True"))
         newUserSettings.Merging.WhatToMergeAutomatic = CInt(getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyWhatToMergeAutomatic, "0"))
         newUserSettings.Merging.IncludeGeneralQuestionsAutomatic = CBool(getRegKeyCurrentUser(RegistryName.Path & RegistryMergeName.MergeSubPath, RegistryMergeName.KeyIncludeGeneralQuestionsAutomatic, "False"))
