@@ -1388,7 +1388,13 @@ Public Class MergeOperator
         ' Mono selects nothing on the first SelectAll after a new Rtf; the second selects it all.
         abusedTextbox.SelectAll()
         abusedTextbox.SelectAll()
-        textBox.SelectedRtf = abusedTextbox.SelectedRtf
+        ' An empty box takes the first note as its whole Rtf: under Mono a note without a closing
+        ' paragraph mark loses its line end through SelectedRtf, and the next text joins its line.
+        If textBox.TextLength = 0 Then
+            textBox.Rtf = abusedTextbox.Rtf
+        Else
+            textBox.SelectedRtf = abusedTextbox.SelectedRtf
+        End If
         ' RichTextBox text ends lines with a line feed, the second character of
         ' Environment.NewLine on Windows and all of it on Linux. A newline is added unless the text
         ' already ends with one, so after nonempty text the merge-file part starts on its own line.
