@@ -138,6 +138,9 @@ Public NotInheritable Class GlobalControlsHolder
             ' sees whatever text the previous caller left in it.
             If IsNothing(GCHTemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation) Then
                 GCHTemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation = New RichTextBox
+                ' Its handle is made at once: under Mono a box without one writes one run per
+                ' character, and the formatting set on a part of its text is lost when read back.
+                GCHTemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation.CreateControl()
             End If
             Return GCHTemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation
         End Get
