@@ -664,6 +664,9 @@ Namespace TorrelioTextbox
                     insert = insert.Substring(1)
                 End If
             End If
+            ' An empty box that has not had the focus gets the empty selection the focus gives it
+            ' (afterPredefinedThings); Mono fails on the colour calls of insertText otherwise.
+            If TextLength = 0 Then Me.Select(0, 0)
             If insert.StartsWith("{\rtf") Then
                 insertText(insert, True)
             Else
