@@ -361,9 +361,10 @@ Partial Public Class QuestToolOperator
                 ' SortedList.Remove does nothing when the key is absent, so this line never fails.
                 procBoilerID.Remove("Faktor")
 
-                ' The processes the file does not name are unselected, the ones it names selected.
+                ' The processes the file does not name are unselected, the ones it names selected,
+                ' both through the prepare grid's own check box, so that every view follows.
                 For Each processId As String In QTOSortedProcesses.Values
-                    SaveProcessUserValue(processId, "assessed", "0")
+                    SelectProcessesFromFileinNewAssessment(processId, C1.Win.C1FlexGrid.CheckEnum.Unchecked)
                 Next
                 For Each key As String In procBoilerID.Keys
                     SelectProcessesFromFileinNewAssessment(key.Remove(key.LastIndexOf("."c)))
@@ -380,16 +381,16 @@ Partial Public Class QuestToolOperator
     End Sub
 
 
-    Private Sub SelectProcessesFromFileinNewAssessment(processID As String)
+    Private Sub SelectProcessesFromFileinNewAssessment(processID As String, Optional check As C1.Win.C1FlexGrid.CheckEnum = C1.Win.C1FlexGrid.CheckEnum.Checked)
 
         Dim flexGrid As C1.Win.C1FlexGrid.C1FlexGrid
         flexGrid = MainWindow.PrepareContent.FlexGridAllPrepare
 
-        ' Checks the process's row and saves it as the grid's own check box does.
+        ' Checks (or unchecks) the process's row and saves it as the grid's own check box does.
         For row As Integer = 0 To flexGrid.Rows.Count - 1
             If CStr(flexGrid.Item(row, 3)) = processID Then
                 flexGrid.Row = row
-                flexGrid.SetCellCheck(row, 0, C1.Win.C1FlexGrid.CheckEnum.Checked)
+                flexGrid.SetCellCheck(row, 0, check)
                 FlexGridGui.saveProcessUserValue(flexGrid, New C1.Win.C1FlexGrid.RowColEventArgs(row, 0))
             End If
         Next
