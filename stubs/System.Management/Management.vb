@@ -1,7 +1,8 @@
 ' Stands in for System.Management (Windows Management Instrumentation, WMI), a Windows service
 ' that can't be had here. Only what the program asks of it: "SELECT * FROM Win32_process" (Name,
 ' ProcessId) and "Select * from Win32_Processor" (Name, CurrentClockSpeed), answered from this
-' machine's /proc: the running processes, and the processors of /proc/cpuinfo.
+' machine's /proc: the running processes, and the processors of /proc/cpuinfo (and lscpu and
+' cpufreq where it names no model, as on Arm).
 Namespace System.Management
 
     ''' <summary>Runs a "SELECT * FROM class" query on this machine.</summary>
@@ -49,8 +50,13 @@ Namespace System.Management
             Return list
         End Function
 
-        ''' <summary>One object per physical processor (socket), as WMI lists them: model name and clock speed in MHz.</summary>
+        ''' <summary>
+        ''' One object per physical processor (socket), as WMI lists them: model name and clock speed
+        ''' in MHz. Where /proc/cpuinfo names no model, as on an Arm machine, lscpu names it, and the
+        ''' speed is cpufreq's maximum; a speed the machine doesn't give stays empty, as in WMI.
+        ''' </summary>
         Private Shared Function processors() As List(Of ManagementObject)
+            Const maxFrequency As String = "/sys/devices/system/cpu/cpu0/cpufreq/cpuinfo_max_freq"
             Dim list As New List(Of ManagementObject)
             Dim sockets As New HashSet(Of String)
             ' Blocks of "key : value" lines, one block per logical processor.
@@ -61,12 +67,38 @@ Namespace System.Management
                     If colon > 0 Then fields(line.Substring(0, colon).Trim()) = line.Substring(colon + 1).Trim()
                 Next
                 Dim socket As String = If(fields.ContainsKey("physical id"), fields("physical id"), "0")
-                If Not fields.ContainsKey("model name") OrElse Not sockets.Add(socket) Then Continue For
-                Dim speed As UInteger = 0
-                If fields.ContainsKey("cpu MHz") Then speed = CUInt(Math.Round(Double.Parse(fields("cpu MHz"), Globalization.CultureInfo.InvariantCulture)))
-                list.Add(New ManagementObject(New Dictionary(Of String, Object) From {{"Name", fields("model name")}, {"CurrentClockSpeed", speed}}))
+                If sockets.Contains(socket) Then Continue For
+                Dim name As String = Nothing
+                If fields.ContainsKey("model name") Then
+                    name = fields("model name")
+                ElseIf fields.ContainsKey("processor") Then
+                    name = lscpuModelName()
+                End If
+                If name Is Nothing Then Continue For
+                sockets.Add(socket)
+                Dim speed As Object = Nothing
+                If fields.ContainsKey("cpu MHz") Then
+                    speed = CUInt(Math.Round(Double.Parse(fields("cpu MHz"), Globalization.CultureInfo.InvariantCulture)))
+                ElseIf File.Exists(maxFrequency) Then
+                    speed = CUInt(Long.Parse(File.ReadAllText(maxFrequency).Trim()) \ 1000)
+                End If
+                list.Add(New ManagementObject(New Dictionary(Of String, Object) From {{"Name", name}, {"CurrentClockSpeed", speed}}))
             Next
             Return list
+        End Function
+
+        ''' <summary>The "Model name" line that lscpu prints, or Nothing where it prints none.</summary>
+        Private Shared Function lscpuModelName() As String
+            Dim start As New ProcessStartInfo("lscpu") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            start.EnvironmentVariables("LC_ALL") = "C"
+            Using lscpu As Process = Process.Start(start)
+                Dim output As String = lscpu.StandardOutput.ReadToEnd()
+                lscpu.WaitForExit()
+                For Each line As String In output.Split(ChrW(10))
+                    If line.StartsWith("Model name:") Then Return line.Substring("Model name:".Length).Trim()
+                Next
+            End Using
+            Return Nothing
         End Function
     End Class
 

@@ -594,8 +594,11 @@ Public Class OptionsAndLicenceTests
         Assert.Equal(PathConstants.Instance.StartupPath, info.lblPathsInstallPath.Text)
         Assert.Equal(PathConstants.Instance.DefaultQuestionnairePath, info.lblPathsQuestionnairePath.Text)
         Assert.Contains(Environment.Version.ToString(), info.lblSystemInfoFrameworkInfo.Text)
-        ' a processor with its clock speed, not the note that none could be read
-        Assert.Matches(" - \d+(\.\d+)? GHz", info.lblSystemInfoProcessorInfo.Text)
+        ' this machine's processor, as lscpu names it on x86 and Arm alike, not the note that none could be read
+        Dim lscpu As New ProcessStartInfo("lscpu") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        lscpu.EnvironmentVariables("LC_ALL") = "C"
+        Dim model As String = Process.Start(lscpu).StandardOutput.ReadToEnd().Split(ChrW(10)).First(Function(l) l.StartsWith("Model name:")).Substring(11).Trim()
+        Assert.Contains(model & " - ", info.lblSystemInfoProcessorInfo.Text)
         Assert.Contains(info.lblToolInfoVersion.Text, copied)
         Assert.Contains(PathConstants.Instance.StartupPath, copied)
         Assert.Contains(Environment.OSVersion.VersionString, copied)
