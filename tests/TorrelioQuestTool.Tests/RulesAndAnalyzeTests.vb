@@ -146,7 +146,7 @@ Public Class RulesAndAnalyzeTests
     Public Sub OverriddenAndCommentedRuleResultsAreKeptAfterSaveAndOpen()
         Try
             OpenDemoWithRuleChecker()
-            ' REQ.2 is the process shown, which keeps the comments typed in the result list
+            ' REQ.2 is the process shown; a comment typed in the result list is kept on its row's process
             ProgramFixture.Run(Sub()
                                    MainWindowModule.AssessmentTool.LoadCurrentFillInProcess("SQ.X.P002")
                                    Click(Main.ribbonButtonRuleCheckAllProcesses)
