@@ -192,8 +192,8 @@ Public Class AssessmentFileTests
             Dim w = Runtime.InteropServices.Marshal.ReadIntPtr(children, i * IntPtr.Size), name As IntPtr, attributes(135) As Byte
             XGetWindowAttributes(display, w, attributes)
             XFetchName(display, w, name)
-            ' map_state IsViewable, a title, a client other than this program
-            If BitConverter.ToInt32(attributes, 92) = 2 AndAlso name <> IntPtr.Zero AndAlso w.ToInt64() >> 21 <> own Then
+            ' map_state IsViewable, a title (the splash's is empty), a client other than this program
+            If BitConverter.ToInt32(attributes, 92) = 2 AndAlso name <> IntPtr.Zero AndAlso Runtime.InteropServices.Marshal.PtrToStringAnsi(name) <> "" AndAlso w.ToInt64() >> 21 <> own Then
                 Dim ev(23) As Long ' ClientMessage WM_PROTOCOLS / WM_DELETE_WINDOW
                 ev(0) = 33 : ev(2) = 1 : ev(3) = display.ToInt64() : ev(4) = w.ToInt64() : ev(6) = 32
                 ev(5) = XInternAtom(display, "WM_PROTOCOLS", False).ToInt64()
