@@ -13,8 +13,16 @@ case "${LANG:-C}" in C|C.*|POSIX) export LANG=en_GB.UTF-8 ;; esac
 cd tests/TorrelioQuestTool.Tests/bin/Release/net48
 # The runner sits beside the program's files, so the program finds its data at its start path.
 cp "$(dirname "$runner")"/* .
-if [ -n "${DISPLAY:-}" ]; then
-  mono xunit.console.exe TorrelioQuestTool.Tests.dll -parallel none -noshadow
-else
-  xvfb-run -a -s "-screen 0 1600x1000x24" mono xunit.console.exe TorrelioQuestTool.Tests.dll -parallel none -noshadow
+tests=(timeout -k 30 900 mono xunit.console.exe TorrelioQuestTool.Tests.dll -parallel none -noshadow)
+[ -n "${DISPLAY:-}" ] || tests=(xvfb-run -a -s "-screen 0 1600x1000x24" "${tests[@]}")
+# Mono's drawing library (libgdiplus with fontconfig) is not safe when one thread frees fonts while
+# another draws; now and then the runner dies of it natively, or hangs in Mono's crash reporter.
+# A run that ends by a signal or the time limit, not by a failed test, is run once more.
+status=0
+"${tests[@]}" || status=$?
+if [ "$status" -ge 124 ]; then
+  echo "The test runner ended with status $status, not by a failed test; running the tests once more."
+  status=0
+  "${tests[@]}" || status=$?
 fi
+exit "$status"
