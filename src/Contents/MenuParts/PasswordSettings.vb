@@ -117,6 +117,10 @@ Public Class PasswordSettings
             AssessmentTool.Assessment.UserData.PassPhrase = passPhrase
             lblPasswordInfo.Text = String.Format(My.Resources.passwdEditedMsgText, passAction, Environment.NewLine)
             lblPasswordInfo.ForeColor = Me._ColorOK
+            Try
+                AssessmentTool.CurrentAssessmentUserValueChanged = True
+            Catch ex As Exception
+            End Try
             initPassword()
             Me.Refresh()
         Else
