@@ -951,13 +951,26 @@ Namespace TorrelioTextbox
                 Dim temphmsrtf As RichTextBox = GuiParsing.GlobalControlsHolder.TemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation
                 temphmsrtf.Rtf = Rtf
                 temphmsrtf.Select(mysplitpos, mysplitlen)
-                For i As Integer = 0 To mysplitlen - 1
-                    temphmsrtf.Select(mysplitpos + i, 1)
-                    If selectIt Then
-                        temphmsrtf.SelectionFont = New Font(temphmsrtf.SelectionFont, temphmsrtf.SelectionFont.Style Or baseFontStyle)
-                    Else
-                        temphmsrtf.SelectionFont = New Font(temphmsrtf.SelectionFont, temphmsrtf.SelectionFont.Style And Not baseFontStyle)
+                ' Each run of neighbouring characters in one font gets the style change at once: Mono
+                ' writes one RTF run per character changed alone, and misreads a row of such runs.
+                Dim runStart As Integer = mysplitpos
+                Dim runFont As Font = Nothing
+                For i As Integer = mysplitpos To mysplitpos + mysplitlen
+                    Dim charFont As Font = Nothing
+                    If i < mysplitpos + mysplitlen Then
+                        temphmsrtf.Select(i, 1)
+                        charFont = temphmsrtf.SelectionFont
                     End If
+                    If runFont IsNot Nothing AndAlso Not runFont.Equals(charFont) Then
+                        temphmsrtf.Select(runStart, i - runStart)
+                        If selectIt Then
+                            temphmsrtf.SelectionFont = New Font(runFont, runFont.Style Or baseFontStyle)
+                        Else
+                            temphmsrtf.SelectionFont = New Font(runFont, runFont.Style And Not baseFontStyle)
+                        End If
+                        runStart = i
+                    End If
+                    runFont = charFont
                 Next
                 Rtf = temphmsrtf.Rtf
                 Me.Select(mysplitpos, mysplitlen)
