@@ -4,6 +4,8 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build src/TorrelioQuestTool.vbproj -c Release -nologo
 export MONO_IOMAP=all
+# The desktop programs that the program starts by name (explorer.exe, WINWORD.EXE, POWERPNT.EXE).
+export PATH="$PWD/stubs/desktop:$PATH"
 # A desktop has a locale; without one Mono gives the invariant culture, which the program cannot use.
 case "${LANG:-C}" in C|C.*|POSIX) export LANG=en_GB.UTF-8 ;; esac
 cd src/bin/Release/net48

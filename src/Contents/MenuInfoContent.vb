@@ -234,7 +234,8 @@ Public Class MenuInfoContent
         If Not IsNothing(lbl.Tag) Then
             Dim strText As String = lbl.Tag.ToString
             If IO.Directory.Exists(strText) Then
-                Process.Start("explorer.exe", strText)
+                ' Mono reads the arguments as a shell does, where a closing backslash is an unfinished escape.
+                Process.Start("explorer.exe", strText.TrimEnd("\"c))
             End If
         End If
     End Sub
