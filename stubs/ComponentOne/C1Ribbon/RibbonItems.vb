@@ -491,6 +491,9 @@ Namespace C1.Win.C1Ribbon
         ''' <summary>The drop-down this menu opens, kept so hosted controls are not disposed.</summary>
         Friend MenuDropDown As ToolStripDropDownMenu
 
+        ''' <summary>The window this menu's page shows in, when the menu is a page.</summary>
+        Friend PageWindow As Form
+
         Public Event DropDown As EventHandler
 
         Public Sub New()
@@ -556,12 +559,8 @@ Namespace C1.Win.C1Ribbon
             End Get
         End Property
 
-        ''' <summary>
-        ''' The menu entry showing the control. The control sits in a panel of its own size, so
-        ''' its Dock setting works. Every opening of a menu gets a new entry around the kept panel:
-        ''' Mono's menu takes the panel out of an entry that is added again, and shows it empty.
-        ''' </summary>
-        Friend Function MenuHost() As ToolStripControlHost
+        ''' <summary>The panel of the control's own size that holds it, so its Dock setting works.</summary>
+        Friend Function Holder() As Panel
             If _holder Is Nothing Then
                 _holder = New Panel()
                 _holder.Size = _control.Size
@@ -569,7 +568,16 @@ Namespace C1.Win.C1Ribbon
                 _holder.MinimumSize = _control.Size
                 _holder.Controls.Add(_control)
             End If
-            Dim host As New ToolStripControlHost(_holder)
+            Return _holder
+        End Function
+
+        ''' <summary>
+        ''' The menu entry showing the control in its panel. Every opening of a menu gets a new entry
+        ''' around the kept panel: Mono's menu takes the panel out of an entry that is added again,
+        ''' and shows it empty.
+        ''' </summary>
+        Friend Function MenuHost() As ToolStripControlHost
+            Dim host As New ToolStripControlHost(Holder())
             ' Mono's host disposes its control when finalized, which can meet the control's
             ' own finalized buffer and end the process; disposing the menu disposes it instead.
             GC.SuppressFinalize(host)

@@ -473,6 +473,10 @@ Namespace C1.Win.C1Ribbon
                 AddHandler entry.DropDownOpening,
                     Sub(s, e)
                         menu.OnDropDown()
+                        If IsPage(menu) Then
+                            OpenPage(menu, entry)
+                            Return
+                        End If
                         entry.DropDownItems.Clear()
                         For Each child As RibbonItem In menu.Items
                             If Not child.Visible Then Continue For
@@ -481,6 +485,7 @@ Namespace C1.Win.C1Ribbon
                             Next
                         Next
                     End Sub
+                AddHandler entry.DropDown.Opening, Sub(s, e) e.Cancel = IsPage(menu)
                 Yield entry
             ElseIf TypeOf item Is RibbonListItem Then
                 Dim list As RibbonListItem = DirectCast(item, RibbonListItem)
@@ -504,6 +509,7 @@ Namespace C1.Win.C1Ribbon
 
         Private Shared Function MenuEntry(item As RibbonItem, enabled As Boolean) As ToolStripMenuItem
             Dim entry As New ToolStripMenuItem(DisplayText(item))
+            AddHandler entry.MouseEnter, Sub(s, e) If s IsNot _pageEntry Then ClosePage(Nothing, Nothing)
             entry.Enabled = enabled
             If item.LargeImage IsNot Nothing Then
                 entry.Image = item.LargeImage
@@ -516,6 +522,111 @@ Namespace C1.Win.C1Ribbon
             If entry.ToolTipText = "" AndAlso button IsNot Nothing Then entry.ToolTipText = button.Description
             Return entry
         End Function
+
+        ''' <summary>The window of the open page, the menu entry that opened it and the menu showing that entry.</summary>
+        Private Shared _page As Form
+        Private Shared _pageEntry As ToolStripMenuItem
+        Private Shared _pageMenu As ToolStripDropDown
+        Private Shared ReadOnly _pageClicks As New PageClicks()
+
+        ''' <summary>
+        ''' A page is a menu made only of hosted controls (e.g. an options page). It opens in a window
+        ''' of its own where its sub-menu would: Mono's menus take a form for the top-level control
+        ''' of a control that gets a key, and a drop-down is none.
+        ''' </summary>
+        Private Shared Function IsPage(menu As RibbonMenu) As Boolean
+            Dim shown As List(Of RibbonItem) = menu.Items.Where(Function(i) i.Visible).ToList()
+            Return shown.Count > 0 AndAlso shown.All(Function(i) TypeOf i Is RibbonControlHost)
+        End Function
+
+        ''' <summary>Shows the menu's page beside its entry, in front of the main window, until the menu closes.</summary>
+        Private Shared Sub OpenPage(menu As RibbonMenu, entry As ToolStripMenuItem)
+            ClosePage(Nothing, Nothing)
+            If menu.PageWindow Is Nothing Then
+                menu.PageWindow = New MenuPageWindow() With {.Font = entry.Font}
+                Dim height As Integer = 0
+                For Each host As RibbonControlHost In menu.Items.Where(Function(i) i.Visible)
+                    Dim holder As Panel = host.Holder()
+                    holder.Location = New Point(0, height)
+                    height += holder.Height
+                    menu.PageWindow.Width = Math.Max(menu.PageWindow.Width, holder.Width)
+                    menu.PageWindow.Controls.Add(holder)
+                Next
+                menu.PageWindow.Height = height
+            End If
+            _pageMenu = DirectCast(entry.Owner, ToolStripDropDown)
+            RemoveHandler _pageMenu.Closing, AddressOf KeepPage
+            AddHandler _pageMenu.Closing, AddressOf KeepPage
+            RemoveHandler _pageMenu.Closed, AddressOf ClosePage
+            AddHandler _pageMenu.Closed, AddressOf ClosePage
+            Dim place As Point = _pageMenu.PointToScreen(New Point(entry.Bounds.Right, entry.Bounds.Top))
+            Dim area As Rectangle = Screen.FromPoint(place).WorkingArea
+            menu.PageWindow.Location = New Point(Math.Max(area.Left, Math.Min(place.X, area.Right - menu.PageWindow.Width)),
+                                                 Math.Max(area.Top, Math.Min(place.Y, area.Bottom - menu.PageWindow.Height)))
+            Dim top As Object = menu
+            While TypeOf top Is RibbonItem
+                top = DirectCast(top, RibbonItem).Parent
+            End While
+            _page = menu.PageWindow
+            _pageEntry = entry
+            _page.Show(TryCast(top, Control)?.FindForm())
+            _page.BringToFront()
+            Application.AddMessageFilter(_pageClicks)
+        End Sub
+
+        ''' <summary>A click or a change of focus into the open page keeps its menu open.</summary>
+        Private Shared Sub KeepPage(sender As Object, e As ToolStripDropDownClosingEventArgs)
+            If (e.CloseReason = ToolStripDropDownCloseReason.AppClicked OrElse e.CloseReason = ToolStripDropDownCloseReason.AppFocusChange) AndAlso
+                _page IsNot Nothing AndAlso _page.Bounds.Contains(Control.MousePosition) Then e.Cancel = True
+        End Sub
+
+        Private Shared Sub ClosePage(sender As Object, e As ToolStripDropDownClosedEventArgs)
+            If _page IsNot Nothing Then _page.Hide()
+            Application.RemoveMessageFilter(_pageClicks)
+            _page = Nothing
+            _pageEntry = Nothing
+        End Sub
+
+        ''' <summary>
+        ''' Mono's open menu holds the keys and drops those for a control outside any menu. A click
+        ''' into the open page takes them back from the menu with Mono's own call, as a click outside
+        ''' a menu does; a click outside both the page and its menu closes the menu and the page.
+        ''' </summary>
+        Private NotInheritable Class PageClicks
+            Implements IMessageFilter
+
+            Private Shared ReadOnly ReleaseKeys As Reflection.MethodInfo =
+                GetType(ToolStripManager).GetMethod("SetActiveToolStrip", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                ' WM_LBUTTONDOWN and WM_RBUTTONDOWN.
+                If _page Is Nothing OrElse (m.Msg <> &H201 AndAlso m.Msg <> &H204) Then Return False
+                If _page.Bounds.Contains(Control.MousePosition) Then
+                    ReleaseKeys?.Invoke(Nothing, {Nothing, False})
+                ElseIf Not _pageMenu.Bounds.Contains(Control.MousePosition) Then
+                    _pageMenu.Close(ToolStripDropDownCloseReason.AppClicked)
+                End If
+                Return False
+            End Function
+        End Class
+    End Class
+
+    ''' <summary>The borderless window a page of a menu shows in; it opens without taking the focus.</summary>
+    Friend Class MenuPageWindow
+        Inherits Form
+
+        Public Sub New()
+            FormBorderStyle = FormBorderStyle.None
+            ShowInTaskbar = False
+            StartPosition = FormStartPosition.Manual
+            Size = Size.Empty
+        End Sub
+
+        Protected Overrides ReadOnly Property ShowWithoutActivation As Boolean
+            Get
+                Return True
+            End Get
+        End Property
     End Class
 
 End Namespace
