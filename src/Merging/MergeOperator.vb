@@ -1369,19 +1369,6 @@ Public Class MergeOperator
         Dim textBox As RichTextBox = GlobalControlsHolder.TemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation
         Dim abusedTextbox As RichTextBox = GlobalControlsHolder.TemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperationTheSecond
         textBox.Text = ""
-        'First check if both have to be separated by prefix...
-        If options.AppendPrefixToNotes AndAlso Not String.IsNullOrEmpty(options.PrefixCurrent) AndAlso Not String.IsNullOrEmpty(firstRTFValue) Then
-
-            'add prefix text in bold at the end of the text
-            textBox.Select(textBox.Text.Length, 1)
-            textBox.SelectionColor = userTextColor
-            textBox.SelectionFont = New Font(textBox.Font.FontFamily, CInt(AssTool.ToolSettings.DesignSettings.FillInPaneUserFieldFontSize), FontStyle.Bold)
-            Dim prefix As String = options.PrefixCurrent
-            If Not prefix.EndsWith(":") Then
-                prefix += ":"
-            End If
-            textBox.SelectedText = prefix & System.Environment.NewLine
-        End If
         'add firstRTFValue to the text
         textBox.Select(textBox.Text.Length, 1)
         abusedTextbox.Rtf = firstRTFValue
@@ -1394,6 +1381,19 @@ Public Class MergeOperator
             textBox.Rtf = abusedTextbox.Rtf
         Else
             textBox.SelectedRtf = abusedTextbox.SelectedRtf
+        End If
+        ' Then the current prefix goes in front of the first note, which went into the empty box whole.
+        If options.AppendPrefixToNotes AndAlso Not String.IsNullOrEmpty(options.PrefixCurrent) AndAlso Not String.IsNullOrEmpty(firstRTFValue) Then
+
+            'add prefix text in bold at the start of the text, before the first note
+            textBox.Select(0, 0)
+            textBox.SelectionColor = userTextColor
+            textBox.SelectionFont = New Font(textBox.Font.FontFamily, CInt(AssTool.ToolSettings.DesignSettings.FillInPaneUserFieldFontSize), FontStyle.Bold)
+            Dim prefix As String = options.PrefixCurrent
+            If Not prefix.EndsWith(":") Then
+                prefix += ":"
+            End If
+            textBox.SelectedText = prefix & System.Environment.NewLine
         End If
         ' RichTextBox text ends lines with a line feed, the second character of
         ' Environment.NewLine on Windows and all of it on Linux. A newline is added unless the text
