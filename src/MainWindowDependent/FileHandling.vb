@@ -42,8 +42,8 @@ Namespace MainWindowDependent
                         isAlreadyInQuestionnairePath = False
                         'check for data in questionnaire folder
                         For Each qPath As QuestPathItem In assTool.UserSettings.QuestionnairePaths
-                            Dim pathInList() As String = newPath.Split("\".ToCharArray)
-                            Dim toBeInsertedPath() As String = qPath.Path.Split("\".ToCharArray)
+                            Dim pathInList() As String = newPath.Split("\/".ToCharArray)
+                            Dim toBeInsertedPath() As String = qPath.Path.Split("\/".ToCharArray)
                             ' Stored paths end in "\Questionnaires", so their second-to-last
                             ' segment is the "Questionnaires_x" folder compared against here.
                             If pathInList(pathInList.Length - 1) = toBeInsertedPath(toBeInsertedPath.Length - 2) Then
@@ -77,7 +77,11 @@ Namespace MainWindowDependent
                     Dim fiArr As FileInfo() = di.GetFiles("*.*")
                     Dim fri As FileInfo
                     For Each fri In fiArr
-                        File.Copy(System.IO.Path.Combine(fri.FullName), newPath & "\" & System.IO.Path.Combine(fri.Name), True)
+                        ' No file is copied onto itself (the installed folder in the demo version):
+                        ' Windows refuses that copy, and Mono empties the file first.
+                        If System.IO.Path.GetFullPath(newPath & "\" & fri.Name) <> System.IO.Path.GetFullPath(fri.FullName) Then
+                            File.Copy(System.IO.Path.Combine(fri.FullName), newPath & "\" & System.IO.Path.Combine(fri.Name), True)
+                        End If
                     Next fri
                 Catch ex As Exception
                     Logger.log(Me).Debug("Could not create folder for the tool's resources ... " & newPath)
