@@ -747,6 +747,20 @@ Public Class MainWindowGui
                 setDockingTabColors(newStyle)
             End If
         End If
+        ' Mono's bindings do not follow PropertyChanged, so the main window's controls, the step
+        ' contents shown or not, read their bound colours and fonts again.
+        For Each content As Control In {MainWindow, MainWindow.PrepareContent, MainWindow.FillinContent, MainWindow.AnalyzeContent, MainWindow.ReportsContent}
+            readBindings(content)
+        Next
+    End Sub
+
+    Private Sub readBindings(boundControl As Control)
+        For Each controlBinding As Binding In boundControl.DataBindings
+            controlBinding.ReadValue()
+        Next
+        For Each child As Control In boundControl.Controls
+            readBindings(child)
+        Next
     End Sub
 
     Private Sub setDockingTabColors(dockvisualstyle As C1.Win.C1Command.VisualStyle)
