@@ -1372,17 +1372,11 @@ Public Class MergeOperator
         'add firstRTFValue to the text
         textBox.Select(textBox.Text.Length, 1)
         abusedTextbox.Rtf = firstRTFValue
-        ' Mono selects nothing on the first SelectAll after a new Rtf; the second selects it all.
         abusedTextbox.SelectAll()
-        abusedTextbox.SelectAll()
-        ' An empty box takes the first note as its whole Rtf: under Mono a note without a closing
+        ' The empty box takes the first note as its whole Rtf: under Mono a note without a closing
         ' paragraph mark loses its line end through SelectedRtf, and the next text joins its line.
-        If textBox.TextLength = 0 Then
-            textBox.Rtf = abusedTextbox.Rtf
-        Else
-            textBox.SelectedRtf = abusedTextbox.SelectedRtf
-        End If
-        ' Then the current prefix goes in front of the first note, which went into the empty box whole.
+        textBox.Rtf = abusedTextbox.Rtf
+        ' Then the current prefix goes in front of the first note.
         If options.AppendPrefixToNotes AndAlso Not String.IsNullOrEmpty(options.PrefixCurrent) AndAlso Not String.IsNullOrEmpty(firstRTFValue) Then
 
             'add prefix text in bold at the start of the text, before the first note
@@ -1394,6 +1388,8 @@ Public Class MergeOperator
                 prefix += ":"
             End If
             textBox.SelectedText = prefix & System.Environment.NewLine
+            ' Back to the end, where the line end below and the merge-file part go.
+            textBox.Select(textBox.TextLength, 0)
         End If
         ' RichTextBox text ends lines with a line feed, the second character of
         ' Environment.NewLine on Windows and all of it on Linux. A newline is added unless the text
