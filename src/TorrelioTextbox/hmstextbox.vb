@@ -896,7 +896,7 @@ Namespace TorrelioTextbox
             'To much work
         End Sub
         Private Sub fett(ByVal sender As Object, ByVal e As EventArgs)
-            If (SelectionFont.Style And FontStyle.Bold) = FontStyle.Bold Then
+            If selectionHasStyle(FontStyle.Bold) Then
                 formatSelectedText(FontStyle.Bold, False)
             Else
                 formatSelectedText(FontStyle.Bold, True)
@@ -904,7 +904,7 @@ Namespace TorrelioTextbox
         End Sub
 
         Private Sub italic(ByVal sender As Object, ByVal e As EventArgs)
-            If ((SelectionFont.Style And FontStyle.Italic) = FontStyle.Italic) Then
+            If selectionHasStyle(FontStyle.Italic) Then
                 formatSelectedText(FontStyle.Italic, False)
             Else
                 formatSelectedText(FontStyle.Italic, True)
@@ -912,12 +912,27 @@ Namespace TorrelioTextbox
         End Sub
 
         Private Sub underline(ByVal sender As Object, ByVal e As EventArgs)
-            If (SelectionFont.Style And FontStyle.Underline) = FontStyle.Underline Then
+            If selectionHasStyle(FontStyle.Underline) Then
                 formatSelectedText(FontStyle.Underline, False)
             Else
                 formatSelectedText(FontStyle.Underline, True)
             End If
         End Sub
+
+        ''' <summary>
+        ''' Whether every character of the selection has the style. Mono gives no SelectionFont for a
+        ''' selection over runs of different style, where Windows gives the styles that they share.
+        ''' </summary>
+        Private Function selectionHasStyle(ByVal style As FontStyle) As Boolean
+            If SelectionFont IsNot Nothing Then Return (SelectionFont.Style And style) = style
+            Dim temphmsrtf As RichTextBox = GuiParsing.GlobalControlsHolder.TemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation
+            temphmsrtf.Rtf = Rtf
+            For i As Integer = SelectionStart To SelectionStart + SelectionLength - 1
+                temphmsrtf.Select(i, 1)
+                If temphmsrtf.SelectionFont Is Nothing OrElse (temphmsrtf.SelectionFont.Style And style) <> style Then Return False
+            Next
+            Return True
+        End Function
 
         Private Sub resetFormatting(ByVal sender As Object, ByVal e As EventArgs)
             Dim resetFont As New hmstextbox, hmspos As Integer, hmslen As Integer
