@@ -30,6 +30,19 @@ Namespace TorrelioTextbox
         End Property
 
         ''' <summary>
+        ''' Makes the box's window. Mono then gives all the text the box's font, also when a new
+        ''' border makes the window again; Windows keeps the text's formats, so they are set back.
+        ''' </summary>
+        Protected Overrides Sub CreateHandle()
+            Dim keep As String = If(IsMono, MyBase.Rtf, Nothing)
+            Dim links As New List(Of KeyValuePair(Of Integer, Integer))(_links)
+            MyBase.CreateHandle()
+            If keep Is Nothing Then Return
+            Rtf = keep
+            _links = links
+        End Sub
+
+        ''' <summary>
         ''' Marks the current selection as a link (True) or removes the links it overlaps (False).
         ''' </summary>
         Public Sub SetSelectionLink(ByVal link As Boolean)
