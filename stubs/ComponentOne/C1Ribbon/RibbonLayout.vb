@@ -472,6 +472,9 @@ Namespace C1.Win.C1Ribbon
                 entry.DropDownItems.Add(New ToolStripSeparator())
                 AddHandler entry.DropDownOpening,
                     Sub(s, e)
+                        ' While a page is open, its entry does not open it again and another entry
+                        ' waits until the mouse rests on it (Mono opens a sub-menu at once on hover).
+                        If _page IsNot Nothing Then Return
                         menu.OnDropDown()
                         If IsPage(menu) Then
                             OpenPage(menu, entry)
@@ -485,7 +488,7 @@ Namespace C1.Win.C1Ribbon
                             Next
                         Next
                     End Sub
-                AddHandler entry.DropDown.Opening, Sub(s, e) e.Cancel = IsPage(menu)
+                AddHandler entry.DropDown.Opening, Sub(s, e) e.Cancel = IsPage(menu) OrElse _page IsNot Nothing
                 Yield entry
             ElseIf TypeOf item Is RibbonListItem Then
                 Dim list As RibbonListItem = DirectCast(item, RibbonListItem)
@@ -509,7 +512,8 @@ Namespace C1.Win.C1Ribbon
 
         Private Shared Function MenuEntry(item As RibbonItem, enabled As Boolean) As ToolStripMenuItem
             Dim entry As New ToolStripMenuItem(DisplayText(item))
-            AddHandler entry.MouseEnter, Sub(s, e) If s IsNot _pageEntry Then ClosePage(Nothing, Nothing)
+            AddHandler entry.MouseEnter, Sub(s, e) RestOn(entry, False)
+            AddHandler entry.MouseDown, Sub(s, e) RestOn(entry, True)
             entry.Enabled = enabled
             If item.LargeImage IsNot Nothing Then
                 entry.Image = item.LargeImage
@@ -572,6 +576,29 @@ Namespace C1.Win.C1Ribbon
             _page.Show(TryCast(top, Control)?.FindForm())
             _page.BringToFront()
             Application.AddMessageFilter(_pageClicks)
+        End Sub
+
+        ''' <summary>
+        ''' The entry the mouse is on while a page is open. It closes the page, and opens its own
+        ''' sub-menu or page, when it is pressed or the mouse has stayed on it for the menu delay, so the
+        ''' way from an entry to its page may cross other entries. Mono's delay is 0; Windows' is 400 ms.
+        ''' </summary>
+        Private Shared _restEntry As ToolStripMenuItem
+        Private Shared WithEvents _rest As New Timer() With {.Interval = If(SystemInformation.MenuShowDelay > 0, SystemInformation.MenuShowDelay, 400)}
+
+        Private Shared Sub RestOn(entry As ToolStripMenuItem, pressed As Boolean)
+            _rest.Stop()
+            _restEntry = entry
+            If _page Is Nothing OrElse entry Is _pageEntry Then Return
+            If pressed Then Rested(Nothing, Nothing) Else _rest.Start()
+        End Sub
+
+        Private Shared Sub Rested(sender As Object, e As EventArgs) Handles _rest.Tick
+            _rest.Stop()
+            Dim owner As ToolStrip = _restEntry.Owner
+            If _page Is Nothing OrElse owner Is Nothing OrElse Not _restEntry.Bounds.Contains(owner.PointToClient(Control.MousePosition)) Then Return
+            ClosePage(Nothing, Nothing)
+            If _restEntry.HasDropDownItems Then _restEntry.ShowDropDown()
         End Sub
 
         ''' <summary>A click or a change of focus into the open page keeps its menu open.</summary>
