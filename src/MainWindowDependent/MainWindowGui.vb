@@ -748,8 +748,9 @@ Public Class MainWindowGui
             End If
         End If
         ' Mono's bindings do not follow PropertyChanged, so the main window's controls, the step
-        ' contents shown or not, read their bound colours and fonts again.
-        For Each content As Control In {MainWindow, MainWindow.PrepareContent, MainWindow.FillinContent, MainWindow.AnalyzeContent, MainWindow.ReportsContent}
+        ' contents shown or not and the menu pages in their own window read their bound colours and
+        ' fonts again.
+        For Each content As Control In {MainWindow, MainWindow.PrepareContent, MainWindow.FillinContent, MainWindow.AnalyzeContent, MainWindow.ReportsContent, MainWindow.MenuInfoContent, MainWindow.MenuOptionsContent}
             readBindings(content)
         Next
     End Sub
