@@ -355,6 +355,9 @@ Namespace TorrelioTextbox
                 ' A new border recreates the window. .NET gives the new window the focus back, Mono
                 ' does not, and the keys typed next would go nowhere.
                 If Not Focused Then BeginInvoke(New MethodInvoker(Sub() Focus()))
+                ' Mono keeps the mouse with the box when the new window comes while a click is
+                ' handled, as if the button were still held; Windows ends the capture with the click.
+                Capture = False
                 intlines = getLinesLength()
                 If privintcountlines = 0 Then
                     If privmaxeditlines < intlines And intlines <= privmaxautosizelines Then
