@@ -927,7 +927,13 @@ Namespace TorrelioTextbox
         ''' selection over runs of different style, where Windows gives the styles that they share.
         ''' </summary>
         Private Function selectionHasStyle(ByVal style As FontStyle) As Boolean
-            If SelectionFont IsNot Nothing Then Return (SelectionFont.Style And style) = style
+            Dim selFont As Font = Nothing
+            Try
+                selFont = SelectionFont
+            Catch ex As NullReferenceException
+                ' Mono's getter throws with the caret after the last line break.
+            End Try
+            If selFont IsNot Nothing Then Return (selFont.Style And style) = style
             Dim temphmsrtf As RichTextBox = GuiParsing.GlobalControlsHolder.TemporaryGlobalRTFBoxForAbuseOfAnyKindOfOperation
             temphmsrtf.Rtf = Rtf
             For i As Integer = SelectionStart To SelectionStart + SelectionLength - 1
