@@ -367,6 +367,9 @@ Partial Public Class MainWindow
         If Not IsNothing(which) Then
             pnlMain.Controls.Add(which)
             which.Dock = DockStyle.Fill
+            ' The new content takes the focus: the removed step's control may hold it, and then a click
+            ' into the new content gives no focus to the control it reaches.
+            which.Focus()
             _currentContent = which
             assessmentStepsTabChangedv2(which)
         End If
