@@ -461,9 +461,9 @@ Public Class ChartWindow
     ' <param name="e"></param> arguments of the event
     '*****************************************************************************
     Private Sub ribbonToggleButtonUseAliasAsHeader_PressedButtonChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ribbonToggleButtonUseAliasAsHeader.PressedButtonChanged
-        If (Not IsNothing(ReportGui)) Then
+        If (Not IsNothing(AnalyzeGui)) Then
             AnalyzeGui.UseAliasAsHeader(ribbonToggleButtonUseAliasAsHeader.Pressed, ChartingComponent)
-        End If 'end if isnothing (reportgui)
+        End If 'end if isnothing (analyzegui)
     End Sub
 
 End Class
