@@ -926,12 +926,12 @@ Public Class QuestChartingEngine
                                                 Case QuestChart.DataValue.Percent
 
 
-                                                    Dim firstSerie As ChartingSeries = chartSeriesSet.SeriesList(0)
-                                                    Dim secondSerie As ChartingSeries = chartSeriesSet.SeriesList(1)
+                                                    Dim firstSerie As ChartingSeries = chartSeriesSet.SeriesList(1)
+                                                    Dim secondSerie As ChartingSeries = chartSeriesSet.SeriesList(0)
                                                     If Not String.IsNullOrEmpty(value) Then
                                                         ' CInt needs a numeric value. For example, 85 gives
-                                                        ' 0.85 on SeriesList(0), the transparent series, and
-                                                        ' 0.15 on SeriesList(1).
+                                                        ' 0.85 on SeriesList(1), the colored series, and
+                                                        ' 0.15 on the transparent SeriesList(0).
                                                         currentData.SeriesValues.Add(firstSerie.SeriesNumber, CInt(value) / 100)
                                                         currentData.SeriesValues.Add(secondSerie.SeriesNumber, 1 - (CInt(value) / 100))
                                                         Select Case ShowValues

@@ -386,13 +386,13 @@ Public Class RulesAndAnalyzeTests
                                Assert.Equal("PRC.SQ.X.P002", Main.StatusLabelAnalyzeCurrentChartId.Text)
                                For pa As Integer = 1 To 3
                                    Dim rating As Double = CDbl(tool.GetUserValue("ratingPercentPractice", "SQ.X.P002", "CD.PA0" & pa)) / 100
-                                   Assert.Equal(rating, SeriesY(chart, 2 * (pa - 1)), 6)
-                                   Assert.Equal(1 - rating, SeriesY(chart, 2 * (pa - 1) + 1), 6)
+                                   Assert.Equal(rating, SeriesY(chart, 2 * (pa - 1) + 1), 6)
+                                   Assert.Equal(1 - rating, SeriesY(chart, 2 * (pa - 1)), 6)
                                Next
-                               Assert.Equal({0.67, 0.33, 0.67}, {SeriesY(chart, 0), SeriesY(chart, 2), SeriesY(chart, 4)})
+                               Assert.Equal({0.67, 0.33, 0.67}, {SeriesY(chart, 1), SeriesY(chart, 3), SeriesY(chart, 5)})
                                Click(Main.ribbonButtonAnalyzeNavNext)
                                Assert.Equal("PRC.SQ.X.P003", Main.StatusLabelAnalyzeCurrentChartId.Text)
-                               Assert.Equal(0.16, SeriesY(chart, 0), 6)
+                               Assert.Equal(0.16, SeriesY(chart, 1), 6)
                            End Sub)
     End Sub
 
@@ -477,12 +477,12 @@ Public Class RulesAndAnalyzeTests
                                Dim window = Main.ChartsFullScreenWindow
                                Try
                                    Assert.True(window.Visible)
-                                   Assert.Equal(1.0, SeriesY(window.ChartingComponent, 0))
+                                   Assert.Equal(1.0, SeriesY(window.ChartingComponent, 1))
                                    Assert.Equal("PRC.SQ.X.P001", window.StatusLabelCurrentChartId.Text)
                                    Click(window.ribbonButtonAnalyzeNavNext)
                                    Assert.Equal("PRC.SQ.X.P002", window.StatusLabelCurrentChartId.Text)
-                                   Assert.Equal(0.67, SeriesY(window.ChartingComponent, 0), 6)
-                                   Assert.Equal(0.67, SeriesY(Main.AnalyzeContent.ChartingComponent, 0), 6)
+                                   Assert.Equal(0.67, SeriesY(window.ChartingComponent, 1), 6)
+                                   Assert.Equal(0.67, SeriesY(Main.AnalyzeContent.ChartingComponent, 1), 6)
                                Finally
                                    Click(window.ribbonButtonCloseFullScreen)
                                End Try
