@@ -514,13 +514,15 @@ Public Class FillinContent
 		If Not IsNothing(e) Then
 			Dim g As Graphics = e.Graphics
 
+			Using arrowFont As New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 7, FontStyle.Bold)
 			If Not FillInGui.FillInExpanded Then
 				' The arrow shows the direction of the next toggle: "<" while collapsed, ">" while
 				' expanded, drawn at mid-height.
-				g.DrawString("<", New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 7, FontStyle.Bold), Brushes.Black, 1, CInt(Me.picBoxExpandFillIn.Height / 2))
+				g.DrawString("<", arrowFont, Brushes.Black, 1, CInt(Me.picBoxExpandFillIn.Height / 2))
 			Else
-				g.DrawString(">", New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, 7, FontStyle.Bold), Brushes.Black, 1, CInt(Me.picBoxExpandFillIn.Height / 2))
+				g.DrawString(">", arrowFont, Brushes.Black, 1, CInt(Me.picBoxExpandFillIn.Height / 2))
 			End If
+			End Using
 		End If
 	End Sub
 
