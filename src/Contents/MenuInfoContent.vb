@@ -129,13 +129,14 @@ Public Class MenuInfoContent
         'CPU
         strText = My.Resources.Resources.osInfoBoxCPUInfoText & Environment.NewLine
         Try
-            Dim searcher As ManagementObjectSearcher = New ManagementObjectSearcher("Select * from Win32_Processor")
-            Dim collection As ManagementObjectCollection = searcher.Get
+            Using searcher As ManagementObjectSearcher = New ManagementObjectSearcher("Select * from Win32_Processor")
+            Using collection As ManagementObjectCollection = searcher.Get
             Dim obj As ManagementObject
             Dim speed As String
             ' One line is added per Win32_Processor instance, so a machine with several sockets
             ' lists several lines.
             For Each obj In collection
+                Using obj
                 strTemp = CStr(obj("Name"))
                 speed = CStr(obj("CurrentClockSpeed"))
                 Try
@@ -148,8 +149,10 @@ Public Class MenuInfoContent
                     speed &= " MHz"
                 End Try
                 strText &= strTemp & " - " & speed & Environment.NewLine
-
+                End Using
             Next obj
+            End Using
+            End Using
         Catch ex As Exception
             ' If the WMI query fails partway, the processors already added stay in the text and
             ' the not-available note is appended after them.

@@ -7,6 +7,7 @@ Namespace System.Management
 
     ''' <summary>Runs a "SELECT * FROM class" query on this machine.</summary>
     Public Class ManagementObjectSearcher
+        Inherits System.ComponentModel.Component
         Private ReadOnly queryClass As String
 
         Public Sub New(queryString As String)
@@ -104,7 +105,7 @@ Namespace System.Management
 
     ''' <summary>The objects a query found.</summary>
     Public Class ManagementObjectCollection
-        Implements IEnumerable(Of ManagementObject)
+        Implements IEnumerable(Of ManagementObject), IDisposable
         Private ReadOnly items As List(Of ManagementObject)
 
         Friend Sub New(items As List(Of ManagementObject))
@@ -118,10 +119,15 @@ Namespace System.Management
         Private Function GetEnumeratorUntyped() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
         End Function
+
+        ''' <summary>Holds nothing to release here.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     ''' <summary>One found object: its properties by name (not case-sensitive, as in WMI).</summary>
     Public Class ManagementObject
+        Inherits System.ComponentModel.Component
         Private ReadOnly properties As Dictionary(Of String, Object)
 
         Friend Sub New(properties As Dictionary(Of String, Object))
