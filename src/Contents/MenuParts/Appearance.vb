@@ -123,6 +123,7 @@ Public Class Appearance
                 End If
 
         End Select
+        tmpForm.Dispose()
     End Sub
     Private Sub setStdTextBoxColor()
         If IsNothing(Me._mainWindowRef) = False Then
@@ -155,6 +156,7 @@ Public Class Appearance
                 End If
 
         End Select
+        tmpForm.Dispose()
     End Sub
 
     ''' <summary>
