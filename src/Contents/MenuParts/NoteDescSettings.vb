@@ -6,6 +6,7 @@ Partial Public Class NoteDescSettings
     ''' </summary>
     Public currentSelectedDescName As String = ""
     Public currentSelectedNotesName As String = ""
+    Private ownedOptionFonts As New System.Collections.Generic.Dictionary(Of System.Windows.Forms.Control, System.Drawing.Font)
 
     Public Sub New()
 
@@ -21,6 +22,19 @@ Partial Public Class NoteDescSettings
         ' once.
         lblHeader.DataBindings.Add(New Binding("Font", ToolSettings.ColorManager.Instance().FontMenuCaption, "Font"))
         lblHeader2.DataBindings.Add(New Binding("Font", ToolSettings.ColorManager.Instance().FontMenuCaption, "Font"))
+    End Sub
+    Private Sub setOptionFont(ByVal target As System.Windows.Forms.Control, ByVal newFont As System.Drawing.Font)
+        Dim oldFont As System.Drawing.Font = Nothing
+        ownedOptionFonts.TryGetValue(target, oldFont)
+        target.Font = newFont
+        ownedOptionFonts(target) = newFont
+        If oldFont IsNot Nothing Then oldFont.Dispose()
+    End Sub
+    Private Sub NoteDescSettings_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        For Each ownedFont As System.Drawing.Font In ownedOptionFonts.Values
+            ownedFont.Dispose()
+        Next
+        ownedOptionFonts.Clear()
     End Sub
 
     ''' <summary>
@@ -43,38 +57,38 @@ Partial Public Class NoteDescSettings
         ' Each option is drawn in the content font at the size it offers, so its label previews
         ' the choice.
         fontSize = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontContent.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForDescription("+2")))
-        optDescExtraLarge.Font = fontSize
+        setOptionFont(optDescExtraLarge, fontSize)
 
         fontSize = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontContent.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForDescription("+1")))
-        optDescLarge.Font = fontSize
+        setOptionFont(optDescLarge, fontSize)
 
         fontSize = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontContent.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForDescription("0")))
-        optDescNormal.Font = fontSize
+        setOptionFont(optDescNormal, fontSize)
 
         fontSize = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontContent.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForDescription("-1")))
-        optDescSmall.Font = fontSize
+        setOptionFont(optDescSmall, fontSize)
 
         fontSize = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontContent.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForDescription("-2")))
-        optDescVerySmall.Font = fontSize
+        setOptionFont(optDescVerySmall, fontSize)
 
 
         ' Notes use identifiers "+3" to "-1", one step above descriptions. So optNotesNormal
         ' stands for "+1" and optNotesSmall for "0", and the Select Case below must keep this same
         ' mapping.
         fontSizeNotes = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontUserText.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForNotes("+3")))
-        optNotesExtraLarge.Font = fontSizeNotes
+        setOptionFont(optNotesExtraLarge, fontSizeNotes)
 
         fontSizeNotes = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontUserText.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForNotes("+2")))
-        optNotesLarge.Font = fontSizeNotes
+        setOptionFont(optNotesLarge, fontSizeNotes)
 
         fontSizeNotes = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontUserText.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForNotes("+1")))
-        optNotesNormal.Font = fontSizeNotes
+        setOptionFont(optNotesNormal, fontSizeNotes)
 
         fontSizeNotes = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontUserText.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForNotes("0")))
-        optNotesSmall.Font = fontSizeNotes
+        setOptionFont(optNotesSmall, fontSizeNotes)
 
         fontSizeNotes = New System.Drawing.Font(ToolSettings.ColorManager.Instance().FontUserText.FontName, CSng(MainWindowModule.NotesDescFontSizes.getFontSizeForNotes("-1")))
-        optNotesVerySmall.Font = fontSizeNotes
+        setOptionFont(optNotesVerySmall, fontSizeNotes)
 
 
 
