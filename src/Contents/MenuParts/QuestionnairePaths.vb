@@ -119,10 +119,13 @@ Public Class QuestionnairePaths
 
         flex.Styles(stylesName).BackColor = backColor
 
-        If bold = True Then
-            flex.Styles(stylesName).Font = New Font(flex.Styles("Normal").Font, flex.Styles("Normal").Font.Style Or FontStyle.Bold)
-        Else
-            flex.Styles(stylesName).Font = New Font(flex.Styles("Normal").Font, flex.Styles("Normal").Font.Style)
+        Dim normalFont As Font = flex.Styles("Normal").Font
+        Dim currentFont As Font = flex.Styles(stylesName).Font
+        Dim wantedStyle As FontStyle = normalFont.Style
+        If bold = True Then wantedStyle = wantedStyle Or FontStyle.Bold
+        ' A new font is created only when the style's font differs from the one wanted.
+        If IsNothing(currentFont) OrElse currentFont.Name <> normalFont.Name OrElse currentFont.Size <> normalFont.Size OrElse currentFont.Style <> wantedStyle Then
+            flex.Styles(stylesName).Font = New Font(normalFont, wantedStyle)
         End If
 
         Try
@@ -148,7 +151,7 @@ Public Class QuestionnairePaths
             If i Mod 2 = 0 Then
                 formatRow(flex, i, False, ColorManager.Instance.DocListEvenRowBackColor, "DLEvenRow")
             Else
-                formatRow(flex, i, False, ColorManager.Instance.DocListOddRowBackColor, "DLOddRow")
+                formatRow(flex, i, i = 1 AndAlso Not Constants.QuestToolConstants.IsMasterTool, ColorManager.Instance.DocListOddRowBackColor, "DLOddRow")
             End If
         Next i
 
@@ -285,6 +288,7 @@ Public Class QuestionnairePaths
 
             frmQuestPaths.Owner = _MainWindowRef
             frmQuestPaths.ShowDialog()
+            frmQuestPaths.Dispose()
         End If
     End Sub
 
