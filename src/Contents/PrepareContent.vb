@@ -225,7 +225,7 @@ Public Class PrepareContent
             ' Selects again the row that now holds the saved id, so selection follows the moved
             ' process.
             For i As Integer = 0 To FlexGridAllPrepare.Rows.Count - 1
-                If FlexGridAllPrepare(i, 3).ToString = clickedGuid Then
+                If Convert.ToString(FlexGridAllPrepare(i, 3)) = clickedGuid Then
                     FlexGridAllPrepare.Row = i
                     FlexGridAllPrepare.RowSel = i
                     Exit For
