@@ -12,6 +12,8 @@ Imports C1.Win.C1FlexGrid
 Namespace Contents
 Public Class ReportsContent
 
+    Private templateContextMenu As ContextMenuStrip
+
     Sub New()
         InitializeComponent()
         ' Runs after InitializeComponent because it sizes and colors the designer panels.
@@ -98,7 +100,11 @@ Public Class ReportsContent
             isMsgSentRow = Not (flex.Rows(flex.RowSel).IsNode)
             Dim row As Row = flex.Rows(flex.RowSel)
 
+            If templateContextMenu IsNot Nothing Then
+                templateContextMenu.Dispose()
+            End If
             Dim contextMenuOptions = New ContextMenuStrip()
+            templateContextMenu = contextMenuOptions
             contextMenuOptions.Items.Clear()
             contextMenuOptions.RightToLeft = RightToLeft.No
 
@@ -258,12 +264,15 @@ Public Class ReportsContent
                 sFileName = sFileName + sFileExtension
                 sFileNameDeleteAfterCopyTo = sDirectory + sFileName
                 If Not String.IsNullOrEmpty(sFileNameDeleteAfterCopyFrom) Then
-                    ' The intermediate file from getDecrypt is deleted after copying. A failed
-                    ' delete is ignored so the copy still counts.
-                    File.Copy(sFileNameDeleteAfterCopyFrom, sFileNameDeleteAfterCopyTo, True)
+                    ' The intermediate file from getDecrypt is deleted after copying, even if the
+                    ' copy fails. A failed delete is ignored so the copy still counts.
                     Try
-                        File.Delete(sFileNameDeleteAfterCopyFrom)
-                    Catch ex As Exception
+                        File.Copy(sFileNameDeleteAfterCopyFrom, sFileNameDeleteAfterCopyTo, True)
+                    Finally
+                        Try
+                            File.Delete(sFileNameDeleteAfterCopyFrom)
+                        Catch ex As Exception
+                        End Try
                     End Try
                 Else
                     File.Copy(fileName, sFileNameDeleteAfterCopyTo, True)
