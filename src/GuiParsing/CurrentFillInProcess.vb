@@ -26,13 +26,20 @@ Public Class CurrentFillInProcess
                 'Rootnodes can safely be disposed as they will not be used outside the current processs and
                 'are always onyl treated and referenced within the layout area the current process belongs to
                 Try
-                    ' If one of these throws, for example because that node is Nothing, the nodes
-                    ' after it are skipped. The empty Catch swallows the exception.
-                    Me.RootNodeProcessName.Dispose()
-                    Me.RootNodeProcessPurpose.Dispose()
-                    Me.RootNode.Dispose()
+                    ' Each node is disposed on its own, so one that throws does not skip the others.
+                    If Me.RootNodeProcessName IsNot Nothing Then Me.RootNodeProcessName.Dispose()
                 Catch ex As Exception
-
+                    Logging.Logger.log(Me).Error("Could not dispose a root node: " & ex.Message)
+                End Try
+                Try
+                    If Me.RootNodeProcessPurpose IsNot Nothing Then Me.RootNodeProcessPurpose.Dispose()
+                Catch ex As Exception
+                    Logging.Logger.log(Me).Error("Could not dispose a root node: " & ex.Message)
+                End Try
+                Try
+                    If Me.RootNode IsNot Nothing Then Me.RootNode.Dispose()
+                Catch ex As Exception
+                    Logging.Logger.log(Me).Error("Could not dispose a root node: " & ex.Message)
                 End Try
 
                 ' These references are cleared even when disposing a node failed above.
