@@ -251,6 +251,9 @@ Public NotInheritable Class GlobalControlsHolder
 
             wmfBmp.Save(tempName, Imaging.ImageFormat.Wmf)
             pChartLegends.Add(legenId, tempName)
+            wmfBmp.Dispose()
+            colorBox.Dispose()
+            grb.Dispose()
         Next
     End Sub
 
@@ -339,11 +342,16 @@ Public NotInheritable Class GlobalControlsHolder
                 If i = ratingScale.StepAmount Then
                     ' Runs on the last pass, the unrated picture. It draws a 2-pixel DimGray line
                     ' across the middle, 5 pixels in from each edge.
-                    resultGraphics.DrawLine(New Pen(Color.DimGray, 2), 5, CSng(scaleControl.Height / 2), CInt(scaleControl.Width / ratingScale.StepAmount) - 5.0F, CSng(scaleControl.Height / 2))
+                    Using linePen As New Pen(Color.DimGray, 2)
+                        resultGraphics.DrawLine(linePen, 5, CSng(scaleControl.Height / 2), CInt(scaleControl.Width / ratingScale.StepAmount) - 5.0F, CSng(scaleControl.Height / 2))
+                    End Using
                 End If
                 resultBmp.Save(tempName, Imaging.ImageFormat.Wmf)
+                resultGraphics.Dispose()
+                resultBmp.Dispose()
             End If
             listToAdd.Add(picKeyName, tempName)
+            wmfBmp.Dispose()
 
         Next
         ' Disposed only after the loop, because every pass redraws the same control with a
@@ -391,11 +399,16 @@ Public NotInheritable Class GlobalControlsHolder
                 resultGraphics.DrawImage(wmfBmp, New Rectangle(0, 0, CInt(scaleControl.Width / ratingScale.StepAmount), scaleControl.Height), New Rectangle(CInt(scaleControl.Width / ratingScale.StepAmount) * i, 0, CInt(scaleControl.Width / ratingScale.StepAmount), scaleControl.Height), GraphicsUnit.Pixel)
                 'draw line on first pic
                 If i = ratingScale.StepAmount Then
-                    resultGraphics.DrawLine(New Pen(Color.DimGray, 2), 5, CSng(scaleControl.Height / 2), CInt(scaleControl.Width / ratingScale.StepAmount) - 5.0F, CSng(scaleControl.Height / 2))
+                    Using linePen As New Pen(Color.DimGray, 2)
+                        resultGraphics.DrawLine(linePen, 5, CSng(scaleControl.Height / 2), CInt(scaleControl.Width / ratingScale.StepAmount) - 5.0F, CSng(scaleControl.Height / 2))
+                    End Using
                 End If
                 resultBmp.Save(tempName, Imaging.ImageFormat.Wmf)
+                resultGraphics.Dispose()
+                resultBmp.Dispose()
             End If
             listToAdd.Add(picKeyName, tempName)
+            wmfBmp.Dispose()
 
         Next
         scaleControl.Dispose()
