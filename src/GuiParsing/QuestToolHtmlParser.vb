@@ -529,6 +529,7 @@ Public Class QuestToolHtmlParser
         process.ListOfAllControlIds.Clear()
 
         DefineFinalNodePropertiesrecursive(node, process, bufferedBitmap, graphicsobject, lines, stdUserTextFieldColor, maxDisplayLevel)
+        graphicsobject.Dispose()
 
     End Sub
 
@@ -1372,6 +1373,7 @@ nextstep:   If CInt(currentNode.FormatHeight) > 0 Then
 
         Dim maxDisplayLevel As Integer = My.Forms.MainWindow.ribbonComboBoxFillinDescription.Items.Count - ParserAssessmentTool.UserSettings.DescriptionIntensity
         DefineFinalNodePropertiesrecursiveSecondScreen(node, process, bufferedBitmap, graphicsobject, maxDisplayLevel)
+        graphicsobject.Dispose()
 
     End Sub
 
@@ -1784,6 +1786,7 @@ nextstep:   If CInt(currentNode.FormatHeight) > 0 Then
         Dim graphicsobject As Graphics = Graphics.FromImage(bufferedBitmap)
 
         DefineFinalNodePropertiesPreviewrecursive(node, process, bufferedBitmap, inclusiveUserFields, stdUserTextFieldColor, graphicsobject)
+        graphicsobject.Dispose()
 
     End Sub
 
