@@ -3,6 +3,7 @@ Namespace Languages
     ''' <summary>
     ''' This class represents a gui language which is supported by quest tool
     ''' </summary>
+    <Serializable()> _
     Public Class GuiLanguage
         Implements IGuiLanguage
 
@@ -160,8 +161,8 @@ Namespace Languages
                 Throw New ArgumentNullException("info")
             End If
 
-            ' The key name must match the one written in GetObjectData.
-            HashtableSerializer = DirectCast(info.GetValue("hashtableSerializer", GetType(System.Xml.Serialization.XmlSerializer)), System.Xml.Serialization.XmlSerializer)
+            ' The serializer is not part of the serialized data, so a new one is created here.
+            HashtableSerializer = New System.Xml.Serialization.XmlSerializer(GetType(GuiLanguagesListEntry))
         End Sub
 
         <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
@@ -170,8 +171,7 @@ Namespace Languages
                 Throw New ArgumentNullException("info")
             End If
 
-            ' The key name must match the one read in the deserialization constructor.
-            info.AddValue("hashtableSerializer", HashtableSerializer)
+            ' The serializer is not stored; the deserialization constructor creates a new one.
             MyBase.GetObjectData(info, context)
         End Sub
 
