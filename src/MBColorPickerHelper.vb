@@ -82,8 +82,9 @@ Public Class MBColorPickerHelper
             Me.SelectedColor = dlg.Color
             Me._MBButton.PickedColor = Me.SelectedColor
             Me._MBButton.Refresh()
-            _IsFreez = False
         End If
+        _IsFreez = False
+        dlg.Dispose()
         Me.OnDeactivate(e)
     End Sub
 
