@@ -168,15 +168,6 @@ Partial Public Class MainWindow
 #Region "FormClosing"
 
     Private Sub MainWindow_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Try
-            If Not IsNothing(SecondWindow) Then
-                SecondWindow.Dispose()
-                SecondWindow.Close()
-            End If
-        Catch ex As Exception
-
-        End Try
-
         'tries to show save box
         Dim savebox As DialogResult
         Try
@@ -197,6 +188,7 @@ Partial Public Class MainWindow
                         Select Case done
                             Case DialogResult.Cancel, DialogResult.Abort
                                 e.Cancel = True
+                                Exit Sub
                             Case DialogResult.OK
                                 'everything is fine
                         End Select
@@ -227,6 +219,15 @@ Partial Public Class MainWindow
                             End Try
                     End Select
                 End If
+            End If
+        Catch ex As Exception
+
+        End Try
+
+        Try
+            If Not IsNothing(SecondWindow) Then
+                SecondWindow.Dispose()
+                SecondWindow.Close()
             End If
         Catch ex As Exception
 
@@ -272,7 +273,7 @@ Partial Public Class MainWindow
 
         End Try
 
-        If Not IsNothing(AssessmentTool.ReportGenerator) Then
+        If Not IsNothing(AssessmentTool) AndAlso Not IsNothing(AssessmentTool.ReportGenerator) Then
             AssessmentTool.ReportGenerator.Dispose()
         End If
 
