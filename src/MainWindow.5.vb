@@ -315,7 +315,7 @@ Partial Public Class MainWindow
             ' On any other tab nothing happens.
             Select Case True
                 Case ribbonTabStep4.Selected
-                    ReportGui.standardSequenceChanged(True)
+                    If selRepGui = 1 Then ReportGui.standardSequenceChanged(True)
                 Case ribbonTabStep3.Selected
                     AnalyzeGui.standardSequenceChanged(True, AnalyzeContent.ChartingComponent)
             End Select
@@ -336,7 +336,7 @@ Partial Public Class MainWindow
         If selRepGui Or selAnalyzeGui Then
             Select Case True
                 Case ribbonTabStep4.Selected
-                    ReportGui.standardSequenceChanged(False)
+                    If selRepGui = 1 Then ReportGui.standardSequenceChanged(False)
                 Case ribbonTabStep3.Selected
                     AnalyzeGui.standardSequenceChanged(False, AnalyzeContent.ChartingComponent)
             End Select
@@ -785,7 +785,7 @@ Partial Public Class MainWindow
 #Region "Analyze - Use Alias As Header"
     ' Analyze: use alias as header
     Private Sub ribbonToggleButtonUseAliasAsHeader_PressedButtonChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ribbonToggleButtonUseAliasAsHeader.PressedButtonChanged
-        If Not IsNothing(ReportGui) Then
+        If Not IsNothing(AnalyzeGui) Then
             AnalyzeGui.UseAliasAsHeader(ribbonToggleButtonUseAliasAsHeader.Pressed, AnalyzeContent.ChartingComponent)
         End If
 
