@@ -232,6 +232,7 @@ Partial Public Class MainWindow
             If flexgridAllRules.Rows.Count > 0 Then
                 flexgridAllRules.Rows(0).Selected = False
             End If
+            RulesOperator.RulesCheckRefreshed = False
 
             RulesOperator.ShowRuleCheckSummaryAllProcesses()
 
@@ -267,6 +268,7 @@ Partial Public Class MainWindow
             flexgridAllRules.HighLight = HighLightEnum.Never
             flexgridAllRules.RowSel = -1
             flexgridAllRules.Rows(0).Selected = False
+            RulesOperator.RulesCheckRefreshed = False
 
             RulesOperator.ShowRuleCheckSummary()
 
