@@ -105,7 +105,7 @@ Partial Public Class MainWindow
             ' Column 0's UserData names the button on that row. Each action changes the rule's
             ' status first and then reruns whichever rule check ran last, single process or all
             ' processes, so both grids show the new status.
-            If flexgridRuleDetails.Rows.Count > 0 And flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "ignoreButton" Then
+            If flexgridRuleDetails.Rows.Count > 0 AndAlso flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "ignoreButton" Then
                 RulesOperator.ToggleIgnoreSelectedRule()
                 If RulesOperator.LastRuleCheckWasSingleProcess Then
                     ruleCheckSingleProcess(sender, e)
@@ -113,7 +113,7 @@ Partial Public Class MainWindow
                     ruleCheckAllProcesses(sender, e)
                 End If
             End If
-            If flexgridRuleDetails.Rows.Count > 0 And flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseSatisfiedButton" Then
+            If flexgridRuleDetails.Rows.Count > 0 AndAlso flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseSatisfiedButton" Then
                 RulesOperator.SetIndeterminedRuleTo(RulesOperator.RuleUserStatus.Satisfied.ToString)
                 If RulesOperator.LastRuleCheckWasSingleProcess Then
                     ruleCheckSingleProcess(sender, e)
@@ -122,7 +122,7 @@ Partial Public Class MainWindow
                 End If
             End If
             ' Both the warning and the error button set the user status to Raised.
-            If flexgridRuleDetails.Rows.Count > 0 And flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseWarningButton" Or flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseErrorButton" Then
+            If flexgridRuleDetails.Rows.Count > 0 AndAlso (flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseWarningButton" Or flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseErrorButton") Then
                 RulesOperator.SetIndeterminedRuleTo(RulesOperator.RuleUserStatus.Raised.ToString)
                 If RulesOperator.LastRuleCheckWasSingleProcess Then
                     ruleCheckSingleProcess(sender, e)
@@ -130,7 +130,7 @@ Partial Public Class MainWindow
                     ruleCheckAllProcesses(sender, e)
                 End If
             End If
-            If flexgridRuleDetails.Rows.Count > 0 And flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseIndeterminedButton" Then
+            If flexgridRuleDetails.Rows.Count > 0 AndAlso flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "raiseIndeterminedButton" Then
                 RulesOperator.SetIndeterminedRuleTo(RulesOperator.RuleUserStatus.Indetermined.ToString)
 
                 If RulesOperator.LastRuleCheckWasSingleProcess Then
@@ -141,7 +141,7 @@ Partial Public Class MainWindow
             End If
 
             ' This button only opens a dialog, so no rule check is rerun.
-            If flexgridRuleDetails.Rows.Count > 0 And flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "additionalInformationButton" Then
+            If flexgridRuleDetails.Rows.Count > 0 AndAlso flexgridRuleDetails.GetUserData(flexgridRuleDetails.Row, 0) Is "additionalInformationButton" Then
                 showAdditionalInformationDialog(RulesOperator.getAdditionalInfoText)
             End If
 
