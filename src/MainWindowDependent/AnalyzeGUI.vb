@@ -418,7 +418,6 @@ Public Class AnalyzeGui
                 itemleft = 10
                 maxSizeExplanation = 45
             End If
-            maxSizeExplanation = 20
 
             ' grp_legend is the main window legend: its height is fixed and its width kept. Any
             ' other group box keeps its height and gets a width based on text length.
