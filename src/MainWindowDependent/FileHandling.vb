@@ -14,6 +14,7 @@ Namespace MainWindowDependent
     Public Class FileHandling
         Private assTool As IQuestToolOperator
         Private Const INT_maxRecentFileLength As Integer = 70
+        Private Shared ReadOnly randomGenerator As New Random()
         Public Sub New(ByRef assTool As IQuestToolOperator)
             Me.assTool = assTool
         End Sub
@@ -234,8 +235,8 @@ Namespace MainWindowDependent
                     If fiArr.Length > 0 Then
                         Dim runningAppIds As New ArrayList
                         Try
-                            Dim wmiObjectSearcher As New Management.ManagementObjectSearcher("SELECT * FROM Win32_process")
-                            For Each wmiProcessObject As Management.ManagementObject In wmiObjectSearcher.Get
+                            Using wmiObjectSearcher As New Management.ManagementObjectSearcher("SELECT * FROM Win32_process"), wmiResults As Management.ManagementObjectCollection = wmiObjectSearcher.Get
+                            For Each wmiProcessObject As Management.ManagementObject In wmiResults
                                 Dim appName As String = CType(wmiProcessObject.GetPropertyValue("Name"), String)
                                 If appName.IndexOf(".exe") > -1 Then appName = appName.Substring(0, appName.IndexOf(".exe"))
                                 ' Process names are compared after cutting everything from ".exe"
@@ -243,7 +244,9 @@ Namespace MainWindowDependent
                                 If appName.Equals(My.Application.Info.AssemblyName) Then
                                     runningAppIds.Add(CType(wmiProcessObject.GetPropertyValue("ProcessId"), String))
                                 End If
+                                wmiProcessObject.Dispose()
                             Next
+                            End Using
 
                             ' The current process is normally among the matches; if none matched,
                             ' or the WMI query failed, no backup is listed and no dialog appears.
@@ -289,17 +292,18 @@ Namespace MainWindowDependent
                                 Case DialogResult.Abort, DialogResult.Cancel, DialogResult.No
                                     ' do nothing
                                 Case DialogResult.OK, DialogResult.Yes
-                                    Try
-                                        For Each entry As DictionaryEntry In backupFilesList
-                                            ' The first failed delete ends the loop silently; the
-                                            ' remaining backups stay on disk.
+                                    For Each entry As DictionaryEntry In backupFilesList
+                                        ' A failed delete skips only that file; the remaining
+                                        ' backups are still deleted.
+                                        Try
                                             File.Delete(entry.Key)
-                                        Next
-                                    Catch ex As Exception
-
-                                    End Try
+                                        Catch ex As Exception
+                                            Logger.log(Me).Debug("Could not delete backup file: " & CStr(entry.Key))
+                                        End Try
+                                    Next
                             End Select
                             backupDialog.Close()
+                            backupDialog.Dispose()
                             backupDialog = Nothing
                         End If
                     End If
@@ -320,7 +324,7 @@ Namespace MainWindowDependent
                 Dim lines As String() = txt.Split(vbCrLf.ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
                 For Each rtb As RichTextBox In assTool.CurrentProcess.RichTextTextBoxes
                     rtb.Focus()
-                    Dim tmpRandom As Integer = New Random().Next(0, lines.Length - 1)
+                    Dim tmpRandom As Integer = randomGenerator.Next(0, lines.Length)
                     rtb.Text = lines(tmpRandom)
                 Next
             End If
@@ -363,9 +367,9 @@ Namespace MainWindowDependent
             numStep = assTool.Assessment.GlobalAssessmentSettings.RatingScales.RatingScaleAttribute.RatingScaleSteps.RatingStep.Count
             If ratingName.IndexOf("RatingBPs") > -1 Then
                 ' Next(0, numStep) yields 0 to numStep-1, matching the zero-based child index.
-                i = New Random().Next(0, numStep)
+                i = randomGenerator.Next(0, numStep)
             ElseIf ratingName.IndexOf("PA") > -1 Then
-                i = New Random().Next(0, numStep)
+                i = randomGenerator.Next(0, numStep)
             End If
             Return i
         End Function
