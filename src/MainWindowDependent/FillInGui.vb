@@ -372,6 +372,8 @@ Public Class FillInGui
                 Dim saveValue = MainWindow.FillinContent.ScrollbarInfoNotesPane.Value
                 Dim saveValueSecond = MainWindow.FillinContent.ScrollBarInfoNotesPaneSecond.Value
                 Dim saveMax = MainWindow.FillinContent.ScrollbarInfoNotesPane.Maximum
+                Dim saveMaxSecond = MainWindow.FillinContent.ScrollBarInfoNotesPaneSecond.Maximum
+                If saveMaxSecond <= 0 Then saveMaxSecond = 1
                 ' A Maximum of 0 would make the division produce infinity, and converting that to
                 ' Integer overflows. 1 is used instead.
                 If saveMax <= 0 Then
@@ -417,7 +419,7 @@ Public Class FillInGui
                 End If
                 MainWindow.FillinContent.PicInfoNotesPane.Top = 0 - MainWindow.FillinContent.ScrollbarInfoNotesPane.Value
                 If assTool.UserSettings.ShowSplitScreen Then
-                    newValue = (MainWindow.FillinContent.ScrollBarInfoNotesPaneSecond.Maximum / saveMax) * saveValueSecond
+                    newValue = (MainWindow.FillinContent.ScrollBarInfoNotesPaneSecond.Maximum / saveMaxSecond) * saveValueSecond
                     If newValue <= MainWindow.FillinContent.ScrollBarInfoNotesPaneSecond.Maximum Then
                         If newValue > 0 Then
                             MainWindow.FillinContent.ScrollBarInfoNotesPaneSecond.Value = newValue
