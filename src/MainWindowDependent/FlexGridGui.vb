@@ -345,12 +345,11 @@ Namespace MainWindowDependent
 
             flex.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
 
-            ' Any exception in the search, for example from a row whose column 3 holds no value,
-            ' is swallowed, and updatePrepareSortButtons is then skipped.
+            ' Any exception in the search is swallowed, and updatePrepareSortButtons is then skipped.
             Try
                 If Not IsNothing(assTool.CurrentPreviewProcess) Then
                     For i = 0 To flex.Rows.Count - 1
-                        If flex.Item(i, 3).ToString = (assTool.CurrentPreviewProcess.ProcessId) Then
+                        If Convert.ToString(flex.Item(i, 3)) = (assTool.CurrentPreviewProcess.ProcessId) Then
                             flex.Row = i
                             flex.RowSel = i
                             Exit For
@@ -607,7 +606,8 @@ Namespace MainWindowDependent
                             Dim hierarchyElement As HierarchyElement = CType(hierarchyItem.ContainedElements.HierarchyElements.Item(j), HierarchyElement)
                             Dim processId As String = hierarchyElement.ElementId
                             Dim processObj As Process = CType(assTool.Assessment.StandardTextsPD.Processes.Item(processId), Process)
-                            Dim isAssessed As Boolean = CBool(assTool.GetProcessUserValue("assessed", processId))
+                            Dim assessedStr As String = assTool.GetProcessUserValue("assessed", processId)
+                            Dim isAssessed As Boolean = String.IsNullOrEmpty(assessedStr) OrElse CBool(assessedStr)
                             If isAssessed Then
                                 anyContained = True
                                 createFillInListEntry(processObj, processId, MainWindow.FillinContent.FlexGridCategoryFillin)
@@ -1603,7 +1603,7 @@ Namespace MainWindowDependent
                             assTool.SaveProcessUserValue(processId, "CLmax", CStr(clMAx))
                             ' When the changed process is the one being filled in, its sliders are
                             ' limited to the new level immediately.
-                            If processId.Equals(assTool.CurrentProcess.ProcessId) Then
+                            If Not IsNothing(assTool.CurrentProcess) AndAlso processId.Equals(assTool.CurrentProcess.ProcessId) Then
                                 MainWindowModule.FillInGui.hideUnusedSliders(clMAx)
                             End If
 
@@ -1649,12 +1649,12 @@ Namespace MainWindowDependent
 
                     If Not flexGrid.Rows.Item(row).IsNode Then
                         Dim processId As String = CType(flexGrid.Item(row, 3), String)
-                        ' The count is saved for every id in SortedProcesses that contains this
-                        ' row's id with any trailing letters a to d removed. For example "X.1b" is
-                        ' trimmed to "X.1", so every id containing that stem gets the same count.
+                        ' The count is saved for every id in SortedProcesses that equals this
+                        ' row's id once trailing letters a to d are removed from both. For example
+                        ' "X.1b" is trimmed to "X.1", so every id with that stem gets the same count.
                         For Each sortedProcess In MainWindowModule.AssessmentTool.SortedProcesses
                             ' take only the process with right assessment order
-                            If sortedProcess.Value.Contains(processId.TrimEnd("abcd".ToCharArray())) Then
+                            If sortedProcess.Value.TrimEnd("abcd".ToCharArray()).Equals(processId.TrimEnd("abcd".ToCharArray())) Then
                                 If Not String.IsNullOrEmpty(sortedProcess.Value) Then
                                     assTool.SaveProcessUserValue(sortedProcess.Value, "instances", instanceNumberStr)
                                 End If
@@ -2081,17 +2081,25 @@ Namespace MainWindowDependent
                         End Try
                     End If
 
-                    MainWindow.ReportsContent.PicReportPreview.BackgroundImage = previewImage
+                    replacePreviewImage(previewImage)
                     MainWindow.ReportsContent.PicReportPreview.Refresh()
                 Else
-                    MainWindow.ReportsContent.PicReportPreview.BackgroundImage = Nothing
+                    replacePreviewImage(Nothing)
                     MainWindow.ReportsContent.lblNotImplementedYet.Visible = True
                     MainWindow.ReportsContent.PicReportPreview.Refresh()
                 End If
             Else
-                MainWindow.ReportsContent.PicReportPreview.BackgroundImage = Nothing
+                replacePreviewImage(Nothing)
                 MainWindow.ReportsContent.lblNotImplementedYet.Visible = True
                 MainWindow.ReportsContent.PicReportPreview.Refresh()
+            End If
+        End Sub
+
+        Private Sub replacePreviewImage(ByVal newImage As Image)
+            Dim oldImage As Image = MainWindow.ReportsContent.PicReportPreview.BackgroundImage
+            MainWindow.ReportsContent.PicReportPreview.BackgroundImage = newImage
+            If Not IsNothing(oldImage) AndAlso Not oldImage Is newImage Then
+                oldImage.Dispose()
             End If
         End Sub
 
