@@ -93,9 +93,9 @@ Public Class NotesDescFontSizes
     Private Sub initializeUserFieldsRTFWrapper()
         UserFieldsRTFWrapper.Clear()
         UserFieldsRTFWrapper.Add("+3", "\fs26")
-        UserFieldsRTFWrapper.Add("+2", "\fs23")
+        UserFieldsRTFWrapper.Add("+2", "\fs22")
         UserFieldsRTFWrapper.Add("+1", "\fs18")
-        UserFieldsRTFWrapper.Add("0", "\fs17")
+        UserFieldsRTFWrapper.Add("0", "\fs16")
         UserFieldsRTFWrapper.Add("-1", "\fs14")
 
     End Sub
