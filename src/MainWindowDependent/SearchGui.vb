@@ -255,6 +255,7 @@ Public Class SearchGui
                                     ' then add to _matchesPD_ProcessObjects
                                     Dim procObjInfo As New ProcessObjectInformation()
                                     procObjInfo.ProcessObject = processObject
+                                    procObjInfo.ProcessId = processid
                                     procObjInfo.SpecTextConst = specificText.SpecificTextId
                                     procObjInfo.Text = specificTextVal
                                     _matchesPD_ProcessObjects.Add(procObjInfo)
@@ -583,9 +584,8 @@ Public Class SearchGui
                                     End If
                                 Case "fixText"
                                     ' A fix text node matches when the stored fix text key
-                                    ' contains the node's Content. This is a substring test, not
-                                    ' equality.
-                                    Dim matchingFixTexts As List(Of String()) = _matchesFixTexts.FindAll(Function(x) x(1).Contains(child.Content))
+                                    ' equals the node's Content.
+                                    Dim matchingFixTexts As List(Of String()) = _matchesFixTexts.FindAll(Function(x) x(1) = child.Content)
                                     If matchingFixTexts.Count > 0 Then
                                         highlightdictionary.Add(child, "")
                                         Dim matchPair As New KeyValuePair(Of LayoutNode, String)(child, processid)
@@ -666,7 +666,7 @@ Public Class SearchGui
 
         '=============================================================================================================================
         'add all matches in _matchesPD_ProcessObjects to matches
-        matches = matches + _matchesPD_ProcessObjects.FindAll(Function(x) x.ProcessObject.ProcessObjectId.Contains(processID)).Count
+        matches = matches + _matchesPD_ProcessObjects.FindAll(Function(x) x.ProcessId = processID).Count
         ' The per-process "CLmax" value wins. If it is empty, the user setting
         ' MaxAssessedCapabilityLevel is used.
         Dim clstring As String = assTool.GetProcessUserValue("CLmax", processID)
@@ -713,10 +713,12 @@ Public Class SearchGui
     End Structure
 
     ''' <summary>
-    ''' One process dimension hit: the process object, the specific text id and the matched text.
+    ''' One process dimension hit: the process object, the specific text id, the matched text and
+    ''' the id of the process it was found in.
     ''' </summary>
     Private Structure ProcessObjectInformation
         Public ProcessObject As ProcessObject
+        Public ProcessId As String
         Public SpecTextConst As String
         Public Text As String
     End Structure
