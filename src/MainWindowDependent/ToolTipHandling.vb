@@ -56,6 +56,7 @@ Namespace MainWindowDependent
                 ' The bitmap only supplies a drawing surface for measuring. MeasureString wraps at
                 ' wWidthForm and returns the height of the wrapped text.
                 wSize = graphicObject.MeasureString(infoText, ColorManager.Instance().FontTool.Font, wWidthForm)
+                graphicObject.Dispose()
                 bitMap.Dispose()
 
                 wWidthForm = Math.Min(CInt(wSize.Width), wWidthForm)
