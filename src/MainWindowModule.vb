@@ -351,7 +351,7 @@ Public Module MainWindowModule
         SetStatusBarText(My.Resources.statusAdjustingAssessmentGUI)
 
         ' Hiding a tab removes only that tab. Showing a missing tab clears the ribbon and
-        ' re-adds all four tabs in step order, so the re-added tab lands at its step position
+        ' re-adds the tabs to display in step order, so the re-added tab lands at its step position
         ' instead of at the end.
         If Not CBool(AssTool.Assessment.GlobalAssessmentSettings.DisplayAnalyzeTab) Then
             MainWindow.ribbonMain.Tabs.Remove(MainWindow.ribbonTabStep3)
@@ -369,7 +369,9 @@ Public Module MainWindowModule
             MainWindow.ribbonMain.Tabs.Clear()
             MainWindow.ribbonMain.Tabs.Add(MainWindow.ribbonTabStep1)
             MainWindow.ribbonMain.Tabs.Add(MainWindow.ribbonTabStep2)
-            MainWindow.ribbonMain.Tabs.Add(MainWindow.ribbonTabStep3)
+            If CBool(AssTool.Assessment.GlobalAssessmentSettings.DisplayAnalyzeTab) Then
+                MainWindow.ribbonMain.Tabs.Add(MainWindow.ribbonTabStep3)
+            End If
             MainWindow.ribbonMain.Tabs.Add(MainWindow.ribbonTabStep4)
         End If
 
@@ -681,8 +683,8 @@ Public Module MainWindowModule
     ''' <summary>
     ''' Adjusts menus, status labels and panes after the visible content changes. It does
     ''' nothing without an open assessment. newIndex is the content's step position, 0 to 3 for
-    ''' Prepare, Fill-in, Analyze and Report, and it is compared with the ribbon's current tab
-    ''' indexes.
+    ''' Prepare, Fill-in, Analyze and Report, and it is compared with these fixed step
+    ''' positions.
     ''' </summary>
     Public Sub assessmentStepsTabChangedv2(ByVal content As Control)
 
@@ -735,10 +737,10 @@ Public Module MainWindowModule
                 End If
             End If
 
-            fillinTabIndex = MainWindow.ribbonMain.Tabs.IndexOf(MainWindow.ribbonTabStep2)
-            analyzeTabIndex = MainWindow.ribbonMain.Tabs.IndexOf(MainWindow.ribbonTabStep3)
-            prepareTabIndex = MainWindow.ribbonMain.Tabs.IndexOf(MainWindow.ribbonTabStep1)
-            reportTabIndex = MainWindow.ribbonMain.Tabs.IndexOf(MainWindow.ribbonTabStep4)
+            fillinTabIndex = 1
+            analyzeTabIndex = 2
+            prepareTabIndex = 0
+            reportTabIndex = 3
 
 
             ' Leaving the fill-in step turns the second screen off, closes the suggestion
@@ -774,6 +776,8 @@ Public Module MainWindowModule
                 If Not IsNothing(ToolBoxDocListBoilerPlates) Then
                     MainWindow.FillinContent.updateToolBox()
                 End If
+
+                MainWindow.DescDisplayToolStripMenuItem.Enabled = True
 
 
                 For Each v As ToolStripMenuItem In MainWindow.DescDisplayToolStripMenuItem.DropDownItems
