@@ -40,12 +40,12 @@ Public Class MBColor
     End Sub
 
     Public Sub New(ByVal a As Integer, ByVal r As Integer, ByVal g As Integer, ByVal b As Integer)
-        _hc = r
+        _rc = r
         _gc = g
-        _vc = b
+        _bc = b
         _ac = a
 
-        GetColor()
+        HSV()
     End Sub
 
 #Region "Properties"
@@ -104,7 +104,7 @@ Public Class MBColor
             _gc = t
             _bc = t
 
-            Return System.Drawing.Color.FromArgb(_rc, _gc, _bc)
+            Return System.Drawing.Color.FromArgb(_ac, _rc, _gc, _bc)
         End If
 
         ' p is the lowest channel, 255·(1−s)·v. For example, s = 50% and v = 100% give 128.
@@ -112,7 +112,7 @@ Public Class MBColor
 
         ' In each 60° branch the highest channel is 255·v, the lowest is p, and the third is
         ' interpolated by HC Mod 60. For example, hue 120 with s = v = 100% gives (0, 255, 0).
-        Dim dum As Single = _hc / 60.0F
+        Dim dum As Single = CSng(Math.Floor(_hc / 60.0F))
 
         If dum = 0 Then
 
@@ -162,8 +162,8 @@ Public Class MBColor
             Return _hc
         End Get
         Set(ByVal value As Single)
-            ' Hue is held between 0 and 310 and rounded to a whole number.
-            _hc = CInt(Math.Min(value, 310))
+            ' Hue is held between 0 and 359 and rounded to a whole number.
+            _hc = CInt(Math.Min(value, 359))
             _hc = CInt(Math.Max(HC, 0))
         End Set
     End Property
