@@ -313,7 +313,7 @@ Public Class MergeOptionsForm
     End Sub
 
     Private Sub btnSearch_Click(sender As System.Object, e As System.EventArgs) Handles btnSearch.Click
-        Dim openDiag As OpenFileDialog = New OpenFileDialog()
+        Using openDiag As OpenFileDialog = New OpenFileDialog()
         Dim extString As String = ""
         extString = AssessmentTool.ToolSettings.AssessmentFileExtension
         ' With an extension "ext" the filter reads "Assessment files (*.ext)|*.ext".
@@ -331,6 +331,7 @@ Public Class MergeOptionsForm
             Case Windows.Forms.DialogResult.Cancel, Windows.Forms.DialogResult.Abort
                 Return
         End Select
+        End Using
         ' Only informs the user. The merge buttons are already disabled by
         ' txtPathToFile_TextChanged.
         Dim currPath As String = AssessmentTool.Assessment.AssessmentPath
