@@ -791,7 +791,7 @@ Public Class MergeOperator
             ' Same clearing rule as for processes: an answered second section empties the current
             ' value before priority is checked.
             If Not options.AppendValuesToProcess Then
-                If secondIsAnswered AndAlso Not justCheckForAChange Then
+                If secondIsAnswered AndAlso Not justCheckForAChange AndAlso secondUserValues.ContainsKey(myUserValueEntry.Key) Then
                     myUserValueEntry.Value.TextValue = ""
                 End If
             End If
