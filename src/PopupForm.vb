@@ -48,6 +48,8 @@ Public Class PopupForm
         myGraphics = myBox.CreateGraphics()
         Dim mySize = New SizeF(600, 400) 'given max size
         myMeasureString = myGraphics.MeasureString(contentText, myFont, mySize)
+        myGraphics.Dispose()
+        myBox.Dispose()
         ' Held to MinimumSize here, as .NET does by itself and Mono does not.
         Me.Width = Math.Max(CInt(myMeasureString.Width), Me.MinimumSize.Width)
         Me.Height = Math.Max(CInt(myMeasureString.Height + 30), Me.MinimumSize.Height)
@@ -74,9 +76,9 @@ Public Class PopupForm
         rtfContent.Text &= captionText & Environment.NewLine
         rtfContent.Select(myLen, rtfContent.Text.Length)
         rtfContent.SelectionFont = New Font(myFont, FontStyle.Bold)
-        rtfContent.Text &= Environment.NewLine
+        rtfContent.AppendText(Environment.NewLine)
         myLen = rtfContent.Text.Length
-        rtfContent.Text &= contentText
+        rtfContent.AppendText(contentText)
         rtfContent.Select(myLen, rtfContent.Text.Length)
         rtfContent.SelectionFont = myFont
         rtfContent.Select(0, 0)
