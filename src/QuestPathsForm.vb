@@ -263,6 +263,7 @@ Public Class QuestPathsForm
 								'override path value
 								cfileMT = temppath
 							End If
+							key.Close()
 						End If
 					Catch exTemppath As Exception
 						Logger.log(Me).Debug("Could not find key in registry")
@@ -296,7 +297,7 @@ Public Class QuestPathsForm
 			flex(row, 2) = newPath
 
 			'Check if Hmskürzel exists in TORRELIO Zeile+1
-			Dim tempName As String = System.IO.Path.GetFileNameWithoutExtension(newPath)
+			Dim tempName As String = System.IO.Path.GetFileName(newPath)
 			' An empty name is filled from the folder name. Any other name that starts with it,
 			' ignoring case, forces a numeric suffix of the highest trailing number plus one, and
 			' at least 2. For example, folder "Quest" with existing "Quest" and "Quest3" gives
@@ -381,7 +382,7 @@ Public Class QuestPathsForm
 	Private Sub linkLabelDelEntry_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles linkLabelDelEntry.LinkClicked
 		Dim flex As C1FlexGrid = flexGridQuestionnaireList
 		Dim oldRow As Integer = -1
-		If flex.Row > 0 And flex.Row <= flex.Rows.Count - 1 Then
+		If flex.Row > 0 And flex.Row < flex.Rows.Count - 1 Then
 			oldRow = flex.Row
 			flex.RemoveItem(flex.Row)
 		End If
