@@ -277,7 +277,7 @@ Partial Public Class QuestToolOperator
 						Else
 							strDest = value
 						End If
-						thisLang.ContentList.LangText = value
+						thisLang.ContentList.LangText = strDest
 						Dim langText As String = thisLang.ContentList.LangText
 					End If
 				Else
