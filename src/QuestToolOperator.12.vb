@@ -378,6 +378,7 @@ Partial Public Class QuestToolOperator
             Dim ex As Assessment.AssessmentSerializationException = CType(e, Assessment.AssessmentSerializationException)
             MessageBoxes.showErrorMessageBox(ex.Message)
         Catch ex As Exception
+            MessageBoxes.showErrorMessageBox(ex.Message)
 
         End Try
 
