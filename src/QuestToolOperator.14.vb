@@ -106,7 +106,7 @@ Partial Public Class QuestToolOperator
                     If originatorTextbox.GetType() Is GetType(ComboBox) Then
                         Dim tempComboBox As ComboBox
                         tempComboBox = CType(originatorTextbox, ComboBox)
-                        currentuserValObj.TextValue = tempComboBox.SelectedText
+                        currentuserValObj.TextValue = tempComboBox.Text
                     End If
 
                     Exit For
@@ -397,6 +397,10 @@ Partial Public Class QuestToolOperator
                 End If
             Next
         End If
+        If IsNothing(userValObj) Then
+            logger.log(Me).Debug("userValObj is Nothing in removeSearchMarks")
+            Exit Sub
+        End If
         'visually clear all the backcolors within the RTF
         Dim tempContentRTF As New RichTextBox
         tempContentRTF.Rtf = userValObj.TextValue
@@ -406,6 +410,7 @@ Partial Public Class QuestToolOperator
             rtfTextbox.Select(i2, 1)
             rtfTextbox.SelectionBackColor = tempContentRTF.SelectionBackColor
         Next
+        tempContentRTF.Dispose()
     End Sub
 
     Sub saveRTFUserValue(ByVal sender As Object, ByVal e As System.EventArgs) Implements IQuestToolOperator.saveRTFUserValue
