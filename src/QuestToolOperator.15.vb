@@ -56,7 +56,7 @@ Partial Public Class QuestToolOperator
             ' The top check runs after the bottom check, so for a control taller than the
             ' viewport its top stays visible.
             If (.Top < scroll.Value + offsetY) Then
-                scroll.Value = .Top - offsetY
+                scroll.Value = Math.Max(scroll.Minimum, .Top - offsetY)
                 pic.Top = -scroll.Value
             End If
 
@@ -103,7 +103,7 @@ Partial Public Class QuestToolOperator
             ' Unlike the fill-in pane, scrolling starts only once the top is actually hidden,
             ' then leaves a 15 px margin above it.
             If (.Top < scroll.Value) Then
-                scroll.Value = .Top - offsetY
+                scroll.Value = Math.Max(scroll.Minimum, .Top - offsetY)
                 pic.Top = -scroll.Value
             End If
 
@@ -182,7 +182,7 @@ Partial Public Class QuestToolOperator
                         ' TrimEnd drops any earlier " #n" suffix before the new one is added,
                         ' e.g. "Design  #1" becomes "Design  #1" again rather than "Design  #1
                         ' #1".
-                        processText = processText.TrimEnd(" #12345".ToCharArray) + "  #" + 1.ToString()
+                        processText = Regex.Replace(processText, " *#[0-9]+$", "") + "  #" + 1.ToString()
                         Dim processSpeText = CType(processNameSpeText.SpecificTextValue.Item(entry2.Key.ToString), Lang)
                         processSpeText.ContentList.LangText = processText
                     Next
@@ -225,7 +225,7 @@ Partial Public Class QuestToolOperator
                     For Each entry2 As DictionaryEntry In CType(entry.Value, SpecificText).SpecificTextValue
                         Dim laText As Lang = CType(entry2.Value, Lang)
                         Dim processText As String = laText.ContentList.LangText
-                        processText = processText.TrimEnd(" #12345".ToCharArray) + "  #" + i.ToString()
+                        processText = Regex.Replace(processText, " *#[0-9]+$", "") + "  #" + i.ToString()
                         Dim langDepText As New Lang()
                         langDepText.LangId = entry2.Key.ToString
                         langDepText.ContentList = New ContentList
@@ -345,7 +345,7 @@ Partial Public Class QuestToolOperator
             ' With base order 7, lastInstancesCount 1 and newInstancesCount 3, a process at 8
             ' moves to 10 and the instances take 8 and 9. Ids containing the base id are
             ' excluded so that existing instances are not shifted.
-            If (CType(tmpProcess.OriginalOrderNr, Integer) > oldProcessOrderNr AndAlso Not tmpProcess.ProcessId.Contains(oldProcessId)) Then
+            If (CType(tmpProcess.OriginalOrderNr, Integer) > oldProcessOrderNr AndAlso Not Regex.IsMatch(tmpProcess.ProcessId, "^" + Regex.Escape(oldProcessId) + "[abcd]?$")) Then
                 orderNrArr.Add(tmpProcess.ProcessId, CType(tmpProcess.OriginalOrderNr, Integer) + newInstancesCount - lastInstancesCount)
             End If
         Next
