@@ -30,13 +30,13 @@ Partial Public Class QuestToolOperator
         maxOrderNr = 0
 
         Dim hierarchy = QTOAssessment.StandardTextsPD.HierarchiesList.Hierarchy
-        ' Trailing a to d are stripped so that Contains below matches every key holding the base
-        ' id, e.g. "P1b" becomes "P1".
+        ' Trailing a to d are stripped so that the comparison below matches every key with the same
+        ' base id, e.g. "P1b" becomes "P1".
         processID = processID.TrimEnd("abcd".ToCharArray)
 
         Dim processEntry As DictionaryEntry
         For Each processEntry In listProcesses
-            If processEntry.Key.ToString().Contains(processID) Then
+            If processEntry.Key.ToString().TrimEnd("abcd".ToCharArray).Equals(processID) Then
                 listProcessesToDelete.Add(processEntry.Key.ToString())
             End If
         Next
@@ -103,7 +103,7 @@ Partial Public Class QuestToolOperator
                     For Each spec2 As DictionaryEntry In CType(spec1.Value, Assessment.StandardTextsCapabilityDimension.SpecificText).SpecificTextValue
                         Dim LangText As String
                         LangText = CType(spec2.Value, Assessment.Languages.Lang).ContentList.LangText
-                        LangText = LangText.TrimEnd(" #12345".ToCharArray)
+                        LangText = RegularExpressions.Regex.Replace(LangText, " *#[0-9]+$", "")
                         Dim lang As Assessment.Languages.Lang
                         lang = CType(SpecificText.SpecificTextValue.Item(spec2.Key.ToString), Assessment.Languages.Lang)
                         lang.ContentList.LangText = LangText
@@ -250,10 +250,10 @@ Partial Public Class QuestToolOperator
             End If
         Next
 
-        ' There is no Exit For, so the last sorted process whose id, without trailing a to d, is
-        ' contained in processID is taken. The renumbering below counts back from it.
+        ' There is no Exit For, so the last sorted process whose id, without trailing a to d, equals
+        ' processID without them is taken. The renumbering below counts back from it.
         For i = 1 To QTOSortedProcesses.Count
-            If processID.Contains(QTOSortedProcesses.Item(i).TrimEnd("abcd".ToCharArray)) Then
+            If processID.TrimEnd("abcd".ToCharArray).Equals(QTOSortedProcesses.Item(i).TrimEnd("abcd".ToCharArray)) Then
                 iHasNewInstance = i
             End If
         Next
