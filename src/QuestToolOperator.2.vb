@@ -34,6 +34,7 @@ Partial Public Class QuestToolOperator
         regKeyHandle.SetValue(RegistryName.KeyWindowPosition, QTOUserSettings.WindowPosition)
         regKeyHandle.SetValue(RegistryName.KeyWindowState, QTOUserSettings.WindowState)
         regKeyHandle.SetValue(RegistryName.KeyMaxCL, QTOUserSettings.MaxAssessedCapabilityLevel)
+        regKeyHandle.Close()
         ' Recent-file values are stored under their own key, separate from the other settings.
         regKeyHandle = Registry.CurrentUser.OpenSubKey(RegistryName.PathRecent, True)
         If regKeyHandle Is Nothing Then
@@ -93,6 +94,7 @@ Partial Public Class QuestToolOperator
             Dim keyNameLT As String = RegistryName.KeyLastTab & CStr(iFile)
             regKeyHandle.SetValue(keyNameLT, lastTab)
         Next
+        regKeyHandle.Close()
         MainWindowModule.FileHandling.setRecentFilesList()
     End Sub
 
@@ -256,6 +258,7 @@ Partial Public Class QuestToolOperator
                 Dim rtb As New RichTextBox
                 rtb.Text = Processwithassessment
                 uservalue.Value.TextValue = rtb.Rtf
+                rtb.Dispose()
             End If
         Next
     End Sub
