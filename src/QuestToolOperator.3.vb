@@ -75,19 +75,20 @@ Partial Public Class QuestToolOperator
 
             Dim mySortedList = New SortedList
 
-            ' Two-character string keys sort in numeric order; a repeated index keeps only the
+            ' Integer keys sort in numeric order; a repeated index keeps only the
             ' first file found.
             For Each e As DictionaryEntry In lsSorted
 
 
                 Dim strCurrent As String = e.Value
-                ' Takes the two characters after ".<processId>.", e.g. "03" from
-                ' "~Plan.4711.03.<extension>"; this two-digit string is the sort key for the
+                ' Takes the characters between ".<processId>." and the next ".", e.g. "03" from
+                ' "~Plan.4711.03.<extension>"; its numeric value is the sort key for the
                 ' rotation.
-                strCurrent = strCurrent.Substring(strCurrent.IndexOf("." & processId & ".") + 2 + processId.Length, 2)
+                Dim indexStart As Integer = strCurrent.IndexOf("." & processId & ".") + 2 + processId.Length
+                strCurrent = strCurrent.Substring(indexStart, strCurrent.IndexOf(".", indexStart) - indexStart)
 
-                If Not mySortedList.ContainsKey(strCurrent) Then
-                    mySortedList.Add(strCurrent, e.Key)
+                If Not mySortedList.ContainsKey(CInt(strCurrent)) Then
+                    mySortedList.Add(CInt(strCurrent), e.Key)
                 End If
 
 
@@ -100,7 +101,8 @@ Partial Public Class QuestToolOperator
 
                 Dim strNext As String = mySortedList.GetByIndex(counter + 1)
                 Dim strCurrent As String = mySortedList.GetByIndex(counter)
-                Dim newIndex As String = strCurrent.Substring(strCurrent.IndexOf("." & processId & ".") + 2 + processId.Length, 2)
+                Dim indexStart As Integer = strCurrent.IndexOf("." & processId & ".") + 2 + processId.Length
+                Dim newIndex As String = strCurrent.Substring(indexStart, strCurrent.IndexOf(".", indexStart) - indexStart)
                 Dim newPath As String = ""
                 newPath = strNext.Substring(0, strNext.IndexOf("." & processId & ".") + 2 + processId.Length)
                 newPath = newPath + newIndex + "." + Me.ToolSettings.AssessmentFileExtension
@@ -129,7 +131,14 @@ Partial Public Class QuestToolOperator
             ' alwaysCreatedBackupFile.
             Me.alwaysCreatedBackupFile(currentBackUpPath)
         Catch ex As Exception
+            Logger.log(Me).Debug("Backup could not be written: " & currentBackUpPath & " : " & ex.Message)
+            Try
+                If File.Exists(currentBackUpPath) Then
+                    File.Delete(currentBackUpPath)
+                End If
+            Catch exDelete As Exception
 
+            End Try
         End Try
         Logger.log(Me).Debug("nach backup serialize: " & Date.Now.Second & ":" & Date.Now.Millisecond)
 
