@@ -328,7 +328,7 @@ Partial Public Class QuestToolOperator
             Case DialogResult.OK
                 filePath = openFileDialog.FileName
 
-                Dim MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(filePath)
+                Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(filePath)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited
                 ' Fields are split on '#', not on commas, even though the file type is csv.
                 MyReader.SetDelimiters("#")
@@ -357,6 +357,7 @@ Partial Public Class QuestToolOperator
                         MsgBox("Line " & ex.Message & "is not valid and will be skipped.")
                     End Try
                 End While
+                End Using
 
                 ' SortedList.Remove does nothing when the key is absent, so this line never fails.
                 procBoilerID.Remove("Faktor")
