@@ -216,7 +216,7 @@ Partial Public Class QuestToolOperator
     ''' <returns>Dialog result indicating whether the specified file has been saved or not</returns>
     Public Function SaveAssessmentAs(ByVal fileName As String) As DialogResult Implements IQuestToolOperator.SaveAssessmentAs
         Dim result As DialogResult = DialogResult.OK
-        Dim saveFileDlg As New SaveFileDialog()
+        Using saveFileDlg As New SaveFileDialog()
         Dim texts As String = ""
         Dim filenames As String = ""
         filenames = "ass"
@@ -246,6 +246,7 @@ Partial Public Class QuestToolOperator
                 result = SaveAssessment()
                 Return result
         End Select
+        End Using
     End Function
 
     ''' <summary>
