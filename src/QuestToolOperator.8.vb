@@ -156,7 +156,9 @@ Partial Public Class QuestToolOperator
             ''**** define TextPartList and Final node properties --------------  
             htmlParser.DefineFinalNodeProperties(NewLoadCurrentProcess.RootNodeProcessName, NewLoadCurrentProcess, image)
             ''**** free memory  
-            image.Dispose()
+            If (image IsNot MainWindow.FillinContent.PicProcessName.Image) Then
+                image.Dispose()
+            End If
             image = Nothing
 
             If (CType(NewLoadCurrentProcess.RootNodeProcessName.FormatHeight, Integer) > MainWindow.FillinContent.PicProcessName.Height) Then  'ValueHeight more space available or scrollbar   
@@ -243,6 +245,9 @@ Partial Public Class QuestToolOperator
                     MainWindow.FillinContent.PicProcessPurpose.Height = 1
                 End If
 
+                If (imageProcessPurpose IsNot MainWindow.FillinContent.PicProcessPurpose.Image) Then
+                    imageProcessPurpose.Dispose()
+                End If
                 imageProcessPurpose = New Bitmap(MainWindow.FillinContent.PicProcessPurpose.Width, MainWindow.FillinContent.PicProcessPurpose.Height)
 
                 'SetProperty to 0 to reset formatting
@@ -260,7 +265,9 @@ Partial Public Class QuestToolOperator
 
 
             ''**** free memory
-            imageProcessPurpose.Dispose()
+            If (imageProcessPurpose IsNot MainWindow.FillinContent.PicProcessPurpose.Image) Then
+                imageProcessPurpose.Dispose()
+            End If
             imageProcessPurpose = Nothing
 
             MainWindow.FillinContent.PicProcessName.Visible = True
