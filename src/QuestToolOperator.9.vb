@@ -219,7 +219,7 @@ Partial Public Class QuestToolOperator
             PicProcessNameImage = MainWindow.FillinContent.PicProcessName.Image
         End If
         Parser.DefineFinalNodeProperties(CurrentProcess.RootNodeProcessName, CurrentProcess, PicProcessNameImage)
-        PicProcessNameImage.Dispose()
+        If PicProcessNameImage IsNot MainWindow.FillinContent.PicProcessName.Image Then PicProcessNameImage.Dispose()
         PicProcessNameImage = Nothing   ' Gibt das Bitmap frei
 
         ' The name box always grows to the full parsed height, but the purpose field moves and
@@ -270,6 +270,7 @@ Partial Public Class QuestToolOperator
             ' Jetzt wieder den Text mit der neuen Werte parsen
             With MainWindow.FillinContent.PicProcessPurpose
                 If .Height = 0 Then .Height = 1
+                If PicProcessPurposeImage IsNot .Image Then PicProcessPurposeImage.Dispose()
                 PicProcessPurposeImage = New Bitmap(MainWindow.FillinContent.PicProcessPurpose.Width, MainWindow.FillinContent.PicProcessPurpose.Height)
             End With
             ' Größeneigenschaften vorher zurücksetzen, weil das Bild seit dem ersten
@@ -287,6 +288,7 @@ Partial Public Class QuestToolOperator
             MainWindow.FillinContent.ScrollBarPurposeField.Visible = False
             MainWindow.FillinContent.PicPurposeField.Refresh()
         End If
+        If PicProcessPurposeImage IsNot MainWindow.FillinContent.PicProcessPurpose.Image Then PicProcessPurposeImage.Dispose()
 
         MainWindow.FillinContent.PicProcessName.Visible = True
         MainWindow.FillinContent.PicProcessName.Refresh()
