@@ -404,6 +404,7 @@ Partial Public Class QuestToolOperator
 
     Public Sub setNewGuiLanguage(languageId As String) Implements IQuestToolOperator.setNewGuiLanguage
         ' The first match is on the full culture id, for example "en-GB".
+        Torrelio.QuestTool.ToolSettings.ToolConfiguration.CurrentToolLanguage = Nothing
         For Each x As Torrelio.QuestTool.Languages.GuiLanguage In DirectCast(ToolSettings.GuiLanguages, Hashtable).Values
             If x.GuiLanguageId.Equals(languageId) Then
                 Torrelio.QuestTool.ToolSettings.ToolConfiguration.CurrentToolLanguage = x
