@@ -151,9 +151,10 @@ Namespace Reporting
                                                         Exit Select
                                                     End If
 
-                                                    Dim rtfToText As New hmstextbox()
-                                                    rtfToText.Rtf = userFieldValue
-                                                    r &= "RTF: " & rtfToText.Text
+                                                    Using rtfToText As New hmstextbox()
+                                                        rtfToText.Rtf = userFieldValue
+                                                        r &= "RTF: " & rtfToText.Text
+                                                    End Using
                                                 Case "EvidenceCombo"
                                                     Dim EvidenceComboText As String = ""
                                                     If Not String.IsNullOrEmpty(userFieldValue) Then
