@@ -30,13 +30,16 @@ Namespace Reporting
             p2 = filePath + "x"
 
             Dim tmpFilePath = Path.GetTempFileName
-            wordConv(p1, tmpFilePath)
-            File.Copy(tmpFilePath, p2, True)
-            File.Delete(tmpFilePath)
+            Try
+                wordConv(p1, tmpFilePath)
+                File.Copy(tmpFilePath, p2, True)
+            Finally
+                File.Delete(tmpFilePath)
+            End Try
         End Sub
 
         Private Sub wordConv(fileIn As String, fileOut As String)
-            Dim oProcess As New Process()
+            Using oProcess As New Process()
             oProcess.StartInfo.FileName = "C:\Program Files\Microsoft Office\Office15\Wordconv.exe"
             ' Both paths are quoted so that paths containing spaces survive as single arguments.
             oProcess.StartInfo.Arguments = String.Format("-oice -nme ""{0}"" ""{1}""", fileIn, fileOut)
@@ -46,9 +49,15 @@ Namespace Reporting
             oProcess.StartInfo.RedirectStandardError = True
             oProcess.StartInfo.RedirectStandardOutput = True
             oProcess.Start()
+            oProcess.BeginOutputReadLine()
+            oProcess.BeginErrorReadLine()
             ' This blocks the caller until the converter exits, with no timeout.
             oProcess.WaitForExit()
             Dim exitCode = oProcess.ExitCode
+            If exitCode <> 0 Then
+                Throw New IOException(String.Format("Wordconv.exe exited with code {0}.", exitCode))
+            End If
+            End Using
         End Sub
 
     End Class
