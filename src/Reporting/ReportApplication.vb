@@ -289,10 +289,12 @@ Public Class ReportApplication
                 Dim g As Graphics = Graphics.FromImage(Bmp)
                 g.DrawImage(mf, 0, 0, Convert.ToSingle(ChartingComponent.Width * icf * dpi_factor), _
                                       Convert.ToSingle(ChartingComponent.Height * icf * dpi_factor))
+                g.Dispose()
 
                 'save bitmap in the requested metafile format
                 Bmp.Save(filePath, imgFormat)
                 mf.Dispose()
+                System.IO.File.Delete(filePath & "_XL")
                 Bmp.Dispose()
             End If
         End If
