@@ -82,11 +82,13 @@ Partial Public Class ReportGenerator
                 saveresult = saveFileDialog.FileName
             Case DialogResult.Cancel, DialogResult.Abort
                 'reset GUI
+                deleteDecryptedTemplate(temppath)
                 switchMenuItemsForReport(True)
                 Exit Sub
         End Select
         If String.IsNullOrEmpty(saveresult) Then
             'reset GUI
+            deleteDecryptedTemplate(temppath)
             switchMenuItemsForReport(True)
             Exit Sub
         End If
@@ -106,6 +108,7 @@ Partial Public Class ReportGenerator
     "Usersequencechecked: " & usersequence & vbCrLf & _
     "Showlegendforcharts: " & ShowLegendForCharts & vbCrLf & _
     My.Resources.Resources.msgReportingErrorPowerPoint)
+            deleteDecryptedTemplate(temppath)
             switchMenuItemsForReport(True)
             Exit Sub
         End Try
@@ -175,6 +178,14 @@ Partial Public Class ReportGenerator
             End Try
         End If
 
+    End Sub
+
+    Private Sub deleteDecryptedTemplate(ByVal filePath As String)
+        If String.IsNullOrEmpty(filePath) Then Exit Sub
+        Try
+            File.Delete(filePath)
+        Catch ex As Exception
+        End Try
     End Sub
 
 End Class
