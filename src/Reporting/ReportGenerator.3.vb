@@ -151,15 +151,13 @@ Partial Public Class ReportGenerator
                                         Dim chartAnnotation As String = CurrentQuestToolOperator.getChartUservalue("Annotation", actChart.ChartId)
                                         Try
                                             'transform RTF String to Text string
-                                            Dim rtbTmp As RichTextBox
-                                            rtbTmp = New RichTextBox
+                                            Using rtbTmp As New RichTextBox
                                             ' If the stored annotation is not valid RTF, this
                                             ' setter throws and the catch keeps chartAnnotation as
                                             ' the raw stored string.
                                             rtbTmp.Rtf = chartAnnotation
                                             chartAnnotation = rtbTmp.Text
-                                            rtbTmp.Dispose()
-                                            rtbTmp = Nothing
+                                            End Using
                                         Catch ex As Exception
                                         End Try
 
@@ -231,6 +229,7 @@ Partial Public Class ReportGenerator
                                                     ' wins.
                                                     pList.Clear()
                                                     pList = getProcessesForReport(kvp.Value, ReportPowerPointApp.UserDefinedSequence, True)
+                                            End Select
 
 
                                                 Case ReportIdentifierParameters.ProcessList
@@ -240,7 +239,6 @@ Partial Public Class ReportGenerator
                                                     Dim processes() As String = kvp.Value.Split(CChar(";"))
                                                     pList.Clear()
                                                     pList = getProcessesForReport(True, processes)
-                                            End Select
                                     End Select
                                 Next
                             End If
@@ -410,6 +408,7 @@ Partial Public Class ReportGenerator
                                         ' process list for all of them. Without any Show parameter
                                         ' the list stays at Selected.
                                         pListGQ = getProcessesForReport(kvp.Value, ReportPowerPointApp.UserDefinedSequence, False)
+                                End Select
                                     Case ReportIdentifierParameters.ProcessList
                                         'The processes are put into ProcessList as a semicolon separated sting
                                         'Split this string into the process-array and set these processes to 
@@ -417,7 +416,6 @@ Partial Public Class ReportGenerator
                                         Dim processes() As String = kvp.Value.Split(CChar(";"))
                                         pListGQ.Clear()
                                         pListGQ = getProcessesForReport(False, processes)
-                                End Select
                         End Select
                     Next
                 End If
