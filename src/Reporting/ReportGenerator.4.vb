@@ -475,7 +475,7 @@ Partial Public Class ReportGenerator
         Dim decryptedTemporaryTemplate As String = ""
 
         ' Templates ending in ".syw" or ".syp" are decrypted into a temporary file. That file is
-        ' used as the template from here on and deleted after the report thread has finished. The
+        ' used as the template from here on and deleted once the report ends or is cancelled. The
         ' extension test is case-sensitive.
         If templateName.EndsWith(".syw") Or templateName.EndsWith(".syp") Then
             decryptedTemporaryTemplate = IO.Path.GetTempFileName
@@ -504,6 +504,12 @@ Partial Public Class ReportGenerator
             ' handles.
             Case Windows.Forms.DialogResult.Cancel, DialogResult.Abort
                 switchMenuItemsForReport(True)
+                If String.IsNullOrEmpty(decryptedTemporaryTemplate) = False Then
+                    Try
+                        IO.File.Delete(decryptedTemporaryTemplate)
+                    Catch tryDelTemplateEx As Exception
+                    End Try
+                End If
                 Return
         End Select
 
@@ -529,6 +535,12 @@ Partial Public Class ReportGenerator
             End Try
             RGReportWordApp = Nothing
             switchMenuItemsForReport(True)
+            If String.IsNullOrEmpty(decryptedTemporaryTemplate) = False Then
+                Try
+                    IO.File.Delete(decryptedTemporaryTemplate)
+                Catch tryDelTemplateEx As Exception
+                End Try
+            End If
             Exit Sub
         End Try
 
@@ -610,8 +622,11 @@ Partial Public Class ReportGenerator
     Private Sub generateWordReport()
         ReportWordApp.StatusBarValues.StatusText = My.Resources.reportingStatusMsgInitializeCharting
         ReportApplication.initializeChartingComponent()
-        generateWordReport(ReportWordApp, True, True)
-        ReportApplication.destroyChartingComponent()
+        Try
+            generateWordReport(ReportWordApp, True, True)
+        Finally
+            ReportApplication.destroyChartingComponent()
+        End Try
     End Sub
 
 End Class
