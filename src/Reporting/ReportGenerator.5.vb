@@ -34,10 +34,11 @@ Namespace Reporting
             ' separate If blocks, not an ElseIf chain.
             For Each idf As DictionaryEntry In bookmarks
                 If idf.Key.ToString.EndsWith("_NF") Then
-                    ' The flag is not reset per bookmark. In this method it is cleared only where
-                    ' a specific identifier with a process uses it, so it stays set for later
-                    ' bookmarks until then.
+                    ' The flag is set for each bookmark from its name, so it does not carry over
+                    ' to later bookmarks.
                     RGNoFormattingOfUserValue = True
+                Else
+                    RGNoFormattingOfUserValue = False
                 End If
                 Dim identifier As New ReportIdentifier(CType(idf.Value, String), CurrentQuestToolOperator)
                 Try
@@ -183,6 +184,11 @@ Namespace Reporting
                                     Catch ex As Exception
                                         MessageBoxes.showErrorMessageBox(String.Format(My.Resources.msgErrorGenericTemplateFileNotFound, Environment.NewLine, tmpFile, templatePath))
                                         ReportThread.Abort()
+                                    Finally
+                                        Try
+                                            File.Delete(tmpFile)
+                                        Catch ioex As IOException
+                                        End Try
                                     End Try
                                 Next
                                 reportApp.newLine()
@@ -629,6 +635,11 @@ Namespace Reporting
                                 Catch ex As Exception
                                     MessageBoxes.showErrorMessageBox(String.Format(My.Resources.msgErrorGenericTemplateFileNotFound, Environment.NewLine, tmpFile, templatePath))
                                     ReportThread.Abort()
+                                Finally
+                                    Try
+                                        File.Delete(tmpFile)
+                                    Catch ioex As IOException
+                                    End Try
                                 End Try
                             Next
                             reportApp.newLine()
