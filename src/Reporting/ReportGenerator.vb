@@ -292,8 +292,9 @@ Partial Public Class ReportGenerator
             System.Windows.Forms.Application.DoEvents()
             ' Maximum is assigned before Value because a ProgressBar rejects a Value greater than
             ' its Maximum.
-            MainWindow.StatusBarProgress.Maximum = ReportHTMLApp.StatusBarValues.MaxValue
-            MainWindow.StatusBarProgress.Value = ReportHTMLApp.StatusBarValues.CurrentValue
+            Dim currentMaxValue As Integer = ReportHTMLApp.StatusBarValues.MaxValue
+            MainWindow.StatusBarProgress.Maximum = currentMaxValue
+            MainWindow.StatusBarProgress.Value = Math.Min(ReportHTMLApp.StatusBarValues.CurrentValue, currentMaxValue)
             SetStatusBarText(ReportHTMLApp.StatusBarValues.StatusText)
             MainWindow.StatusBarLabelOptional.Text = ReportHTMLApp.StatusBarValues.OptionalStatusText
         End While
