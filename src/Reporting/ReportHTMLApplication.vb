@@ -234,10 +234,9 @@ Public Class ReportHTMLApplication
             Dim extraCode As String = sr.ReadToEnd
             sr.Close()
             sr = Nothing
-            ' Overwrite True deletes the built-in stylesheet's temp file and registers this one
-            ' instead. reportStyle.css therefore replaces the built-in rules rather than adding to
-            ' them.
-            writeTempFile(FileNameCss, extraCode, False, True)
+            ' Overwrite True deletes the built-in stylesheet's temp file and registers one that
+            ' holds the built-in rules followed by reportStyle.css, so the extra rules add to them.
+            writeTempFile(FileNameCss, cssCode.ToString + Environment.NewLine + extraCode, False, True)
         End If
     End Sub
 
@@ -262,15 +261,16 @@ Public Class ReportHTMLApplication
             ' the file name.
             If item.Key.StartsWith("rating") Then
                 imageName = item.Key + ".png"
-                ' Image.FromFile sits outside the Try, so a missing or unreadable file ends the
-                ' method. initializeDirectories then logs it, and the remaining pictures are not
-                ' registered.
-                image = Drawing.Image.FromFile(item.Value)
+                ' Image.FromFile sits inside the Try, so a missing or unreadable file skips only
+                ' that picture. The loaded image is released once it has been saved.
 
                 Try
-                    Dim tempFile As String = IO.Path.GetTempFileName
-                    image.Save(tempFile)
-                    addTempFileToFilesToWrite(DirectoryPicturePath + "\" + imageName, tempFile, False)
+                    image = Drawing.Image.FromFile(item.Value)
+                    Using image
+                        Dim tempFile As String = IO.Path.GetTempFileName
+                        image.Save(tempFile)
+                        addTempFileToFilesToWrite(DirectoryPicturePath + "\" + imageName, tempFile, False)
+                    End Using
                 Catch ex As Exception
 
                 End Try
@@ -282,12 +282,14 @@ Public Class ReportHTMLApplication
         If ShowLegendForCharts Then
             For Each item As KeyValuePair(Of String, String) In GuiParsing.GlobalControlsHolder.ChartLegends
                 imageName = item.Key + ".png"
-                image = Drawing.Image.FromFile(item.Value)
 
                 Try
-                    Dim tempFile As String = IO.Path.GetTempFileName
-                    image.Save(tempFile)
-                    addTempFileToFilesToWrite(DirectoryPicturePath + "\" + imageName, tempFile, False)
+                    image = Drawing.Image.FromFile(item.Value)
+                    Using image
+                        Dim tempFile As String = IO.Path.GetTempFileName
+                        image.Save(tempFile)
+                        addTempFileToFilesToWrite(DirectoryPicturePath + "\" + imageName, tempFile, False)
+                    End Using
                 Catch ex As Exception
 
                 End Try
@@ -296,12 +298,14 @@ Public Class ReportHTMLApplication
 
         For Each item As KeyValuePair(Of String, String) In GuiParsing.GlobalControlsHolder.TemporaryProcessControls
             imageName = item.Key + ".png"
-            image = Drawing.Image.FromFile(item.Value)
 
             Try
-                Dim tempFile As String = IO.Path.GetTempFileName
-                image.Save(tempFile)
-                addTempFileToFilesToWrite(DirectoryPicturePath + "\" + imageName, tempFile, False)
+                image = Drawing.Image.FromFile(item.Value)
+                Using image
+                    Dim tempFile As String = IO.Path.GetTempFileName
+                    image.Save(tempFile)
+                    addTempFileToFilesToWrite(DirectoryPicturePath + "\" + imageName, tempFile, False)
+                End Using
             Catch ex As Exception
 
             End Try
@@ -348,6 +352,7 @@ Public Class ReportHTMLApplication
                 FilesToWrite.Item(origionalFilePath) = tempFilePath
                 Logging.Logger.log(Me).Debug("File already written to temp....OVERWRITING: " + origionalFilePath)
             Else
+                IO.File.Delete(tempFilePath)
                 Logging.Logger.log(Me).Debug("File already written to temp.... " + origionalFilePath)
             End If
 
@@ -381,19 +386,24 @@ Public Class ReportHTMLApplication
         ' would lose files.
         initializeDirectories()
 
+        Dim copyError As Exception = Nothing
         For Each item As KeyValuePair(Of String, String) In FilesToWrite
             Try
-                ' Copies overwrite existing targets. A failed copy is skipped silently, and the
-                ' other files still go out.
+                ' Copies overwrite existing targets. A failed copy does not stop the other files;
+                ' the first failure is shown once the temp files are deleted.
                 IO.File.Copy(item.Value, item.Key, True)
             Catch ex As Exception
-
+                If copyError Is Nothing Then copyError = ex
             End Try
         Next
 
         ' The queue is cleared afterwards, so a second call writes only the stylesheet and
         ' pictures that initializeDirectories registers again.
         deleteTempFiles()
+        If copyError IsNot Nothing Then
+            Logging.Logger.log(Me).Error("Could not write all report files: " & copyError.Message)
+            MessageBoxes.showErrorMessageBox(copyError.Message)
+        End If
     End Sub
 
     Private Sub deleteTempFiles()
