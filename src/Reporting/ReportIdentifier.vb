@@ -316,7 +316,8 @@ Namespace Reporting
             '' -1. check if an invalid identifier was read 
             '' or if it is a charts identifier (which holds the prefix chart.identifier...)
             If Not IsValid Or IsChartsIdentifier() Then
-                ' setPrefix marks an identifier invalid only for a short chart identifier. A chart
+                ' setPrefix marks an identifier invalid only for a short chart identifier or a bare
+                ' prefix with nothing after it. A chart
                 ' identifier is already complete here, so the process and general question checks
                 ' must not run on it.
                 Exit Sub
@@ -413,6 +414,10 @@ Namespace Reporting
             '' chart.SysRP.PRC.PRC024-01.practice.BP1
 
             '' chart.identifier
+            If idfArray.Count = 0 Then
+                IFRIsValidIdentifier = False
+                Exit Sub
+            End If
             If idfArray(0).Equals("CHART") Then
 
                 '' -2.1 short identifier like chart.GP
