@@ -32,8 +32,8 @@ Namespace Reporting
             End If
 
             ' The key "hashtableSerializer" must match the one written in GetObjectData.
-            HashtableSerializer = CType(info.GetValue("hashtableSerializer",
-              GetType(XmlSerializer)), XmlSerializer)
+            HashtableSerializer = New XmlSerializer(CType(info.GetValue("hashtableSerializer",
+              GetType(Type)), Type))
         End Sub
 
 #End Region
@@ -52,7 +52,7 @@ Namespace Reporting
             If info Is Nothing Then
                 Throw New ArgumentNullException("info")
             End If
-            info.AddValue("hashtableSerializer", HashtableSerializer)
+            info.AddValue("hashtableSerializer", GetType(ReportMappingListEntry))
             MyBase.GetObjectData(info, context)
         End Sub
 
