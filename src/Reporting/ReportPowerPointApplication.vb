@@ -189,9 +189,14 @@ Namespace Reporting
 
             ' The template is opened and edited in memory. SaveAs writes the result to
             ' SaveFilePath, so the template file changes only if both paths are the same.
-            powerPointPresentation = powerPointApplication.Presentations.Open(Me.templatePath)
-            ' Identifiers are collected once, from the template as opened.
-            initializeIdentifierList()
+            Try
+                powerPointPresentation = powerPointApplication.Presentations.Open(Me.templatePath)
+                ' Identifiers are collected once, from the template as opened.
+                initializeIdentifierList()
+            Catch
+                closeWithoutSaving()
+                Throw
+            End Try
 
         End Sub
 
@@ -316,7 +321,9 @@ Namespace Reporting
                 Dim aSlide As Slide = powerPointPresentation.Slides.Item(identifierInfo.SliderName)
                 For Each aShape As Shape In aSlide.Shapes
                     ' replace identifier by text
-                    aShape.TextFrame.TextRange.Replace(identifierInfo.RawIdentifier, textToWrite)
+                    If aShape.HasTextFrame = MsoTriState.msoTrue Then
+                        aShape.TextFrame.TextRange.Replace(identifierInfo.RawIdentifier, textToWrite)
+                    End If
                 Next
             Catch e As Exception
                 ' slide was abandoned or is the wrong one
@@ -501,6 +508,7 @@ Namespace Reporting
             ' PowerPoint gives no text measurement, so widths are measured in screen pixels and
             ' converted to points with this DPI.
             dpi = theScreen.DpiX
+            theScreen.Dispose()
 
 
 
@@ -643,6 +651,7 @@ Namespace Reporting
                 ' This advances by a full page even after a shorter last page. That is enough to
                 ' end the loop, because the count is then reached or passed.
                 insertedRow = insertedRow + maxRowsPerPage
+                pointFont.Dispose()
 
             End While
 
@@ -1101,6 +1110,8 @@ Namespace Reporting
                                 ' The final CR is removed so no empty paragraph follows the field.
                                 lines = lines.Substring(0, lines.Length - 1)
                             End If
+
+                            richtextBox.Dispose()
 
                             ' We have the line, we can now insert it with the specified indentation level
                             addTextToPowerPoint(lines, True, localIndentationLevel)
