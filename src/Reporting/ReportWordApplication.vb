@@ -64,6 +64,7 @@ Public Class ReportWordApplication
     Private RWAChartFilePaths As List(Of String)
 
     Private RWAShowLegendForCharts As Boolean = False
+    Private RWALegendPlaceholderWritten As Boolean = False
     Private RWAShowMacroMessage As Boolean = True
 
     Private pTemporaryRTFFontFamily As String = "Verdana"
@@ -244,6 +245,11 @@ Public Class ReportWordApplication
         ' A missing required style has already been reported to the user; the exception stops
         ' construction.
         If initializeHeadingLists() = False Then
+            If RWAShowMacroMessage Then
+                closeWithoutSaving()
+            Else
+                closeDocument()
+            End If
             Throw New FieldAccessException()
 
         End If
@@ -680,6 +686,7 @@ Public Class ReportWordApplication
                 ' and for "FQD.CLC".
                 If Not (chartLegendId.Equals("StandardSliderLegend") AndAlso (chartGroupId.StartsWith("CLC") Or chartGroupId.Equals("FQD.CLC") Or chartGroupId.StartsWith("ML"))) Then
                     addText("{<" & chartLegendId & ">} ")
+                    RWALegendPlaceholderWritten = True
                 End If
             End If
         Else
@@ -715,6 +722,7 @@ Public Class ReportWordApplication
 
     Public Sub addRTFText(ByVal rtfText As String)
         If Not String.IsNullOrEmpty(rtfText) Then
+            Dim tempPath As String = ""
             Try
                 'Here we need to write into a temporary file. Afterwards we can insert this file.
                 ' Furthermore, because of the chance to format notes as user content, we need to eliminate situations there are some
@@ -762,7 +770,7 @@ Public Class ReportWordApplication
 
                 ' Word inserts RTF from a file, so the formatted note is written to a temp file
                 ' first.
-                Dim tempPath As String = Path.GetTempFileName()
+                tempPath = Path.GetTempFileName()
 
                 Dim writer As New System.IO.StreamWriter(tempPath, False)
 
@@ -796,7 +804,14 @@ Public Class ReportWordApplication
                 End If
 
             Catch ex As Exception
-
+                Logging.Logger.log(Me).Debug("Could not add RTF text to the report. Reason: " & ex.Message)
+                If Not String.IsNullOrEmpty(tempPath) AndAlso Not RWARTFFilePaths.Contains(tempPath) Then
+                    Try
+                        File.Delete(tempPath)
+                    Catch ex2 As Exception
+                        Logging.Logger.log(Me).Debug("Could not delete file in path: " & tempPath)
+                    End Try
+                End If
             End Try
         End If
 
@@ -1116,7 +1131,7 @@ Public Class ReportWordApplication
             ' Take only the first 30.000 characters
             If ReportBuffer.BufferedString.Length > maxCharacterLength Then
                 ' Calculate the times it has to repeat that action
-                Dim iRepeatStop As Integer = CType(((ReportBuffer.BufferedString.Length + 1 + maxCharacterLength / 2) / maxCharacterLength), Integer) - 1
+                Dim iRepeatStop As Integer = (ReportBuffer.BufferedString.Length - 1) \ maxCharacterLength
                 For iRepeat As Integer = 0 To iRepeatStop
                     ' Characters still left from the start of this chunk, capped at one full chunk
                     ' below.
@@ -1277,7 +1292,7 @@ Public Class ReportWordApplication
             ExecuteRatingMacros(GlobalControlsHolder.TemporaryRatingAttributePics)
             ExecuteRatingMacros(GlobalControlsHolder.TemporaryProcessControls)
 
-            If ShowLegendForCharts Then
+            If ShowLegendForCharts Or RWALegendPlaceholderWritten Then
                 StatusBarValues.StatusText = My.Resources.Resources.reportingStatusMsgMacroChartLegend
 
                 Try
