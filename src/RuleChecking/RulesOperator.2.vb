@@ -446,8 +446,8 @@ Partial Public Module RulesOperator
                     AP_FlexGridEntriesList.Add(MainWindow.flexgridAllRules.Rows.Count - 1, templateFlexGridRow)
                     ' Unlike rule rows, the summary always goes to the clipboard list as well.
                     AP_ClipboardEntriesList.Add(MainWindow.flexgridAllRules.Rows.Count - 1, templateFlexGridRow)
-                    rowAdded = False
                 End If
+                rowAdded = False
 
             Case "PassedAllCheckAllProcesses"
                 'Used when flagging CheckAll (Apply for all processes)
