@@ -227,7 +227,7 @@ Partial Public Module RulesOperator
                 MainWindow.flexgridRuleDetails.SetCellImage(MainWindow.flexgridRuleDetails.Rows.Count - 1, 0, ImageRuleDetail)
 
                 'NOT APPLICABLE RULES (short list and number)
-                tempResultText = "|<b>" & tempPercentageValueNotApplicable.ToString & " % " & My.Resources.rulChkNotApplicableRules & ":</b><br>" & RulesNotApplicableList
+                tempResultText = "|<b>" & tempPercentageValueNotApplicable.ToString("0.0") & " % " & My.Resources.rulChkNotApplicableRules & ":</b><br>" & RulesNotApplicableList
                 ' GetDictionaryString returns its lists already trimmed, so they are appended
                 ' without Remove.
                 tempResultText = tempResultText & "<br><br><b>" & tempPercentageValueError.ToString("0.0") & " % " & My.Resources.rulChkWithErrorAtRules & ":</b><br>" & GetDictionaryString("Error", True)
