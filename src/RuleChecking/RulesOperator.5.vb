@@ -101,21 +101,21 @@ Partial Public Module RulesOperator
     ' ### Input: ByRef Object to be deserialized from XML, Path of XML-File (FileName)
     ' #############################################################################
     Public Sub XMLDeSerialize(Of T)(ByRef Obj As List(Of Rule), ByVal FileName As String)
+        ' An error, e.g. an IOException, goes to the caller, which reports it and marks the rule
+        ' file invalid.
+        Dim Ser As XmlSerializer
+        Dim Strm As FileStream
+        Ser = New XmlSerializer(GetType(T))
+        Strm = New FileStream(FileName, FileMode.Open)
         Try
-            Dim Ser As XmlSerializer
-            Dim Strm As FileStream
-            Ser = New XmlSerializer(GetType(T))
-            Strm = New FileStream(FileName, FileMode.Open)
             ' DTDs are ignored and no resolver is set, so the rule file cannot pull in external
             ' entities or documents.
             Dim Settings As New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Ignore, .XmlResolver = Nothing}
             ' The deserialized object is assigned to the ByRef list, so T must produce a List(Of
             ' Rule) or the assignment fails.
             Obj = Ser.Deserialize(XmlReader.Create(Strm, Settings))
+        Finally
             Strm.Close()
-        Catch ex As IOException
-            Dim x As IOException = ex
-            MessageBox.Show(x.ToString)
         End Try
 
     End Sub
@@ -326,6 +326,7 @@ Partial Public Module RulesOperator
 
             result = result + (linecounter * flex.Font.Height)
 
+            grafic.Dispose()
             bitmap.Dispose()
 
         End If
