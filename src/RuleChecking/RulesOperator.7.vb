@@ -117,7 +117,7 @@ Namespace RuleChecking
 
                     Case ElementCompareType.PANote.ToString
                         'Pre Mapping
-                        PAMapping.TryGetValue(actualraiseif.ElementAType + " " + eleAResultValue, eleAResultValue)
+                        PAMapping.TryGetValue(ElementCompareType.PA.ToString + " " + eleAResultValue, eleAResultValue)
 
                         eleAFieldID = ElementfieldIDs.NotePA.ToString
 
@@ -135,7 +135,7 @@ Namespace RuleChecking
 
                     Case ElementCompareType.GPNote.ToString
                         'Pre Mapping
-                        GPMapping.TryGetValue(actualraiseif.ElementAType + " " + eleAResultValue, eleAResultValue)
+                        GPMapping.TryGetValue(ElementCompareType.GP.ToString + " " + eleAResultValue, eleAResultValue)
                         eleAFieldID = ElementfieldIDs.GPNote.ToString
 
                     Case ElementCompareType.BP.ToString
@@ -223,7 +223,7 @@ Namespace RuleChecking
 
                     Case ElementCompareType.PANote.ToString
                         'Pre Mapping
-                        PAMapping.TryGetValue(actualraiseif.ElementBType + " " + eleBResultValue, eleBResultValue)
+                        PAMapping.TryGetValue(ElementCompareType.PA.ToString + " " + eleBResultValue, eleBResultValue)
                         eleBFieldID = ElementfieldIDs.NotePA.ToString
 
                     Case ElementCompareType.GP.ToString
@@ -240,7 +240,7 @@ Namespace RuleChecking
                         End If
                     Case ElementCompareType.GPNote.ToString
                         'Pre Mapping
-                        GPMapping.TryGetValue(actualraiseif.ElementBType + " " + eleBResultValue, eleBResultValue)
+                        GPMapping.TryGetValue(ElementCompareType.GP.ToString + " " + eleBResultValue, eleBResultValue)
                         eleBFieldID = ElementfieldIDs.GPNote.ToString
 
                     Case ElementCompareType.BP.ToString
