@@ -140,10 +140,6 @@ Partial Public Module RulesOperator
                     ' With no ApplyIfs the loop above never runs and thisRuleRaised stays False.
                     ' The rule counts as violated and is tagged "RaiseIf_WithoutApplyIfs".
                     If currentRule.ApplyIfsList.Count = 0 Then
-                        If Not AP_RulesApplicableList.ContainsKey(currentRule.ID) Then
-                            RulesApplicableForAllProcesses = RulesApplicableForAllProcesses + 1
-                        End If
-
                         For Each aa In currentRule.AppliedAtList
                             If aa.ProcessID = currentProcess.ProcessId Then
                                 'if determinable
