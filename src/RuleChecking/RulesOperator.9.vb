@@ -247,8 +247,14 @@ Partial Public Module RulesOperator
             End If
 
             ' The ignored section, heading included, is only written when there is at least one
-            ' entry. A length over 2 treats an empty result as none.
-            If GetRuleCheckResult(RuleCategory.IgnoredWithComment, ReportGranularity.NameWithDescriptionAndComment).Length > 2 Then
+            ' entry. A length over 2 treats an empty result as none. The stops of this probe are
+            ' taken out again; the call below adds them where the text goes.
+            Dim descriptionStopsBefore As Integer = descriptionstops.Count
+            Dim commentStopsBefore As Integer = commentstops.Count
+            Dim ignoredResult As String = GetRuleCheckResult(RuleCategory.IgnoredWithComment, ReportGranularity.NameWithDescriptionAndComment)
+            descriptionstops.RemoveRange(descriptionStopsBefore, descriptionstops.Count - descriptionStopsBefore)
+            commentstops.RemoveRange(commentStopsBefore, commentstops.Count - commentStopsBefore)
+            If ignoredResult.Length > 2 Then
                 '-- Ignored and with comment ---
 
                 bolds.Add(tmpRTF.TextLength)
@@ -305,6 +311,9 @@ Partial Public Module RulesOperator
         ' The RTF is read before Dispose, because the box is no longer usable afterwards.
         result = tmpRTF.Rtf
         tmpRTF.Dispose()
+        FontBold.Dispose()
+        FontSmaller.Dispose()
+        FontItalic.Dispose()
 
         Return result
     End Function
@@ -366,6 +375,9 @@ Partial Public Module RulesOperator
                             ' Such a point can therefore appear under both Error or Warning and
                             ' Satisfied.
                             If (application.Status = RuleStatus.Satisfied.ToString Or application.UserStatus = RuleStatus.Satisfied.ToString) Then InsertData = True : ProcAssessed = True
+
+                        Case RulesOperator.RuleCategory.IgnoredWithComment
+                            If Not (application.Ignored = "0" Or application.Ignored = "") And Not String.IsNullOrEmpty(application.Comment) Then InsertData = True : ProcAssessed = True
                     End Select
                 End If
 
