@@ -558,9 +558,10 @@ Namespace RuleChecking
 
             ' Sorting by ID fixes the order in which rules enter the level one lookup.
             RulesAvailableInXml.Sort(Function(x As Rule, y As Rule) x.ID.CompareTo(y.ID))
+            RulesListForLevelOneCheck.Clear()
             For Each Rule As Rule In RulesAvailableInXml
-                ' Add throws on an ID that is already present, and this dictionary is not cleared
-                ' here, so each rule ID may be added only once. Scope is split on commas without
+                ' Add throws on an ID that is already present, and this dictionary is cleared just
+                ' before, so each rule ID may appear only once in the list. Scope is split on commas without
                 ' trimming, so spaces stay in the entries, and an empty scope gives a single empty
                 ' entry.
                 RulesListForLevelOneCheck.Add(Rule.ID, CType(Rule.Scope.Split(","c).ToList, List(Of String)))
