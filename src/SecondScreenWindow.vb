@@ -247,7 +247,7 @@ Public Class SecondScreenWindow
         ' distinct. Choosing the mode already shown does nothing.
         If toolStripSplitButton.Text <> ts.Text Then
             setSplitScreen(False, System.Windows.Forms.Orientation.Horizontal, 0)
-            If Not IsNothing(AssessmentTool) Then
+            If Not IsNothing(AssessmentTool) AndAlso Not IsNothing(AssessmentTool.UserSettings) Then
                 AssessmentTool.UserSettings.SecondScreenSplitMode = RegistryName.ValueSecondScreenSplitModeNone
                 ChangedUserSetting(RegistryName.SecondScreenSplitMode, RegistryName.ValueSecondScreenSplitModeNone)
             End If
@@ -259,7 +259,7 @@ Public Class SecondScreenWindow
         Dim ts As ToolStripMenuItem = sender
         If toolStripSplitButton.Text <> ts.Text Then
             setSplitScreen(True, System.Windows.Forms.Orientation.Horizontal, pnlMain.Height / 2)
-            If Not IsNothing(AssessmentTool) Then
+            If Not IsNothing(AssessmentTool) AndAlso Not IsNothing(AssessmentTool.UserSettings) Then
                 AssessmentTool.UserSettings.SecondScreenSplitMode = RegistryName.ValueSecondScreenSplitModeHorizontal
                 ChangedUserSetting(RegistryName.SecondScreenSplitMode, RegistryName.ValueSecondScreenSplitModeHorizontal)
             End If
@@ -271,7 +271,7 @@ Public Class SecondScreenWindow
         Dim ts As ToolStripMenuItem = sender
         If toolStripSplitButton.Text <> ts.Text Then
             setSplitScreen(True, System.Windows.Forms.Orientation.Vertical, pnlMain.Width / 2)
-            If Not IsNothing(AssessmentTool) Then
+            If Not IsNothing(AssessmentTool) AndAlso Not IsNothing(AssessmentTool.UserSettings) Then
                 AssessmentTool.UserSettings.SecondScreenSplitMode = RegistryName.ValueSecondScreenSplitModeVertical
                 ChangedUserSetting(RegistryName.SecondScreenSplitMode, RegistryName.ValueSecondScreenSplitModeVertical)
             End If
