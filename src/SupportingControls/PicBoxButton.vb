@@ -82,7 +82,7 @@ Public Class PicBoxButton
 
         Dim textBrush As SolidBrush = New SolidBrush(Color.Black)
         If _picBoxToolBoxMouseOver Then
-            textBrush = New SolidBrush(Color.Blue)
+            textBrush.Color = Color.Blue
         End If
 
         Dim Sf As StringFormat = New StringFormat(StringFormatFlags.DirectionVertical)
@@ -100,6 +100,8 @@ Public Class PicBoxButton
         e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.High
 
         e.Graphics.DrawString(_Text, _font, textBrush, textPos, Sf)
+        textBrush.Dispose()
+        Sf.Dispose()
 
         Logging.Logger.log(Me).Debug("test picBox.Height: " & PicBox.Height.ToString)
 
