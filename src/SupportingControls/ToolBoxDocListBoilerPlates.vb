@@ -20,6 +20,7 @@ Public Class ToolBoxDocListBoilerPlates
     Private _FileChooseImage As Image = Nothing
     Private _MenuEmptyImage As Image = Nothing
     Private _ContextMenu As ContextMenuStrip = Nothing
+    Private _LastContextMenu As ContextMenuStrip = Nothing
     Private _LastMouseMovedRow As Integer = -1
 
     Private _AnyFlexIsInEditMode As Boolean = False
@@ -567,6 +568,9 @@ Public Class ToolBoxDocListBoilerPlates
             updateMenuImage(flex, 2)
         End If
 
+        If Not IsNothing(_LastContextMenu) Then
+            _LastContextMenu.Dispose()
+        End If
         Dim menuStrip As New ContextMenuStrip
 
         Dim addMenuItem As ExtendedToolStripMenuItem = New ExtendedToolStripMenuItem(flex)
@@ -639,6 +643,7 @@ Public Class ToolBoxDocListBoilerPlates
         menuStrip.Show(flex, New Point(mouseArgs.X + 1, mouseArgs.Y + 1))
         ' Kept so the auto-hide timer and the MouseLeave handlers know a menu is open.
         _ContextMenu = menuStrip
+        _LastContextMenu = menuStrip
     End Sub
 #End Region
 
@@ -919,14 +924,17 @@ Public Class ToolBoxDocListBoilerPlates
     Private Sub checkDocLinksThreaded()
         Dim flex As C1.Win.C1FlexGrid.C1FlexGrid = flexGridDocList
 
-        ' Progress maximum counts every row after the header, including the add-new row.
-        _CheckDocLinksMaximum = flex.Rows.Count - 1
-
         Try
-            For rowNum As Integer = 1 To flex.Rows.Count - 1
+            ' Progress maximum counts every row after the header, including the add-new row.
+            Dim rowCount As Integer = CInt(Me.Invoke(New Func(Of Object)(Function() flex.Rows.Count)))
+            _CheckDocLinksMaximum = rowCount - 1
+
+            For rowNum As Integer = 1 To rowCount - 1
                 Dim path As String = ""
-                If Not IsNothing(flexGridDocList(rowNum, "fullPath")) Then
-                    path = flexGridDocList(rowNum, "fullPath").ToString
+                Dim row As Integer = rowNum
+                Dim cellValue As Object = Me.Invoke(New Func(Of Object)(Function() flexGridDocList(row, "fullPath")))
+                If Not IsNothing(cellValue) Then
+                    path = cellValue.ToString
                 End If
                 If Not String.IsNullOrEmpty(path) Then
                     ' Style names carry the row number, e.g. "okLink3" and "notOkLink3", so each
@@ -938,7 +946,7 @@ Public Class ToolBoxDocListBoilerPlates
                     If Not linkExists(path) Then
                         styleName = "notOkLink" & rowNum
                     End If
-                    updateStyle(flex, flex.GetCellRange(rowNum, 2), styleName)
+                    Me.Invoke(New MethodInvoker(Sub() updateStyle(flex, flex.GetCellRange(row, 2), styleName)))
                 End If
             Next
         Catch ex As Exception
@@ -1701,7 +1709,9 @@ Public Class ToolBoxDocListBoilerPlates
             loadDocumentList(False)
             _DocListColumnSizeChanged = False
         Catch ex As Exception
-
+            Logger.log(Me).Debug("Error at size change of flexDocList: " & ex.Message)
+        Finally
+            _DocListColumnSizeChanged = False
         End Try
 
     End Sub
