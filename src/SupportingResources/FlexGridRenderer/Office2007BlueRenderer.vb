@@ -15,9 +15,9 @@ Public Class Office2007BlueRenderer
 
     Public Overrides Sub OnDrawCell(ByVal flex As C1.Win.C1FlexGrid.C1FlexGridBase, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs, ByVal cellType As C1.Win.C1FlexGrid.C1FlexGridRenderer.CellType)
 
-        ' Only grid-line cells get the ColorManager highlight colours, set before the base call so
+        ' Only highlight cells get the ColorManager highlight colours, set before the base call so
         ' the base drawing uses them. All other cell types draw unchanged.
-        If cellType = C1.Win.C1FlexGrid.C1FlexGridRenderer.CellType.GridLine Then
+        If cellType = C1.Win.C1FlexGrid.C1FlexGridRenderer.CellType.Highlight Then
             e.Style.BackColor = ToolSettings.ColorManager.Instance().FlexGridHighlightBackColor
             e.Style.ForeColor = ToolSettings.ColorManager.Instance().FlexGridHighlightForeColor
             MyBase.OnDrawCell(flex, e, cellType)
