@@ -340,7 +340,7 @@ Namespace ToolSettings.ColorSchemes
 
         ''' <summary>
         ''' Not written to the file, so an instance read from XML holds the field default Custom
-        ''' here. loadFromFile copies that value onto this instance.
+        ''' here. loadFromFile copies it onto this instance only when it is not Custom.
         ''' </summary>
         <Xml.Serialization.XmlIgnore()>
         Public Property VisualStyleCommandDock As C1.Win.C1Command.VisualStyle
@@ -429,7 +429,7 @@ Namespace ToolSettings.ColorSchemes
                 ' Writes the field directly, so colours read from a file raise no PropertyChanged.
                 ' Bound views learn of them only through later setter calls.
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _ControlBackColor = color
                 End If
             End Set
@@ -452,7 +452,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _ControlHeaderBackColor = color
                 End If
             End Set
@@ -475,7 +475,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _SettingLinkColor = color
                 End If
             End Set
@@ -498,7 +498,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridBackColor = color
                 End If
             End Set
@@ -521,7 +521,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridForeColor = color
                 End If
             End Set
@@ -544,7 +544,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridHeaderBackColor = color
                 End If
             End Set
@@ -567,7 +567,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridHeaderSecondBackColor = color
                 End If
             End Set
@@ -590,7 +590,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridHighlightBackColor = color
                 End If
             End Set
@@ -613,7 +613,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridHighlightForeColor = color
                 End If
             End Set
@@ -636,7 +636,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridFocusBackColor = color
                 End If
             End Set
@@ -659,7 +659,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridFocusForeColor = color
                 End If
             End Set
@@ -682,7 +682,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridLabelBackColor = color
                 End If
             End Set
@@ -705,7 +705,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _FlexGridLabelForeColor = color
                 End If
             End Set
@@ -728,7 +728,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _PicBoxBackColor = color
                 End If
             End Set
@@ -751,7 +751,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _PicBoxForeColor = color
                 End If
             End Set
@@ -774,7 +774,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _PicBoxLinkColor = color
                 End If
             End Set
@@ -797,7 +797,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _ChartsLabelBackColor = color
                 End If
             End Set
@@ -820,7 +820,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _ChartsLabelForeColor = color
                 End If
             End Set
@@ -843,7 +843,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _TorrelioTextBoxToolBarInactiveColor = color
                 End If
             End Set
@@ -866,7 +866,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _TorrelioTextBoxToolBarActiveStartColor = color
                 End If
             End Set
@@ -889,7 +889,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _TorrelioTextBoxToolBarActiveEndColor = color
                 End If
             End Set
@@ -912,7 +912,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _TorrelioTextBoxPointBackColor = color
                 End If
             End Set
@@ -935,7 +935,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _SuggestedRatingBackColor = color
                 End If
             End Set
@@ -959,7 +959,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _BoilerPlatesForeColor = color
                 End If
             End Set
@@ -982,7 +982,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _BoilerPlatesEvenRowBackColor = color
                 End If
             End Set
@@ -1005,7 +1005,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _BoilerPlatesOddRowBackColor = color
                 End If
             End Set
@@ -1028,7 +1028,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _DocListForeColor = color
                 End If
             End Set
@@ -1051,7 +1051,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _DocListEvenRowBackColor = color
                 End If
             End Set
@@ -1074,7 +1074,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _DocListOddRowBackColor = color
                 End If
             End Set
@@ -1097,7 +1097,7 @@ Namespace ToolSettings.ColorSchemes
             End Get
             Set(value As String)
                 Dim color = fromArgb(value)
-                If Not IsNothing(color) Then
+                If Not color.IsEmpty Then
                     _DocListHeaderBackColor = color
                 End If
             End Set
@@ -1199,7 +1199,9 @@ Namespace ToolSettings.ColorSchemes
                     If Not IsNothing(userSettings) Then
                         'even though we will copy to the fields in the colormanager, still we need the schema style
                         Me.VisualStyle = userSettings.VisualStyle
-                        Me.VisualStyleCommandDock = userSettings.VisualStyleCommandDock
+                        If userSettings.VisualStyleCommandDock <> C1.Win.C1Command.VisualStyle.Custom Then
+                            Me.VisualStyleCommandDock = userSettings.VisualStyleCommandDock
+                        End If
                         ' Goes through the property setter, so bound views are told of the new
                         ' radius.
                         Me.ToolTipWindowCornerRadius = userSettings.ToolTipWindowCornerRadius
