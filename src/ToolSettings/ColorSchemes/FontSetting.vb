@@ -44,6 +44,11 @@ Public Class FontSetting
         End Get
         Set(value As Font)
             _Font = value
+            If value IsNot Nothing Then
+                ' OriginalFontName keeps the name asked for where the system draws with another font.
+                _FontName = If(String.IsNullOrEmpty(value.OriginalFontName), value.Name, value.OriginalFontName)
+                _FontSize = value.Size
+            End If
             ' "Font" is raised before the derived fonts change, so its handlers still see the old
             ' ones. Each derived font then raises its own event, giving up to five events per
             ' change.
@@ -92,6 +97,7 @@ Public Class FontSetting
             Return _FontSize
         End Get
         Set(value As Single)
+            Dim old = _FontSize
             _FontSize = value
             Try
                     If (Not IsNothing(Font)) Then
@@ -101,6 +107,7 @@ Public Class FontSetting
                     End If
             Catch ex As Exception
                 Logging.Logger.log(Me).Debug("Could not set Font Size for font: " & Font.Name & ". " & ex.Message)
+                _FontSize = old
             End Try
         End Set
     End Property
