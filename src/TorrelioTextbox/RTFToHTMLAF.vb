@@ -16,6 +16,7 @@ Namespace TorrelioTextbox
         Private RTHIsBold As Boolean = False
         Private RTHIsUnderline As Boolean = False
         Private RTHIsItalic As Boolean = False
+        Private RTHPendingHighSurrogate As String = ""
 
         Private Property HtmlBackColor As String
             Get
@@ -390,18 +391,31 @@ Namespace TorrelioTextbox
             Dim returnString As String = ""
 
             ascii = AscW(chr)
+            If RTHPendingHighSurrogate <> "" Then
+                If Char.IsLowSurrogate(chr) Then
+                    returnString = "&#" & Char.ConvertToUtf32(RTHPendingHighSurrogate(0), chr) & ";"
+                    RTHPendingHighSurrogate = ""
+                    Return returnString
+                End If
+                returnString = "&#" & AscW(RTHPendingHighSurrogate(0)) & ";"
+                RTHPendingHighSurrogate = ""
+            End If
+            If Char.IsHighSurrogate(chr) Then
+                RTHPendingHighSurrogate = chr
+                Return returnString
+            End If
             Select Case ascii
                 ' Only ASCII letters, digits and space pass through unchanged. Everything else
-                ' becomes a numeric character reference from its UTF-16 code, e.g. "<" (60) gives
+                ' becomes a numeric character reference from its code point, e.g. "<" (60) gives
                 ' "&#60;" and "ä" (228) gives "&#228;".
                 Case 97 To 122, 48 To 57, 65 To 90 ' 0-9 a-z A-Z
-                    returnString = chr
+                    returnString = returnString & chr
                     Exit Select
                 Case 32  ' " "
-                    returnString = chr
+                    returnString = returnString & chr
                     Exit Select
                 Case Else
-                    returnString = "&#" & ascii & ";"
+                    returnString = returnString & "&#" & ascii & ";"
             End Select
 
             Return returnString
