@@ -195,7 +195,9 @@ Public Class hmsspelltools
                     Try
                         ' Selects the word in the box so ScrollToCaret shows it. A failed search
                         ' is ignored.
-                        start = box.Find(strWrongword)
+                        start = box.Find(strWrongword, System.Windows.Forms.RichTextBoxFinds.WholeWord)
+                        ' Mono misses a whole word at the very end of some boxes.
+                        If start < 0 Then start = box.Find(strWrongword)
                     Catch ex As Exception
                     End Try
 
@@ -222,6 +224,11 @@ Public Class hmsspelltools
                         Case Windows.Forms.DialogResult.Abort
                             'close all
                             Me.wordapp.Options.CheckGrammarWithSpelling = optval
+                            win.Dispose()
+                            Try
+                                wordobj.Close(False)
+                            Catch ex As Exception
+                            End Try
                             Return True
                         Case Windows.Forms.DialogResult.Cancel
                             GoTo skipword
@@ -232,7 +239,11 @@ Public Class hmsspelltools
                     Select Case win.buttonpressed
                         Case "replaceword"
                             'replace text
-                            box.Text = box.Text.Replace(win.edit_error.Text, win.edit_replace.Text)
+                            ' Selected again: Mono drops the selection while the dialog is shown.
+                            If start >= 0 Then
+                                box.Select(start, strWrongword.Length)
+                                box.SelectedText = win.edit_replace.Text
+                            End If
                             Logger.log(Me).Debug("Replace word")
                             GoTo skipword
                         Case "replaceall"
@@ -263,6 +274,7 @@ skipword:
             End Try
         End If
 
+        win.Dispose()
         Try
             Me.wordapp.Options.CheckGrammarWithSpelling = optval
             wordobj.Close(False)
@@ -274,14 +286,13 @@ skipword:
     End Function
 
     ''' <summary>
-    ''' Matches when a stored wrong word contains WrongWord, not only when they are equal. The empty
-    ''' free slot never matches.
+    ''' Matches when a stored wrong word equals WrongWord. The empty free slot never matches.
     ''' </summary>
     Private Function GetAlways(ByVal WrongWord As String) As Long
         Dim i As Long
 
         For i = 0 To UBound(Me.arrAlwaysChange, 2)
-            If InStr(1, Me.arrAlwaysChange(0, i), WrongWord) > 0 Then
+            If Me.arrAlwaysChange(0, i) = WrongWord Then
                 GetAlways = i
                 Exit Function
             End If
@@ -295,7 +306,7 @@ skipword:
         If IsNothing(Me.arrAlwaysIgnore) Then Return -1
 
         For i = 0 To UBound(Me.arrAlwaysIgnore)
-            If InStr(1, Me.arrAlwaysIgnore(i), WrongWord) > 0 Then
+            If Me.arrAlwaysIgnore(i) = WrongWord Then
                 Return i
             End If
         Next
