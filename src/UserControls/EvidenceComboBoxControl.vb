@@ -82,6 +82,7 @@ Public Class EvidenceComboBoxControl
             items(i) = strings.Item(i)
             Dim g As Graphics = CreateGraphics()
             Dim width As Integer = g.MeasureString(items(i), ColorManager.Instance.FontTool.Font).Width
+            g.Dispose()
             Dim height = ColorManager.Instance.FontTool.Font.Height + 1
             If _ItemsHeight < height Then
                 _ItemsHeight = height
@@ -124,6 +125,7 @@ Public Class EvidenceComboBoxControl
                     b = New SolidBrush(textColor)
             End Select
             e.Graphics.DrawString(" " & CStr(strings.Item(e.Index)), CmbEvidenceCombo.Font, b, icons.Images(e.Index).Width, e.Bounds.Top)
+            b.Dispose()
 
         End If
     End Sub
