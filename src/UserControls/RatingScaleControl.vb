@@ -424,9 +424,10 @@ Public Class RatingScaleControl
                 If currentLang Is Nothing Then
                     currentLang = CType(newStep.Name.Item(AssessmentConfiguration.SystemAssessmentLanguageId), Torrelio.QuestTool.Assessment.Languages.Lang)
                 End If
-                ' This branch sets only the chosen name; RSCchosenStepValue is not changed here.
+                ' This branch sets the chosen name and value of the matching step.
                 If currentLang.ContentList.LangText.Equals(clickedButton.Name) Then
                     RSCchosenStep = clickedButton.Name
+                    RSCchosenStepValue = CType(newStep.Value, Double)
                     'select colors
                     Dim blueBack As Integer = newStep.StepColors.StepBackColor.Blue
                     Dim greenBack As Integer = newStep.StepColors.StepBackColor.Green
@@ -440,6 +441,7 @@ Public Class RatingScaleControl
                     redBack = newStep.StepColors.StepForeColor.Red
 
                     clickedButton.ForeColor = Color.FromArgb(255, redBack, greenBack, blueBack)
+                    ratingTooltip.Dispose()
 
                 Else
                     Dim blueBack As Integer = newStep.StepColors.StepBackColor.Blue
