@@ -87,6 +87,7 @@ Public Class SliderControl
         'Get smaller icon and set slider text and acronym
         Dim sliderIcon As Icon = New Icon(iconFilePath)
         Me.PicBoxIcon.Image = sliderIcon.ToBitmap()
+        sliderIcon.Dispose()
         paText = sliderText
         paAcr = sliderAcr
 
@@ -99,6 +100,7 @@ Public Class SliderControl
         ' instead of the parent's background.
         Dim warningGraphics As Graphics = Graphics.FromImage(picBoxWarningIcon.BackgroundImage)
         warningGraphics.DrawImage(PicBoxIcon.Image, New Point(-19, -20))
+        warningGraphics.Dispose()
 
         'Restore Image
         Dim bmp = New Bitmap(warningIconPath)
