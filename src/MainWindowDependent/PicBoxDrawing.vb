@@ -724,6 +724,7 @@ Namespace MainWindowDependent
                 ' The counter was reset just before this call, so keys start at PopupLabel.1 on
                 ' every drawing of this box.
                 drawChildNodeRecursive(parentNode, activeProcess, boxToDrawOn, bufferedBitmap, bufferedGraphics)
+                bufferedGraphics.Dispose()
 
             End If
 
@@ -1261,6 +1262,7 @@ Namespace MainWindowDependent
                 ' This view draws no popup labels, yet it resets the counter it shares with the
                 ' fill-in view. Fill-in drawing resets the counter itself before it starts.
                 drawChildNodeRecursiveSecondScreen(parentNode, activeProcess, boxToDrawOn, bufferedBitmap, bufferedGraphics)
+                bufferedGraphics.Dispose()
 
             End If
 
