@@ -406,6 +406,7 @@ Partial Public Class MainWindow
         If flexgridAllRules.Rows.Count > 0 Then
             flexgridAllRules.Rows(0).Selected = False
         End If
+        RulesOperator.RulesCheckRefreshed = False
         RulesOperator.ShowRuleCheckSummary()
         RulesOperator.LastRuleCheckWasSingleProcess = True
         ' A single-process result leaves copy-to-clipboard disabled and clears the
@@ -440,6 +441,7 @@ Partial Public Class MainWindow
         If flexgridAllRules.Rows.Count > 0 Then
             flexgridAllRules.Rows(0).Selected = False
         End If
+        RulesOperator.RulesCheckRefreshed = False
         RulesOperator.ShowRuleCheckSummaryAllProcesses()
         ' The all-processes flag stays True through the check and the summary and is reset only
         ' afterwards.
