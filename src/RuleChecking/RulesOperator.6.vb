@@ -92,18 +92,18 @@ Partial Public Module RulesOperator
             Select Case actualApplyIf.ElementAType
                 Case ElementCompareType.PA.ToString
                     ' Every TryGetValue here writes back into the element text, so a lookup miss
-                    ' turns it into Nothing. PA and GP keys are the type name, a space, then the
-                    ' element text; BP keys are the raw text.
+                    ' turns it into Nothing. PA and GP keys, for notes too, are "PA" or "GP", a
+                    ' space, then the element text; BP keys are the raw text.
                     PAMapping.TryGetValue(actualApplyIf.ElementAType & " " & tempElementAText, tempElementAText)
                     tempElementAFieldID = ElementfieldIDs.ratingPercentPractice.ToString
                 Case ElementCompareType.PANote.ToString
-                    PAMapping.TryGetValue(actualApplyIf.ElementAType & " " & tempElementAText, tempElementAText)
+                    PAMapping.TryGetValue(ElementCompareType.PA.ToString & " " & tempElementAText, tempElementAText)
                     tempElementAFieldID = ElementfieldIDs.NotePA.ToString
                 Case ElementCompareType.GP.ToString
                     GPMapping.TryGetValue(actualApplyIf.ElementAType & " " & tempElementAText, tempElementAText)
                     tempElementAFieldID = ElementfieldIDs.RatingGPs.ToString
                 Case ElementCompareType.GPNote.ToString
-                    GPMapping.TryGetValue(actualApplyIf.ElementAType & " " & tempElementAText, tempElementAText)
+                    GPMapping.TryGetValue(ElementCompareType.GP.ToString & " " & tempElementAText, tempElementAText)
                     tempElementAFieldID = ElementfieldIDs.GPNote.ToString
                 Case ElementCompareType.BP.ToString
                     ' Element A of type BP must hold at least two RuleSeparator parts. The first
@@ -160,13 +160,13 @@ Partial Public Module RulesOperator
                     PAMapping.TryGetValue(actualApplyIf.ElementBType & " " & tempElementBText, tempElementBText)
                     tempElementBFieldID = ElementfieldIDs.ratingPercentPractice.ToString
                 Case ElementCompareType.PANote.ToString
-                    PAMapping.TryGetValue(actualApplyIf.ElementBType & " " & tempElementBText, tempElementBText)
+                    PAMapping.TryGetValue(ElementCompareType.PA.ToString & " " & tempElementBText, tempElementBText)
                     tempElementBFieldID = ElementfieldIDs.NotePA.ToString
                 Case ElementCompareType.GP.ToString
                     GPMapping.TryGetValue(actualApplyIf.ElementBType & " " & tempElementBText, tempElementBText)
                     tempElementBFieldID = ElementfieldIDs.RatingGPs.ToString
                 Case ElementCompareType.GPNote.ToString
-                    GPMapping.TryGetValue(actualApplyIf.ElementBType & " " & tempElementBText, tempElementBText)
+                    GPMapping.TryGetValue(ElementCompareType.GP.ToString & " " & tempElementBText, tempElementBText)
                     tempElementBFieldID = ElementfieldIDs.GPNote.ToString
                 Case ElementCompareType.BP.ToString
                     BPMapping.TryGetValue(tempElementBText, tempElementBText)
