@@ -329,6 +329,33 @@ Public Class AssessmentFileTests
         End Try
     End Sub
 
+    ''' <summary>With ten backups kept, slot 10 ("010") is a slot of its own: each backup moves one slot down and the new one takes slot 10.</summary>
+    <Fact>
+    Public Sub TenBackupSlotsRotateInTheirOrder()
+        Dim file As String = copyOfDemo("Rotated")
+        Dim slot = Function(n As Integer) Path.Combine(Tool.UserSettings.BackupPath, "~Rotated." & Process.GetCurrentProcess().Id & ".0" & n & "." & Ext)
+        Dim amount As Integer = Tool.UserSettings.BackupFileAmount
+        Try
+            withSaving(Sub()
+                           open(file)
+                           Tool.UserSettings.BackupFileAmount = 10
+                           For n As Integer = 1 To 10
+                               IO.File.WriteAllText(slot(n), "backup " & n)
+                           Next
+                           Tool.createThreadedAssessmentBackupFile()
+                           Tool.BackupAssessmentThread.Join()
+                           Assert.Equal("backup 2", IO.File.ReadAllText(slot(1)))
+                           Assert.Equal("backup 10", IO.File.ReadAllText(slot(9)))
+                           Assert.NotEqual("backup 10", IO.File.ReadAllText(slot(10)))
+                       End Sub)
+        Finally
+            Tool.UserSettings.BackupFileAmount = amount
+            For n As Integer = 1 To 10
+                IO.File.Delete(slot(n))
+            Next
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ExitAsksToSaveThenStoresTheSettingsAndRemovesOnlyItsOwnBackups()
         Dim file As String = copyOfDemo("Exiting")

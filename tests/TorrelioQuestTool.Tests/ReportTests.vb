@@ -440,6 +440,7 @@ Public Class ReportTests
                     Assert.False(idf("P009.PT.ProcessName").IsValid)
                     Assert.False(idf("P001.Unknown").IsValid)
                     Assert.False(idf(" ").IsValid)
+                    Assert.False(idf("SQ.X").IsValid)
                 End Sub)
         Finally
             ActivationFeatures.initFeatures()
