@@ -6,7 +6,7 @@ Imports Torrelio.QuestTool.Constants
 Imports Torrelio.QuestTool.ToolSettings
 
 ''' <summary>
-''' Jobs 1 to 13 of the application menu: new, open, recent, command line, demo, save, save as,
+''' The application menu: new, open, recent, command line, demo, save, save as,
 ''' numbered save, close, exit, backup and leftover backups, each through the program's own code.
 ''' </summary>
 <Collection("Program")>
@@ -206,7 +206,7 @@ Public Class AssessmentFileTests
         Return closed
     End Function
 
-    ''' <summary>Job 5: the program started with /f and a file opens it, and records it first among its recent files.</summary>
+    ''' <summary>The program started with /f and a file opens it, and records it first among its recent files.</summary>
     <Fact>
     Public Sub FileGivenOnTheCommandLineOpensAtStart()
         Dim file As String = copyOfDemo("Command line")

@@ -5,7 +5,7 @@ Imports Torrelio.QuestTool
 Imports Torrelio.QuestTool.UserControls
 
 ''' <summary>
-''' The fill-in step (jobs 25 to 38): each test opens a new assessment of the sample questionnaire
+''' The fill-in step: each test opens a new assessment of the sample questionnaire
 ''' in step 2 and does the job through the program's own handlers.
 ''' </summary>
 <Collection("Program")>
@@ -117,7 +117,7 @@ Public Class FillInTests
 
 #Region "Jobs"
 
-    ''' <summary>Job 25: ribbon navigation, the process grid and the general-questions tab.</summary>
+    ''' <summary>Ribbon navigation, the process grid and the general-questions tab.</summary>
     <Fact>
     Public Sub MovesBetweenProcessesAndGeneralQuestions()
         Dim visited As List(Of String) = ProgramFixture.Run(
@@ -147,7 +147,7 @@ Public Class FillInTests
                                    "GQAboutassessment.GQ", "GQOrganisation.GQ"}, visited)
     End Sub
 
-    ''' <summary>Job 26: a step of a practice's rating scale is stored, and with direct rating the attribute too.</summary>
+    ''' <summary>A step of a practice's rating scale is stored, and with direct rating the attribute too.</summary>
     <Fact>
     Public Sub RatingAPracticeStoresItAndRatesTheAttribute()
         Dim stored As String() = ProgramFixture.Run(
@@ -159,7 +159,7 @@ Public Class FillInTests
         Assert.Equal(New String() {"3", "100", "100"}, stored)
     End Sub
 
-    ''' <summary>Job 27: the attribute slider takes a typed percentage; a suggested rating is taken with OK.</summary>
+    ''' <summary>The attribute slider takes a typed percentage; a suggested rating is taken with OK.</summary>
     <Fact>
     Public Sub RatesAnAttributeWithTheSliderAndAcceptsASuggestion()
         Dim stored As String() = ProgramFixture.Run(
@@ -184,7 +184,7 @@ Public Class FillInTests
         Assert.Equal(New String() {"60", "", "67 %", "67"}, stored)
     End Sub
 
-    ''' <summary>Job 28: the three check boxes store their marks on the process.</summary>
+    ''' <summary>The three check boxes store their marks on the process.</summary>
     <Fact>
     Public Sub MarksTheProcessNotClearNotApplicableNotRateable()
         Dim stored As String() = ProgramFixture.Run(
@@ -201,7 +201,7 @@ Public Class FillInTests
         Assert.Equal(New String() {"1", "1", ""}, stored)
     End Sub
 
-    ''' <summary>Job 29: a note is stored as rich text, with its colours, when the box loses focus.</summary>
+    ''' <summary>A note is stored as rich text, with its colours, when the box loses focus.</summary>
     <Fact>
     Public Sub WritesRichTextNotes()
         Dim stored As String = ProgramFixture.Run(
@@ -219,7 +219,7 @@ Public Class FillInTests
         Assert.Contains("\red255\green0\blue0", stored)
     End Sub
 
-    ''' <summary>Job 30: general questions (text, combo, check, option) and the process's combos.</summary>
+    ''' <summary>General questions (text, combo, check, option) and the process's combos.</summary>
     <Fact>
     Public Sub AnswersGeneralQuestionsAndUserFields()
         Dim stored As String() = ProgramFixture.Run(
@@ -253,7 +253,7 @@ Public Class FillInTests
         Assert.Equal("1", stored(4))
     End Sub
 
-    ''' <summary>Job 31: the spell check (Word stand-in proofing) offers the dictionary word and changes it in each note; the corrections are kept on the way to the next process and back.</summary>
+    ''' <summary>The spell check (Word stand-in proofing) offers the dictionary word and changes it in each note; the corrections are kept on the way to the next process and back.</summary>
     <Fact>
     Public Sub SpellCheckCorrectsAMisspelledWordInANote()
         Dim corrected As String = Nothing
@@ -276,7 +276,7 @@ Public Class FillInTests
         Assert.Equal("The stakeholder requirements are agreed / The plan was reviewed", corrected)
     End Sub
 
-    ''' <summary>Job 32: detail level of descriptions and notes, and the font size buttons.</summary>
+    ''' <summary>Detail level of descriptions and notes, and the font size buttons.</summary>
     <Fact>
     Public Sub ChangesDetailLevelAndFontSize()
         Dim before As String() = Nothing
@@ -306,7 +306,7 @@ Public Class FillInTests
         Assert.NotEqual(before(3), after(3))
     End Sub
 
-    ''' <summary>Job 33: split screen, the expanded pane and the notes toolbar side.</summary>
+    ''' <summary>Split screen, the expanded pane and the notes toolbar side.</summary>
     <Fact>
     Public Sub SwitchesSplitScreenExpandedPaneAndToolbarSide()
         Dim states As New List(Of String)
@@ -331,7 +331,7 @@ Public Class FillInTests
         Assert.Equal(New String() {"True True True", "False False", "True True", "False True", "False", "True"}, states)
     End Sub
 
-    ''' <summary>Job 34: the second-screen window shows the current process's descriptions, split or not.</summary>
+    ''' <summary>The second-screen window shows the current process's descriptions, split or not.</summary>
     <Fact>
     Public Sub ShowsDescriptionsOnASecondScreenWindow()
         Dim shown As New List(Of String)
@@ -362,7 +362,7 @@ Public Class FillInTests
         Assert.Equal("True", shown(4))
     End Sub
 
-    ''' <summary>Job 35: the search lists the hits in this process, then in all processes.</summary>
+    ''' <summary>The search lists the hits in this process, then in all processes.</summary>
     <Fact>
     Public Sub SearchesThisProcessOrAll()
         Dim found As New List(Of String)
@@ -388,7 +388,7 @@ Public Class FillInTests
         Assert.True(CInt(found(4)) > CInt(found(2)), String.Join(" | ", found))
     End Sub
 
-    ''' <summary>Job 36 (licence flag): boilerplates typed into the list are written to the boilerplate file; one dragged into an empty note is saved with it; the list goes to the clipboard and comes back from it.</summary>
+    ''' <summary>With the licence flag, boilerplates typed into the list are written to the boilerplate file; one dragged into an empty note is saved with it; the list goes to the clipboard and comes back from it.</summary>
     <Fact>
     Public Sub ManagesBoilerplateTextBlocks()
         Dim listFile As String = tempFile("boilerplates.bmq")
@@ -435,7 +435,7 @@ Public Class FillInTests
         Assert.Equal(saved, reloaded)
     End Sub
 
-    ''' <summary>Job 37 (licence flag): a document typed into the list is stored with the assessment, its broken link is repaired from the assessment's folder, and the list exports and imports.</summary>
+    ''' <summary>With the licence flag, a document typed into the list is stored with the assessment, its broken link is repaired from the assessment's folder, and the list exports and imports.</summary>
     <Fact>
     Public Sub ManagesTheDocumentListAndRepairsLinks()
         Dim folder As String = Path.GetDirectoryName(tempFile("x"))
@@ -477,7 +477,7 @@ Public Class FillInTests
         Assert.EndsWith(",minutes=" & moved, stored(3))
     End Sub
 
-    ''' <summary>Job 38 (licence flag): an automatic merge of the demo assessment brings its ratings in, combines its notes with the current ones and lists every process it merged.</summary>
+    ''' <summary>With the licence flag, an automatic merge of the demo assessment brings its ratings in, combines its notes with the current ones and lists every process it merged.</summary>
     <Fact>
     Public Sub MergesAnotherAssessmentIntoThisOne()
         Dim other As String = demoCopy("merge.ass")

@@ -10,7 +10,7 @@ Imports Torrelio.QuestTool.ToolSettings
 Imports LookPart = Torrelio.QuestTool.Contents.MenuParts.Appearance
 
 ''' <summary>
-''' Jobs 57 to 68: the options (language, spelling, fonts, layout, colours, password, questionnaire
+''' The options (language, spelling, fonts, layout, colours, password, questionnaire
 ''' sets), the licence dialog, the hidden unlock, the proxy settings, help, the info page and the
 ''' hidden test tools of step 2, each through the program's own code.
 ''' </summary>

@@ -9,7 +9,7 @@ Imports Torrelio.Activation
 Imports Torrelio.QuestTool
 
 ''' <summary>
-''' Step 1, Prepare (jobs 14 to 24 of jobs.md) on the sample questionnaire: processes SQ.X.P001 to
+''' Step 1, Prepare, on the sample questionnaire: processes SQ.X.P001 to
 ''' SQ.X.P004 in this reference order, general questions GQAboutassessment.GQ and GQOrganisation.GQ,
 ''' capability levels 1 and 2. A user's action is given to the program as it comes from the
 ''' control: the grid's AfterEdit after a cell was changed, a ribbon button's click, a combo box's
@@ -93,7 +93,7 @@ Public Class PrepareTests
 
 #Region "Jobs"
     <Fact>
-    Public Sub Job14_AnUncheckedProcessLeavesTheAssessment()
+    Public Sub AnUncheckedProcessLeavesTheAssessment()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P002"), 0, CheckEnum.Unchecked)
@@ -106,7 +106,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job15_TheTargetLevelOfAProcessIsStored()
+    Public Sub TheTargetLevelOfAProcessIsStored()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P003"), 2, "CL 1")
@@ -117,7 +117,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job16_ASecondInstanceIsAssessedAsAProcessOfItsOwn()
+    Public Sub ASecondInstanceIsAssessedAsAProcessOfItsOwn()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                UserEdits(AllGrid, RowOf(AllGrid, "SQ.X.P001"), 6, "(2)")
@@ -130,7 +130,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job17_TheHighestLevelAppliesToTheAssessment()
+    Public Sub TheHighestLevelAppliesToTheAssessment()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                Try
@@ -147,7 +147,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job18_HoverButtonsRibbonButtonsAndADropMoveAProcess()
+    Public Sub HoverButtonsRibbonButtonsAndADropMoveAProcess()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                ' the pointer rests on REQ.2's name: its up button puts it first
@@ -180,7 +180,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job19_ResetOrderGoesBackToTheReferenceModel()
+    Public Sub ResetOrderGoesBackToTheReferenceModel()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                UserClicksRow(AllGrid, "GQOrganisation.GQ")
@@ -203,7 +203,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job20_TheRatingTypeIsKeptAsAUserSetting()
+    Public Sub TheRatingTypeIsKeptAsAUserSetting()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                Try
@@ -220,7 +220,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job21_TheRatingCalculationIsKeptAsAUserSetting()
+    Public Sub TheRatingCalculationIsKeptAsAUserSetting()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                Try
@@ -240,7 +240,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job22_TheAssessmentNoteIsKeptWhenTheBoxIsLeft()
+    Public Sub TheAssessmentNoteIsKeptWhenTheBoxIsLeft()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                Dim box As TextBox = Main.txtAssessmentNote
@@ -253,7 +253,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job23_TheContentLanguageChangesTheTexts()
+    Public Sub TheContentLanguageChangesTheTexts()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                Try
@@ -270,7 +270,7 @@ Public Class PrepareTests
     End Sub
 
     <Fact>
-    Public Sub Job24_AProcessDescriptionAndItsPopupAreShown()
+    Public Sub AProcessDescriptionAndItsPopupAreShown()
         ProgramFixture.Run(Sub()
                                NewAssessment()
                                UserClicksRow(AllGrid, "SQ.X.P002")

@@ -11,7 +11,7 @@ Imports Torrelio.QuestTool.Reporting
 Imports Torrelio.QuestTool.SupportingControls
 
 ''' <summary>
-''' Jobs 48 to 56, step 4 (reports): each report written from the demo assessment through ReportGui,
+''' Step 4 (reports): each report written from the demo assessment through ReportGui,
 ''' as the report tab's buttons call it, and the rules the reports rest on.
 ''' </summary>
 <Collection("Program")>

@@ -6,7 +6,7 @@ Imports Torrelio.QuestTool
 Imports Torrelio.QuestTool.RuleChecking
 
 ''' <summary>
-''' The rule checker (jobs 39 to 42) and the Analyze step (jobs 43 to 47) on the demo assessment,
+''' The rule checker and the Analyze step on the demo assessment,
 ''' whose ratings break R01 (PA 1.1 of DEV.1 is P), R03 (DEV.1.BP2 is N) and R05 (GP 2.1.1 of REQ.2
 ''' is P), keep R02 (REQ.2.BP1 is L), and leave R06 (agile rule) to the assessor at REQ.2.
 ''' </summary>
@@ -103,7 +103,7 @@ Public Class RulesAndAnalyzeTests
         Return path
     End Function
 
-#Region "Jobs 39 to 42: rule checker"
+#Region "Rule checker"
 
     <Fact>
     Public Sub RuleCheckFindsTheViolationsOfTheRatingsAndRefreshFollowsAChangedRating()
@@ -370,7 +370,7 @@ Public Class RulesAndAnalyzeTests
 
 #End Region
 
-#Region "Jobs 43 to 47: charts"
+#Region "Charts"
 
     Private Shared Function SeriesY(chart As C1.Win.C1Chart.C1Chart, series As Integer) As Double
         Return chart.ChartGroups(0).ChartData.SeriesList(series).Y(0)
