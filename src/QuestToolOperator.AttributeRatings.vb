@@ -290,8 +290,8 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
 
         Dim actorCount As Integer = 0
 
-        Dim allRatingValues As New ArrayList
         Dim allWeightingValues As New ArrayList
+        Dim allRatingValues As New ArrayList
 
         For Each objPO As DictionaryEntry In myPD.ProcessObjects
             ' sucht die ProcessObjects des ProcessAttributes sammelt das gewichtung und die anzahl der Akteure 
@@ -332,12 +332,11 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
                                         ' The total weighting must be non-zero whenever an answer
                                         ' is counted, because the formula below divides by it.
                                         allAttributeWeighting += CDbl(tWeighting)
-                                        ' allRatingValues receives the weighting and
-                                        ' allWeightingValues the translated rating; the formula
-                                        ' below pairs them by index, so both lists must always be
+                                        ' The formula below pairs the weightings and the
+                                        ' translated ratings by index, so both lists must always be
                                         ' appended together.
-                                        allRatingValues.Add(CDbl(tWeighting))
-                                        allWeightingValues.Add(CDbl(rVal))
+                                        allWeightingValues.Add(CDbl(tWeighting))
+                                        allRatingValues.Add(CDbl(rVal))
                                         ' Only the first usable answer per process object is
                                         ' counted.
                                         Exit For
@@ -383,8 +382,8 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
 
                                     actorCount = actorCount + 1
                                     allAttributeWeighting += CDbl(tWeightingGP)
-                                    allRatingValues.Add(CDbl(tWeightingGP))
-                                    allWeightingValues.Add(CDbl(rVal))
+                                    allWeightingValues.Add(CDbl(tWeightingGP))
+                                    allRatingValues.Add(CDbl(rVal))
                                     Exit For
                                 End If
                             Catch exce As InvalidCastException
@@ -401,9 +400,9 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
 
         If actorCount > 0 Then
             myRatingvalue = 0
-            For i = 0 To allRatingValues.Count - 1 Step 1
+            For i = 0 To allWeightingValues.Count - 1 Step 1
                 ' bindet die Antwortvalue mit dem Weight der eigenen Antwort und dem Werte der anderen Akteure ein
-                myRatingvalue += CDbl(allWeightingValues(i)) * (1 / actorCount) * actorCount * (CDbl(allRatingValues(i)) / allAttributeWeighting * 100)
+                myRatingvalue += CDbl(allRatingValues(i)) * (1 / actorCount) * actorCount * (CDbl(allWeightingValues(i)) / allAttributeWeighting * 100)
             Next
 
             ' CInt rounds half to even, so 82.5 becomes "82".
