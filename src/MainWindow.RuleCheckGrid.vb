@@ -251,7 +251,7 @@ Partial Public Class MainWindow
             End If
             flexgridAllRules.Rows.RemoveRange(0, flexgridAllRules.Rows.Count)
             flexgridRuleDetails.Rows.RemoveRange(0, flexgridRuleDetails.Rows.Count)
-            Dim processTestFunction As Torrelio.QuestTool.Assessment.StandardTextsProcessDimension.Process = AssessmentTool.RuleCheckTestFunction(AssessmentTool.CurrentProcess.ProcessId)
+            Dim processToCheck As Torrelio.QuestTool.Assessment.StandardTextsProcessDimension.Process = AssessmentTool.RuleCheckTestFunction(AssessmentTool.CurrentProcess.ProcessId)
 
             Dim highestCapabilityLevel As String = ""
             If ribbonComboBoxPrepareHighestCapabilityLevel.Text IsNot Nothing Then
@@ -260,7 +260,7 @@ Partial Public Class MainWindow
 
             ' Only the part of the process name before the first space is passed. A name without a
             ' space is passed whole.
-            RulesOperator.CheckCurrentProcess(AssessmentTool.getProcessNameForProcessId(AssessmentTool.CurrentProcess.ProcessId, False).Split(New Char(0) {CChar(" ")})(0), processTestFunction, highestCapabilityLevel)
+            RulesOperator.CheckCurrentProcess(AssessmentTool.getProcessNameForProcessId(AssessmentTool.CurrentProcess.ProcessId, False).Split(New Char(0) {CChar(" ")})(0), processToCheck, highestCapabilityLevel)
 
 
             RulesOperator.RulesCheckRefreshed = True

@@ -158,9 +158,9 @@ Partial Public Class QuestToolOperator
             Next
             'delete all from hierarchy that are equal process (may be 1 or 2) because process more than one time in a hierarchy
             For Each dElAssessedOrderNrsOfTabs As KeyValuePair(Of Integer, Integer) In dAssessedOrderNrsOfTabs
-                Dim tab5 As Assessment.StandardTextsProcessDimension.Hierarchy
-                tab5 = CType(hierarchy(dElAssessedOrderNrsOfTabs.Key), Assessment.StandardTextsProcessDimension.Hierarchy)
-                tab5.ContainedElements.HierarchyElements.RemoveAt(dElAssessedOrderNrsOfTabs.Value)
+                Dim hierarchyOfTab As Assessment.StandardTextsProcessDimension.Hierarchy
+                hierarchyOfTab = CType(hierarchy(dElAssessedOrderNrsOfTabs.Key), Assessment.StandardTextsProcessDimension.Hierarchy)
+                hierarchyOfTab.ContainedElements.HierarchyElements.RemoveAt(dElAssessedOrderNrsOfTabs.Value)
             Next
             dAssessedOrderNrsOfTabs.Clear()
         Next

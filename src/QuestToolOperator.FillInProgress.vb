@@ -350,8 +350,7 @@ Partial Public Class QuestToolOperator
     End Function
 
     Public Function RuleCheckTestFunction(processId As String) As Assessment.StandardTextsProcessDimension.Process Implements IQuestToolOperator.RuleCheckTestFunction
-        Dim TestStringList As Assessment.StandardTextsProcessDimension.Process = QTOAssessment.StandardTextsPD.Processes(processId)
-        Return TestStringList
+        Return QTOAssessment.StandardTextsPD.Processes(processId)
     End Function
 
     ''' <summary>

@@ -113,31 +113,31 @@ Partial Public Class QuestToolOperator
     Public Sub setAssessmentFileNameAdvanced() Implements IQuestToolOperator.setAssessmentFileNameAdvanced
         If Not String.IsNullOrEmpty(QTOAssessment.AssessmentPath) Then
             Dim name As String = Path.GetFileNameWithoutExtension(QTOAssessment.AssessmentPath)
-            Dim camName As String = ""
+            Dim nameStem As String = ""
             Dim result As String = ""
             Dim newName As String = ""
             ' The "\" appended to the name in the tests below anchors each pattern to the end of
             ' the name, because "[\\]" matches a literal backslash.
             Dim regularDateTest1 As Regex = New Regex("\d{1,4}\D\d{1,2}\D\d{1,4}[\\]")
             Dim regularDateTest2 As Regex = New Regex("\d{6}[\\]")
-            Dim regularVehicleTypeTest As Regex = New Regex("[_]\d{3}[\\]")
+            Dim regularCounterTest As Regex = New Regex("[_]\d{3}[\\]")
 
             'Datum am Ende -> also wird oben nicht die normale Zahl verwendet, sondern ein _
-            If (regularDateTest1.IsMatch(name & "\") Or regularDateTest2.IsMatch(name & "\")) And Not regularVehicleTypeTest.IsMatch(name & "\") Then
+            If (regularDateTest1.IsMatch(name & "\") Or regularDateTest2.IsMatch(name & "\")) And Not regularCounterTest.IsMatch(name & "\") Then
                 log(Me).Debug("there is a date at the end of the file --> begin with _ & number")
-                camName = name & "_"
+                nameStem = name & "_"
                 result = "000"
             Else
                 ' Collects the trailing digits into result and keeps everything up to the last
-                ' non-digit in camName. If the whole name is digits, the loop never exits early,
-                ' camName stays empty and the whole name is the counter.
+                ' non-digit in nameStem. If the whole name is digits, the loop never exits early,
+                ' nameStem stays empty and the whole name is the counter.
                 Dim temp As Char
                 For i As Integer = name.ToCharArray.Length - 1 To 0 Step -1
                     temp = name(i)
                     If IsNumeric(temp) Then
                         result = result.Insert(0, temp)
                     Else
-                        camName = name.Substring(0, i + 1)
+                        nameStem = name.Substring(0, i + 1)
                         Exit For
                     End If
                 Next
@@ -165,7 +165,7 @@ Partial Public Class QuestToolOperator
             End If
 
             newName = ""
-            newName = camName & result & "." & ToolSettings.AssessmentFileExtension
+            newName = nameStem & result & "." & ToolSettings.AssessmentFileExtension
 
             QTOAssessment.FileNameAdvanced = newName
 
@@ -174,10 +174,10 @@ Partial Public Class QuestToolOperator
 
             ' Keeps the ribbon caption short: a stem over 10 characters shows only its first 7
             ' plus "...", e.g. "Assessment_Alpha_" with 008 shows "Assessm...008".
-            If camName.Length > 10 Then
-                saveSpecialString = saveSpecialString & camName.Substring(0, 7) & "..."
+            If nameStem.Length > 10 Then
+                saveSpecialString = saveSpecialString & nameStem.Substring(0, 7) & "..."
             Else
-                saveSpecialString = saveSpecialString & camName
+                saveSpecialString = saveSpecialString & nameStem
             End If
 
             saveSpecialString = saveSpecialString & result & "'"

@@ -970,7 +970,7 @@ Public Class FillInGui
     ''' </summary>
     Private Function getRandomPercent(ByVal sliderIndex As Integer, ByVal sliderCount As Integer, ByRef randomClass As Random, ByVal coincidenceFactor As Integer) As Integer
         Dim value As Integer
-        Dim one, two, three, four As Integer
+        Dim lowerBound, remainingSliders As Integer
         ' tmp is 0 with a chance of 1 in (coincidenceFactor + 1). With coincidenceFactor 3 that is
         ' 1 in 4. With 0 or -1 every value is uniform.
         Dim tmp As Integer = randomClass.Next(0, coincidenceFactor + 1)
@@ -979,18 +979,18 @@ Public Class FillInGui
                 value = randomClass.Next(0, 101)
             Case Else
                 ' Skewed branch. Example with sliderCount 5 and sliderIndex 2: a draw of 1 gives
-                ' tmp 4 and a lower bound one = 80. A value of 90 drawn from 80..100 is then
+                ' tmp 4 and a lower bound of 80. A value of 90 drawn from 80..100 is then
                 ' scaled by 3/5, giving 54. At sliderIndex 0 the bound is always 100 and the scale
                 ' 5/5, so the first slider always gets 100 here. Later sliders are capped lower,
                 ' down to 100/sliderCount for the last one.
                 tmp = randomClass.Next(0, sliderIndex + 1)
                 tmp = sliderCount - tmp
-                one = CType(100 / sliderCount * tmp, Integer)
-                value = randomClass.Next(one, 101)
-                three = sliderCount - sliderIndex
+                lowerBound = CType(100 / sliderCount * tmp, Integer)
+                value = randomClass.Next(lowerBound, 101)
+                remainingSliders = sliderCount - sliderIndex
                 ' CType rounds to even on .5, so the result can differ by one from plain
                 ' truncation.
-                value = CType(value / sliderCount * three, Integer)
+                value = CType(value / sliderCount * remainingSliders, Integer)
         End Select
         Return value
     End Function

@@ -1365,9 +1365,7 @@ Namespace MainWindowDependent
                 processid = processid + ".GQ"
             End If
 
-            Dim acr As String = assTool.getProcessNameForProcessId(processid, False)
-
-            Return acr
+            Return assTool.getProcessNameForProcessId(processid, False)
         End Function
 
         ''' <summary>

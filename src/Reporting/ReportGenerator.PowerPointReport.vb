@@ -392,10 +392,10 @@ Partial Public Class ReportGenerator
         ' written here, after every other identifier, as one generic part.
         If generalQuestionList.Count > 0 Then
             Dim pListGQ As SortedList(Of Integer, String) = getProcessesForReport(ReportIdentifierParameterValues.Selected, ReportPowerPointApp.UserDefinedSequence, False)
-            For Each sliderKey As PowerPointIdentifierInfo In generalQuestionList
-                ReportPowerPointApp.CurrentIdentifierInfo = sliderKey
+            For Each identifierInfo As PowerPointIdentifierInfo In generalQuestionList
+                ReportPowerPointApp.CurrentIdentifierInfo = identifierInfo
 
-                Dim thisIdentifier As New ReportIdentifier(sliderKey.Identifier, CurrentQuestToolOperator)
+                Dim thisIdentifier As New ReportIdentifier(identifierInfo.Identifier, CurrentQuestToolOperator)
 
                 If thisIdentifier.HasParams Then
                     For Each kvp As KeyValuePair(Of String, String) In thisIdentifier.ParamList
@@ -430,10 +430,10 @@ Partial Public Class ReportGenerator
             ' Collects each distinct SliderName of identifiers containing "AnyProcess." in order
             ' of first appearance. Two identifiers with slider "S1" and one with "S2" give ["S1",
             ' "S2"]. The match is case-sensitive.
-            For Each yk As PowerPointIdentifierInfo In identifierList
-                If yk.Identifier.IndexOf("AnyProcess.") > -1 AndAlso _
-                    Not usedSliders.Contains(yk.SliderName) Then
-                    usedSliders.Add(yk.SliderName)
+            For Each identifierInfo As PowerPointIdentifierInfo In identifierList
+                If identifierInfo.Identifier.IndexOf("AnyProcess.") > -1 AndAlso _
+                    Not usedSliders.Contains(identifierInfo.SliderName) Then
+                    usedSliders.Add(identifierInfo.SliderName)
                 End If
             Next
 
