@@ -533,7 +533,7 @@ Partial Public Class MainWindow
                     Dim mainScreen As System.Windows.Forms.Screen
                     Dim secondScreen As System.Windows.Forms.Screen
 
-                    mainScreen = System.Windows.Forms.Screen.FromControl(CType(Me, System.Windows.Forms.Control))
+                    mainScreen = System.Windows.Forms.Screen.FromControl(Me)
                     secondScreen = Nothing
                     For Each s As System.Windows.Forms.Screen In System.Windows.Forms.Screen.AllScreens
                         If Not (s.Equals(mainScreen)) Then

@@ -806,7 +806,7 @@ Public Module MainWindowModule
                         ' A current process that is no longer among the processes to assess is
                         ' not reloaded; only the navigation tab is refreshed.
                         If Not AssTool.AllProcessesToAssess.ContainsValue(AssTool.CurrentProcess.ProcessId) Then
-                            FlexGridGui.fillInTabChanged(CInt(MainWindow.FillinContent.TabNavigation.SelectedIndex))
+                            FlexGridGui.fillInTabChanged(MainWindow.FillinContent.TabNavigation.SelectedIndex)
                         Else
 
                             'check if processid is contained in process order
@@ -866,11 +866,11 @@ Public Module MainWindowModule
                                 End If
 
 
-                                FlexGridGui.fillInTabChanged(CInt(MainWindow.FillinContent.TabNavigation.SelectedIndex))
+                                FlexGridGui.fillInTabChanged(MainWindow.FillinContent.TabNavigation.SelectedIndex)
                             End If
                         End If
                     Else
-                        FlexGridGui.fillInTabChanged(CInt(MainWindow.FillinContent.TabNavigation.SelectedIndex))
+                        FlexGridGui.fillInTabChanged(MainWindow.FillinContent.TabNavigation.SelectedIndex)
                     End If
                 Else
                     MainWindow.FillinContent.PicInfoNotesPane.Visible = False

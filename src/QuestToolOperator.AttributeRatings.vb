@@ -336,7 +336,7 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
                                         ' translated ratings by index, so both lists must always be
                                         ' appended together.
                                         allWeightingValues.Add(CDbl(tWeighting))
-                                        allRatingValues.Add(CDbl(rVal))
+                                        allRatingValues.Add(rVal)
                                         ' Only the first usable answer per process object is
                                         ' counted.
                                         Exit For
@@ -383,7 +383,7 @@ CType(MainWindow.FillinContent.pnlFillin.Controls(sliderId), UserControls.Slider
                                     actorCount = actorCount + 1
                                     allAttributeWeighting += CDbl(tWeightingGP)
                                     allWeightingValues.Add(CDbl(tWeightingGP))
-                                    allRatingValues.Add(CDbl(rVal))
+                                    allRatingValues.Add(rVal)
                                     Exit For
                                 End If
                             Catch exce As InvalidCastException

@@ -633,7 +633,7 @@ Partial Public Class QuestToolOperator
 
 
         ' This bitmap is used only while node sizes are computed and is disposed right after.
-        Dim InfonotesPaneImage As New Bitmap(CInt(MainWindow.FillinContent.PicInfoNotesPane.Width), CInt(MainWindow.FillinContent.PicInfoNotesPane.Height))
+        Dim InfonotesPaneImage As New Bitmap(MainWindow.FillinContent.PicInfoNotesPane.Width, MainWindow.FillinContent.PicInfoNotesPane.Height)
         Dim startdate = System.DateTime.Now
         Parser.DefineFinalNodeProperties(QTOCurrentProcess.RootNode, QTOCurrentProcess, InfonotesPaneImage)
         Logger.log(Me).Debug("DefineProps needed: " & System.DateTime.Now.Subtract(startdate).Seconds & ":" & System.DateTime.Now.Subtract(startdate).Milliseconds)

@@ -658,7 +658,7 @@ Partial Public Class QuestToolOperator
             ' Any exception during this lookup, including a missing process entry, leaves the
             ' result as an empty string.
             Try
-                contentUserValue = CType(currentProcess.ProcessUserValues(CStr(newGqFieldId)), UserValue)
+                contentUserValue = CType(currentProcess.ProcessUserValues(newGqFieldId), UserValue)
 
                 'if there is no value submitted so far, no contentUserValue exists for the given field id
                 If contentUserValue IsNot Nothing Then
@@ -730,7 +730,7 @@ Partial Public Class QuestToolOperator
 
         ' Unlike GetProcessUserValue, there is no Try and no Nothing check here. The process entry
         ' and the "fieldId;objectId" entry must already exist.
-        contentUserValue = CType(currentProcess.ProcessUserValues(CStr(newPdFieldId)), UserValue)
+        contentUserValue = CType(currentProcess.ProcessUserValues(newPdFieldId), UserValue)
 
         _str_UserValue = contentUserValue.TextValue
 

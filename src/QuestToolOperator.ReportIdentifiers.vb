@@ -100,7 +100,7 @@ Partial Public Class QuestToolOperator
   ''' </summary>
   Public Sub generateReport(ByVal reportType As IQuestToolOperator.EnumReportType) Implements IQuestToolOperator.generateReport
 
-    Me.QTOReportGenerator = New Reporting.ReportGenerator(CType(Me, IQuestToolOperator))
+    Me.QTOReportGenerator = New Reporting.ReportGenerator(Me)
 
     Select Case reportType
       Case IQuestToolOperator.EnumReportType.HTMLReport
@@ -131,7 +131,7 @@ Partial Public Class QuestToolOperator
   Public Sub getIdentifiers() Implements IQuestToolOperator.getIdentifiers
     Dim doReportGeneratorInitCleanup As Boolean = True
     If IsNothing(ReportGenerator) Then
-      Me.QTOReportGenerator = New Reporting.ReportGenerator(CType(Me, IQuestToolOperator))
+      Me.QTOReportGenerator = New Reporting.ReportGenerator(Me)
       doReportGeneratorInitCleanup = False
     End If
     ReportGenerator.getAllIdentifiers()
@@ -149,7 +149,7 @@ Partial Public Class QuestToolOperator
     Dim identifierText As String = ""
     Dim doReportGeneratorInitCleanup As Boolean = True
     If IsNothing(ReportGenerator) Then
-      Me.QTOReportGenerator = New Reporting.ReportGenerator(CType(Me, IQuestToolOperator))
+      Me.QTOReportGenerator = New Reporting.ReportGenerator(Me)
       doReportGeneratorInitCleanup = False
     End If
 

@@ -2123,7 +2123,7 @@ Namespace MainWindowDependent
             End Select
 
             Try
-                CheckedProcessId = CStr(assTool.CurrentProcess.ProcessId)
+                CheckedProcessId = assTool.CurrentProcess.ProcessId
             Catch ex As Exception
                 CheckedProcessId = ""
             End Try
@@ -2161,8 +2161,8 @@ Namespace MainWindowDependent
 
             'ugly case
             flexi.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
-            flexi.Row = CInt(0)
-            flexi.RowSel = CInt(0)
+            flexi.Row = 0
+            flexi.RowSel = 0
         End Sub
 
         Public Sub updatePrepareSortButtons()
@@ -2260,7 +2260,7 @@ Namespace MainWindowDependent
                     flex = MainWindow.PrepareContent.FlexGridGQPrepare
             End Select
 
-            CheckedProcessId = CStr(assTool.CurrentPreviewProcess.ProcessId)
+            CheckedProcessId = assTool.CurrentPreviewProcess.ProcessId
             For i As Integer = 0 To flex.Rows.Count - 1
                 rowProcessId = CStr(flex.Item(i, currentProcessColumn))
                 If CheckedProcessId = rowProcessId Then
@@ -2273,8 +2273,8 @@ Namespace MainWindowDependent
 
             Try
                 flex.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
-                flex.Row = CInt(0)
-                flex.RowSel = CInt(0)
+                flex.Row = 0
+                flex.RowSel = 0
 
             Catch ex As Exception
                 Logger.log(Me).Debug("There is an index out of bounds exception thrown in FlexGridGui.prepareTabChanged.")
@@ -2408,7 +2408,7 @@ Namespace MainWindowDependent
                         buildSortedFillInTree()
 
                         'Sets the curser in the new inserted row. First make an int for that row
-                        flexi.Select(CInt(pos), 6)
+                        flexi.Select(pos, 6)
                         assTool.CalculateAmountProcessesInAssessment()
                     End If
                 End If 'Not IsNothing(oldNumber)

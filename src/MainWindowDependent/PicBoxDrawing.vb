@@ -1730,7 +1730,7 @@ Namespace MainWindowDependent
             End Select
 
             ' ----- Create the font from gleaned information
-            tempFont = New Font(nodeFontFamily, CInt(fontSize), nodeStyle)
+            tempFont = New Font(nodeFontFamily, fontSize, nodeStyle)
 
             Return tempFont
 

@@ -128,7 +128,7 @@ Partial Public Module RulesOperator
 
         colors.Add(tmpRTF.TextLength)
         bolds.Add(tmpRTF.TextLength)
-        tmpRTF.Text &= vbCrLf + AP_ListAmountofErrors.Sum(Function(x) CInt(x.Value)).ToString + " " + My.Resources.rulChkErrorsAndUCASE
+        tmpRTF.Text &= vbCrLf + AP_ListAmountofErrors.Sum(Function(x) x.Value).ToString + " " + My.Resources.rulChkErrorsAndUCASE
         bolds.Add(tmpRTF.TextLength)
         tmpRTF.Text &= " (" + GetAPPercentages("Errors").ToString("0.00") + "%) – "
         colors.Add(tmpRTF.TextLength)
@@ -139,7 +139,7 @@ Partial Public Module RulesOperator
         colors.Add(tmpRTF.TextLength)
 
         bolds.Add(tmpRTF.TextLength)
-        tmpRTF.Text &= vbCrLf + AP_ListAmountofWarnings.Sum(Function(x) CInt(x.Value)).ToString + " " + My.Resources.rulChkWarnings
+        tmpRTF.Text &= vbCrLf + AP_ListAmountofWarnings.Sum(Function(x) x.Value).ToString + " " + My.Resources.rulChkWarnings
         bolds.Add(tmpRTF.TextLength)
         tmpRTF.Text &= " (" + GetAPPercentages("Warnings").ToString("0.00") + "%) – "
         colors.Add(tmpRTF.TextLength)
@@ -147,7 +147,7 @@ Partial Public Module RulesOperator
         colors.Add(tmpRTF.TextLength)
 
         bolds.Add(tmpRTF.TextLength)
-        tmpRTF.Text &= vbCrLf + AP_ListAmountofIndetermined.Sum(Function(x) CInt(x.Value)).ToString + " " + My.Resources.notdetermined
+        tmpRTF.Text &= vbCrLf + AP_ListAmountofIndetermined.Sum(Function(x) x.Value).ToString + " " + My.Resources.notdetermined
         bolds.Add(tmpRTF.TextLength)
         tmpRTF.Text &= " (" + GetAPPercentages("Indetermined").ToString("0.0") + "%) – "
         colors.Add(tmpRTF.TextLength)
@@ -155,7 +155,7 @@ Partial Public Module RulesOperator
         colors.Add(tmpRTF.TextLength)
 
         bolds.Add(tmpRTF.TextLength)
-        tmpRTF.Text &= vbCrLf + AP_RulesPassedList.Sum(Function(x) CInt(x.Value)).ToString + " " + My.Resources.satisfied
+        tmpRTF.Text &= vbCrLf + AP_RulesPassedList.Sum(Function(x) x.Value).ToString + " " + My.Resources.satisfied
         bolds.Add(tmpRTF.TextLength)
         tmpRTF.Text &= " (" + GetAPPercentages("CheckedAndPassed").ToString("0.0") + "%) – "
         colors.Add(tmpRTF.TextLength)
@@ -163,7 +163,7 @@ Partial Public Module RulesOperator
         colors.Add(tmpRTF.TextLength)
 
         bolds.Add(tmpRTF.TextLength)
-        tmpRTF.Text &= vbCrLf + AP_RulesNotApplicableInXml.Sum(Function(x) CInt(x.Value)).ToString + " " + My.Resources.notApplicable
+        tmpRTF.Text &= vbCrLf + AP_RulesNotApplicableInXml.Sum(Function(x) x.Value).ToString + " " + My.Resources.notApplicable
         bolds.Add(tmpRTF.TextLength)
         tmpRTF.Text &= " (" + GetAPPercentages("NotApplicable").ToString("0.0") + "%) – "
         colors.Add(tmpRTF.TextLength)
@@ -171,7 +171,7 @@ Partial Public Module RulesOperator
         colors.Add(tmpRTF.TextLength)
 
         bolds.Add(tmpRTF.TextLength)
-        tmpRTF.Text &= vbCrLf + AP_ListAmountofIgnored.Sum(Function(x) CInt(x.Value)).ToString + " " + My.Resources.ignored
+        tmpRTF.Text &= vbCrLf + AP_ListAmountofIgnored.Sum(Function(x) x.Value).ToString + " " + My.Resources.ignored
         bolds.Add(tmpRTF.TextLength)
         tmpRTF.Text &= " (" + GetAPPercentages("Ignored").ToString("0.0") + "%) – "
         colors.Add(tmpRTF.TextLength)
