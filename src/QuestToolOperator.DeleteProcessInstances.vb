@@ -421,7 +421,6 @@ Partial Public Class QuestToolOperator
             reportProcess = addAreaStringToCurrentProcess(reportProcess, QTOAssessment.LayoutDefinitionCD)
 
             Dim layoutStringFinal As StringBuilder
-            Dim layoutstringValnelin As String = ""
 
             Dim htmlParser = New GuiParsing.QuestToolHtmlParser(Me)
 
@@ -555,9 +554,8 @@ Partial Public Class QuestToolOperator
             LayoutString.Append(Environment.NewLine)
             LayoutString.Append(strProcessFooter)
 
-            layoutstringValnelin = LayoutString.ToString
             'Reportprocess
-            reportProcess.LayoutString = layoutstringValnelin
+            reportProcess.LayoutString = LayoutString.ToString
 
             reportProcess.WeltadexLayoutString = strProcessHeader + Environment.NewLine + strProcessMain + Environment.NewLine + strSliderPercentPractice + Environment.NewLine + "%nbsp;" + Environment.NewLine + strProcessFooter
 

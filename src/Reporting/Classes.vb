@@ -41,8 +41,7 @@ Namespace Reporting
             Dim repProcess As New ReportIdentifierProcess(procID)
 
             '''' Pruefen, ob der gewählte Identifikator eine Eigenschaft, eine Prozesseigenschaft oder ein Layout Element ist oder nicht ''''
-            Dim tmpropID = identifier
-            Dim currentRepIden As New ReportIdentifier(tmpropID, CurrentQuestToolOperator)
+            Dim currentRepIden As New ReportIdentifier(identifier, CurrentQuestToolOperator)
             If currentRepIden.IsValid Then
                 If currentRepIden.IsDefaultIdentifier Then
                     Logger.log(Me).Debug("Default Identifier")
