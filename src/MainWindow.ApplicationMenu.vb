@@ -560,21 +560,21 @@ Partial Public Class MainWindow
         Logger.log(Me).Debug("for selected processes")
         SetMouseWaiting()
         ' The three fill test buttons differ only in the second argument passed here.
-        FillInGui.fillAllSliders(1, 100)
+        FillInGui.fillAllSliders(EnumFillAllSliders.Selected, 100)
         SetMouseNormal()
     End Sub
 
     Private Sub ribbonButtonFillinTestFillSliedersMedium_Click(sender As Object, e As EventArgs) Handles ribbonButtonFillinTestFillSliedersMedium.Click
         Logger.log(Me).Debug("for selected processes")
         SetMouseWaiting()
-        FillInGui.fillAllSliders(1, 5)
+        FillInGui.fillAllSliders(EnumFillAllSliders.Selected, 5)
         SetMouseNormal()
     End Sub
 
     Private Sub ribbonButtonFillinTestFillSliedersProper_Click(sender As Object, e As EventArgs) Handles ribbonButtonFillinTestFillSliedersProper.Click
         Logger.log(Me).Debug("for selected processes")
         SetMouseWaiting()
-        FillInGui.fillAllSliders(1, 1)
+        FillInGui.fillAllSliders(EnumFillAllSliders.Selected, 1)
         SetMouseNormal()
     End Sub
 

@@ -75,16 +75,16 @@ Public Class MergeOptionsForm
         cmbWhatToMerge.Items.Clear()
         cmbWhatToMergeSecond.Items.Clear()
         'Add Items in combobox
-        Dim compItem As SupportingControls.ComboBoxItem = New SupportingControls.ComboBoxItem(CInt(0), My.Resources.mergeCmbCurrentProcess, Nothing)
+        Dim compItem As SupportingControls.ComboBoxItem = New SupportingControls.ComboBoxItem(CInt(MergeScope.CurrentProcess), My.Resources.mergeCmbCurrentProcess, Nothing)
         ' The same item instance goes into both lists; each ComboBox keeps its own selection.
         cmbWhatToMerge.Items.Add(compItem)
         cmbWhatToMergeSecond.Items.Add(compItem)
-        compItem = New SupportingControls.ComboBoxItem(CInt(1), My.Resources.mergeCmbAllProcesses, Nothing)
+        compItem = New SupportingControls.ComboBoxItem(CInt(MergeScope.AllSelectedProcesses), My.Resources.mergeCmbAllProcesses, Nothing)
         cmbWhatToMerge.Items.Add(compItem)
         cmbWhatToMergeSecond.Items.Add(compItem)
-        compItem = New SupportingControls.ComboBoxItem(CInt(2), My.Resources.mergeCmbWholeQuest, Nothing)
+        compItem = New SupportingControls.ComboBoxItem(CInt(MergeScope.WholeQuestionnaire), My.Resources.mergeCmbWholeQuest, Nothing)
 
-        compItem = New SupportingControls.ComboBoxItem(CInt(3), My.Resources.mergeCmbOnlyGQs, Nothing)
+        compItem = New SupportingControls.ComboBoxItem(CInt(MergeScope.OnlyGeneralQuestions), My.Resources.mergeCmbOnlyGQs, Nothing)
         cmbWhatToMerge.Items.Add(compItem)
         cmbWhatToMergeSecond.Items.Add(compItem)
 
@@ -284,7 +284,7 @@ Public Class MergeOptionsForm
         End If
 
         ' The rule uses the item Id, not the position, so it holds however the list is ordered.
-        If CInt(item.Id).Equals(3) Or CInt(item.Id).Equals(0) Then
+        If CInt(item.Id).Equals(CInt(MergeScope.OnlyGeneralQuestions)) Or CInt(item.Id).Equals(CInt(MergeScope.CurrentProcess)) Then
             chkIncludeGeneralQuestions.Enabled = False
             chkIncludeChartingValues.Enabled = False
         Else
@@ -305,7 +305,7 @@ Public Class MergeOptionsForm
             Exit Sub
         End If
 
-        If CInt(item.Id).Equals(3) Or CInt(item.Id).Equals(0) Then
+        If CInt(item.Id).Equals(CInt(MergeScope.OnlyGeneralQuestions)) Or CInt(item.Id).Equals(CInt(MergeScope.CurrentProcess)) Then
             chkIncludeGeneralQuestionsSecond.Enabled = False
         Else
             chkIncludeGeneralQuestionsSecond.Enabled = True
