@@ -250,8 +250,8 @@ Partial Public Class QuestToolOperator
         newUserSettings.ShowAcronymForFQDCharts = getRegKeyCurrentUser(RegistryName.Path, RegistryName.KeyShowAcronymForFQDCharts, "True")
         newUserSettings.CheckDocLinks = getRegKeyCurrentUser(RegistryName.Path, RegistryName.KeyCheckDocLinks, "True")
 
-        newUserSettings.ControlObjectiveBackgroundColor = getRegKeyCurrentUser(RegistryName.Path, RegistryName.KeyControlObjectiveBackgroundColor, "208,255,255")
-        newUserSettings.WaveProcessBackgroundColor = getRegKeyCurrentUser(RegistryName.Path, RegistryName.KeyWaveProcessBackgroundColor, "208,255,160")
+        newUserSettings.ControlObjectiveBackgroundColor = getRegKeyCurrentUser(RegistryName.Path, RegistryName.KeyControlObjectiveBackgroundColor, Constants.QuestToolConstants.CONTROL_OBJECTIVE_BACKGROUND_COLOR)
+        newUserSettings.WaveProcessBackgroundColor = getRegKeyCurrentUser(RegistryName.Path, RegistryName.KeyWaveProcessBackgroundColor, Constants.QuestToolConstants.WAVE_PROCESS_BACKGROUND_COLOR)
 
         ' The default is built in the same "R,G,B" text form as the stored colours above, for
         ' example "208,255,255".

@@ -1019,7 +1019,7 @@ Public Class MainWindowGui
                 Dim actVersion As Version = New Version(assTool.Assessment.StandardTextsPD.TORRELIOIssueVersion)
                 ' Version comparison is numeric per part: "3.2.5" is older than "3.3.0" and
                 ' returns, while "3.10.0" is newer.
-                Dim cmp = actVersion.CompareTo(New Version("3.3.0"))
+                Dim cmp = actVersion.CompareTo(New Version(Constants.QuestToolConstants.MIN_TOOL_VERSION_TO_SHOW_PAM))
                 If (cmp < 0) Then
                     Return
                 End If

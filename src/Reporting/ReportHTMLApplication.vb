@@ -229,8 +229,8 @@ Public Class ReportHTMLApplication
         writeTempFile(FileNameCss, cssCode.ToString, False, False)
 
         '--- Add extra CSS code that is stored in file "ResourcePath/reportStyle.css" ---
-        If IO.File.Exists(QuestTool.Constants.PathConstants.Instance.ResourcePath + "reportStyle.css") Then
-            Dim sr As New IO.StreamReader(QuestTool.Constants.PathConstants.Instance.ResourcePath + "reportStyle.css")
+        If IO.File.Exists(QuestTool.Constants.PathConstants.Instance.ResourcePath + QuestTool.Constants.PathConstants.CUSTOM_HTML_REPORT_STYLE_FILE) Then
+            Dim sr As New IO.StreamReader(QuestTool.Constants.PathConstants.Instance.ResourcePath + QuestTool.Constants.PathConstants.CUSTOM_HTML_REPORT_STYLE_FILE)
             Dim extraCode As String = sr.ReadToEnd
             sr.Close()
             sr = Nothing
