@@ -404,7 +404,6 @@ Partial Public Class QuestToolOperator
                         End If
 
                         saveRTFUserValue(ctrlInFillin, New System.EventArgs())
-                        'Behebt Bug 4660
                         If (wasEmpty = True) Then
                             ctrlInFillin.Text = ""
                         End If
@@ -416,7 +415,6 @@ Partial Public Class QuestToolOperator
                         End If
 
                         saveChangedUserValue(ctrlInFillin, New System.EventArgs())
-                        'Behebt Bug 4660
                         If (wasEmpty = True) Then
                             ctrlInFillin.Text = ""
                         End If

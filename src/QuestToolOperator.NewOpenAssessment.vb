@@ -508,7 +508,7 @@ Partial Public Class QuestToolOperator
     End Sub
 
 
-    ' #2300 check min tool version 
+    ' check min tool version 
     Private Sub checkMinToolVersion(ByRef assessment As Torrelio.QuestTool.Assessment.AssessmentFilesInfo.QuestAssessment, fileNameToShow As String)
         ' This stays Nothing when no part declares a MinToolVersion, and then no version check
         ' happens.
@@ -621,7 +621,7 @@ Partial Public Class QuestToolOperator
         End If
     End Sub
 
-    ''#6788  Check tool name depends on whether mintoolversion is empty or not
+    '' Check tool name depends on whether mintoolversion is empty or not
     Private Sub checkToolName(assPartFile As Torrelio.QuestTool.Assessment.IAssessmentPart, forceToolAssemblyCheck As Boolean)
         Dim isNotprocessed As Boolean = False
         If Not IsNothing(assPartFile) AndAlso String.IsNullOrEmpty(assPartFile.MinToolVersion) Then

@@ -73,7 +73,6 @@ Public NotInheritable Class RegistryName
     Private Shared nameKeySearchPAM As String = "searchPAM"
     Private Shared nameKeySearchNotes As String = "searchNotes"
 
-    ' bug 205
     Public Shared SecondScreenSplitMode As String = "SecondScreenSplitMode"
     ''' <summary>
     ''' Data strings for SecondScreenSplitMode. "horizontal" and "vertical" repeat
@@ -159,7 +158,7 @@ Public NotInheritable Class RegistryName
         End Get
     End Property
 
-    ' proxy form bug 205
+    ' proxy form
     Public Shared ReadOnly Property PathProxyForm() As String
         Get
             ' Unlike Path, this skips the tool name and version segment, so changing
@@ -167,7 +166,7 @@ Public NotInheritable Class RegistryName
             Return nameRegistryPath & ToolSettings.ProxyFormUserSettings.PROXY_FORM_PATH
         End Get
     End Property
-    ' end proxy form bug 205
+    ' end proxy form
     Public Shared ReadOnly Property ValueRatingWithSuggestions() As String
         Get
             Return nameSuggestions
