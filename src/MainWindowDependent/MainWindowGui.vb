@@ -653,7 +653,7 @@ Public Class MainWindowGui
                     newStyle = C1.Win.C1Command.VisualStyle.Office2010Black
                 Case C1.Win.C1Ribbon.VisualStyle.Custom
                     MainWindow.RibbonSeparator51.HiddenMode = True
-                    newFlexGridRenderer.Highlight = ColorManager.Instance.FlexGridHighlightBackColor
+                    newFlexGridRenderer = New C1.Win.C1FlexGrid.GridRendererOffice2010Black
                     newStyle = C1.Win.C1Command.VisualStyle.Office2010Black
                 Case C1.Win.C1Ribbon.VisualStyle.Windows7
                     MainWindow.RibbonSeparator51.HiddenMode = False

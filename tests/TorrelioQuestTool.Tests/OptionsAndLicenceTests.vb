@@ -268,6 +268,14 @@ Public Class OptionsAndLicenceTests
             scheme.Save(blueFile)
             ProgramFixture.Run(Sub() click(look.linkLabelReloadFromFile))
             Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), ColorManager.Instance.ControlBackColor.ToArgb())
+
+            ' The custom scheme's own style gives the grids the renderer of its dock style.
+            ProgramFixture.Run(Sub()
+                                   optionsPart(Of LookPart)(Function(o) o.radioButtonAppearance)
+                                   look.cmbWindowStyles.SelectedItem = "Custom"
+                                   applyOptions()
+                               End Sub)
+            Assert.IsType(Of C1.Win.C1FlexGrid.GridRendererOffice2010Black)(W.FillinContent.FlexGridAllFillin.Renderer)
         Finally
             ProgramFixture.Run(Sub()
                                    Tool.UserSettings.StandardTextBoxColor = oldColour
