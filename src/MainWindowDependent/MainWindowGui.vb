@@ -538,11 +538,11 @@ Public Class MainWindowGui
                 yPos = 0
             Case Else
                 positionParts = assTool.UserSettings.WindowPosition.Split(";"c)
-                ' Non-numeric coordinates fall back to centring.
+                ' Coordinates that are not two integers fall back to centring.
                 Try
                     xPos = CInt(positionParts.GetValue(0))
                     yPos = CInt(positionParts.GetValue(1))
-                Catch ex As InvalidCastException
+                Catch ex As Exception
                     xPos = CInt((Screen.PrimaryScreen.WorkingArea.Width - MainWindow.Width) / 2)
                     yPos = CInt((Screen.PrimaryScreen.WorkingArea.Height - MainWindow.Height) / 2)
                 End Try
