@@ -356,9 +356,11 @@ Public Class OptionsAndLicenceTests
                                    part.txtOldPassword.Text = "s3cret"
                                    part.txtPassword.Text = "n3w"
                                    part.txtPasswordConfirm.Text = "n3w"
+                                   Tool.CurrentAssessmentUserValueChanged = False
                                    click(part.linkLabelChangePassword)
                                End Sub)
             Assert.Equal("n3w", Tool.Assessment.UserData.PassPhrase)
+            Assert.True(Tool.CurrentAssessmentUserValueChanged)
             ProgramFixture.Run(Sub()
                                    Dim part = optionsPart(Of PasswordSettings)(Function(o) o.radioButtonPassword)
                                    part.txtOldPassword.Text = "n3w"
