@@ -223,9 +223,9 @@ Namespace MainWindowDependent
                         'create OffscreenBitmap with the same width/height of the visible picturebox 
                         Dim OffscreenBitmap As Image = New Bitmap(MainWindow.FillinContent.PicProcessName.Width, MainWindow.FillinContent.PicProcessName.Height)
 
-                        ' Each call of drawChildNode restarts the popup counter. Keys in the name
-                        ' box therefore start at PopupLabel.1, like those in the other fill-in
-                        ' boxes.
+                        ' Each call of drawChildNode restarts the popup counter. The keys carry the
+                        ' box name, so the name box's labels do not take over those of the other
+                        ' fill-in boxes in the process's popup table.
                         drawChildNode(assTool.CurrentProcess.RootNodeProcessName, assTool.CurrentProcess, MainWindow.FillinContent.PicProcessName, OffscreenBitmap)
 
 
@@ -721,8 +721,8 @@ Namespace MainWindowDependent
                 ' ----- Set popupLabel indexer
                 popupLabelIndexer = 1
 
-                ' The counter was reset just before this call, so keys start at PopupLabel.1 on
-                ' every drawing of this box.
+                ' The counter was reset just before this call, so keys start at
+                ' PopupLabel.<box name>.1 on every drawing of this box.
                 drawChildNodeRecursive(parentNode, activeProcess, boxToDrawOn, bufferedBitmap, bufferedGraphics)
                 bufferedGraphics.Dispose()
 
@@ -818,7 +818,7 @@ Namespace MainWindowDependent
 
                                                 popupLabelYCoordinate = CSng(childNode.YCoordinate) + (lineIndex * nodeTextSize.Height)
                                                 ' ----- Give popup labels a unique ID
-                                                popupLabelKey = "PopupLabel." & popupLabelIndexer
+                                                popupLabelKey = "PopupLabel." & boxToDrawOn.Name & "." & popupLabelIndexer
                                                 ' ----- Increment popupLabelIndexer for next popup label
                                                 popupLabelIndexer += 1
                                                 ' Looking up by key reuses the label drawn at this
