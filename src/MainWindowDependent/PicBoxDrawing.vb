@@ -1220,7 +1220,7 @@ Namespace MainWindowDependent
             If Not assTool.Assessment.AdvancedPractices Is Nothing Then
                 For Each advancedPractice In assTool.Assessment.AdvancedPractices.AdvancedPracticesList.Values
                     If advancedPractice.AdvancedPracticeProcessId.Equals(processid) And advancedPractice.AdvancedPracticeGpId.Equals(PaAndGp_ID) Then
-                        MessageBox.Show(advancedPractice.AdvancedPracticeProcessId)
+                        Logger.log(Me).Debug("Advanced practice popup: " & advancedPractice.AdvancedPracticeProcessId)
                     End If
                 Next
             End If
