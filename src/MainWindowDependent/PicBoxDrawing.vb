@@ -1520,11 +1520,17 @@ Namespace MainWindowDependent
                     ' 199) stays on the line, but a total of 200 does not.
                     bounds = measureStringSize(currentWord, textFont, bufferedBitmap, graphicsobject)
 
-                    ' For an overlong word, each piece is added straight to the result as its own
-                    ' entry. The words collected in theStringBuilder are left as they are.
+                    ' For an overlong word, the words collected in theStringBuilder are stored as
+                    ' a line first; then each piece is added straight to the result as its own
+                    ' entry.
                     Dim theCharStringBuilder As New Text.StringBuilder()
                     ' ----- Check complete word won't fit in target width
                     If bounds.Width > maxWidth Then
+                        If theStringBuilder.Length > 0 Then
+                            returnString.Add(theStringBuilder.ToString())
+                            theStringBuilder.Remove(0, theStringBuilder.Length)
+                            currentWordBounds = measureStringSize(theStringBuilder.ToString(), textFont, bufferedBitmap, graphicsobject)
+                        End If
 
                         ' ----- Set stringbounds to width=0 and height=0
                         Dim tempBounds = New SizeF
@@ -1578,8 +1584,8 @@ Namespace MainWindowDependent
                                     ' ----- Word fits, Combine words and add hyphen
                                     theStringBuilder.Append(hyphenedWord)
                                     ' A word that does not fit is split at its hyphens. Each part
-                                    ' that still fits on the line is followed by a hyphen. A part
-                                    ' that starts a new line is followed by a space.
+                                    ' is followed by a hyphen, whether it stays on the line or
+                                    ' starts a new one; the last part is followed by a space.
                                     theStringBuilder.Append("-")
                                     currentWordBounds = measureStringSize(theStringBuilder.ToString, textFont, bufferedBitmap, graphicsobject)
                                 Else
@@ -1587,10 +1593,11 @@ Namespace MainWindowDependent
                                     returnString.Add(theStringBuilder.ToString())
                                     theStringBuilder.Remove(0, theStringBuilder.Length)
                                     theStringBuilder.Append(hyphenedWord)
-                                    theStringBuilder.Append(" ")
+                                    theStringBuilder.Append("-")
                                     currentWordBounds = measureStringSize(theStringBuilder.ToString, textFont, bufferedBitmap, graphicsobject)
                                 End If
                             Next
+                            theStringBuilder.Replace("-", " ", theStringBuilder.Length - 1, 1)
                             ' ----- Complete word won't fit in current line, so create a new blank theStringBuilder with the current word
                         Else
                             ' The finished line is stored before the word starts a new line, so

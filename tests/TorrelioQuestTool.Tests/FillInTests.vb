@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Drawing
 Imports System.Windows.Forms
 Imports Torrelio.Activation
 Imports Torrelio.QuestTool
@@ -619,6 +620,27 @@ Public Class FillInTests
                 End Try
             End Sub)
         Assert.Equal(New String() {"requirments", "revewed"}, reported)
+    End Sub
+
+    ''' <summary>The pane's word wrap keeps the text's order and its hyphens: words before an overlong word stay before its pieces, and a hyphenated word split over the lines keeps its hyphen and the space after it.</summary>
+    <Fact>
+    Public Sub WrappedPaneTextKeepsItsOrderAndHyphens()
+        Dim lines As New List(Of String)
+        Dim overlong As New String("x"c, 40)
+        ProgramFixture.Run(
+            Sub()
+                Using font As New Font(FontFamily.GenericMonospace, 10), picture As New Bitmap(10, 10), g As Graphics = Graphics.FromImage(picture)
+                    Dim lineWidth As Integer = CInt(MainWindowModule.measureStringSize(New String("a"c, 20), font, picture, g).Width)
+                    For Each text As String In {"one two " & overlong & " three", New String("a"c, 16) & " Multi-level next"}
+                        For Each line As Object In MainWindowModule.PicBoxDrawing.wrapString(text, lineWidth, font, picture, g)
+                            lines.Add(CStr(line).Trim())
+                        Next
+                    Next
+                End Using
+            End Sub)
+        Assert.Equal("one two", lines(0))
+        Assert.Equal("onetwo" & overlong & "three" & New String("a"c, 16) & "Multi-levelnext", String.Concat(lines).Replace(" ", ""))
+        Assert.Equal(New String() {New String("a"c, 16), "Multi-level next"}, lines.Skip(lines.Count - 2))
     End Sub
 
 #End Region
