@@ -20,9 +20,10 @@ Namespace TorrelioTextbox
             makemenu()
             AddHandler GotFocus, AddressOf getfocus
             AddHandler LostFocus, AddressOf hmshidemenu
-            ' A drop takes the effect the drag offers, as .NET gives it by default; Mono refuses a
-            ' drop whose effect no DragEnter handler has set.
-            AddHandler DragEnter, Sub(sender As Object, e As DragEventArgs) e.Effect = e.AllowedEffect
+            ' A text drop takes the effect the drag offers, as .NET gives it by default; Mono refuses
+            ' a drop whose effect no DragEnter handler has set. Other data, such as files, is
+            ' refused, because the drop inserts text.
+            AddHandler DragEnter, Sub(sender As Object, e As DragEventArgs) e.Effect = If(e.Data.GetDataPresent(DataFormats.Text), e.AllowedEffect, DragDropEffects.None)
         End Sub
 
         ''' <summary>

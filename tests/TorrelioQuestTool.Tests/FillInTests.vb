@@ -389,7 +389,7 @@ Public Class FillInTests
         Assert.True(CInt(found(4)) > CInt(found(2)), String.Join(" | ", found))
     End Sub
 
-    ''' <summary>With the licence flag, boilerplates typed into the list are written to the boilerplate file; one dragged into an empty note is saved with it; the list goes to the clipboard and comes back from it.</summary>
+    ''' <summary>With the licence flag, boilerplates typed into the list are written to the boilerplate file; one dragged into an empty note is saved with it, a file is refused; the list goes to the clipboard and comes back from it.</summary>
     <Fact>
     Public Sub ManagesBoilerplateTextBlocks()
         Dim listFile As String = tempFile("boilerplates.bmq")
@@ -398,6 +398,7 @@ Public Class FillInTests
         Dim saved As List(Of String) = Nothing
         Dim reloaded As List(Of String) = Nothing
         Dim note As String = Nothing
+        Dim fileDrag As New DragEventArgs(New DataObject(DataFormats.FileDrop, {listFile}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
         ProgramFixture.RunAnswering({"OK", "Yes"},
             Sub()
                 previousPath = Tool.UserSettings.BoilerPlatesPath
@@ -421,6 +422,8 @@ Public Class FillInTests
                     Dim onDragDrop As MethodInfo = GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance)
                     onDragDrop.Invoke(target, {New DragEventArgs(New DataObject(DataFormats.Text, grid(0, 2)), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
                     note = Tool.GetProcessUserValue("NoteStrengths", "SQ.X.P001")
+                    ' A file dragged over the note is refused, as the drop inserts text.
+                    GetType(Control).GetMethod("OnDragEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {fileDrag})
                     box.CopyToClipboardStripMenuItem.PerformClick()
                     box.DeleteListToolStripMenuItem.PerformClick()
                     box.LoadFromClipboardStripMenuItem.PerformClick()
@@ -433,6 +436,7 @@ Public Class FillInTests
             End Sub)
         Assert.Equal(New String() {"Interviews confirmed the practice.", "Work products were shown."}, saved)
         Assert.Contains("Interviews confirmed the practice.", note)
+        Assert.Equal(DragDropEffects.None, fileDrag.Effect)
         Assert.Equal(saved, reloaded)
     End Sub
 
