@@ -565,6 +565,7 @@ Public Class FillInTests
         Dim other As String = demoCopy("priority.ass")
         Dim kept As New List(Of String)
         Dim listed As Merging.MergeResults.MergeResult = Nothing
+        Dim storedPriority As String = Nothing
         ProgramFixture.Run(
             Sub()
                 Try
@@ -577,11 +578,14 @@ Public Class FillInTests
                     mergeChoices(other, True, Merging.MergeOptions.Priorities.ImportedQuestionnaire)
                     merge()
                     kept.Add(Tool.GetUserValue("RatingBPs", "SQ.X.P001", "SQ.X.P001.BP01"))
+                    storedPriority = Tool.LoadUserSettings().Merging.PriorityAutoMerge
                 Finally
                     ActivationFeatures.initFeatures()
                 End Try
             End Sub)
         Assert.Equal(New String() {"1 3", "3"}, kept)
+        ' The dialog stored its priority, and the settings read it back at the next start.
+        Assert.Equal(Merging.MergeOptions.Priorities.ImportedQuestionnaire.ToString(), storedPriority)
         Assert.True(listed.ProcessDetails("SQ.X.P001").MergedRatings.AffectedFromCurrentQuest > 0)
         Assert.Equal(0, listed.ProcessDetails("SQ.X.P002").MergedRatings.AffectedFromCurrentQuest)
     End Sub
