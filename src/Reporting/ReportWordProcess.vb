@@ -281,7 +281,7 @@ Namespace Reporting
         Public Function getTextForIdentifier(ByVal identifier2 As ReportIdentifier) As String
             ' CurrentQuestToolOperator and ProcessId must be set before the call, because both are
             ' dereferenced directly.
-            Dim searchString As String = ""
+            Dim searchString As String = identifier2.CoreIdentifier
             Dim procSpecText As String = ""
             Dim actProcess As Assessment.StandardTextsProcessDimension.Process
 
